@@ -115,6 +115,16 @@ namespace VelreRix
         };
 
         /// <summary>
+        /// Which value GetDecodePacketsData returns for a decoded point.
+        /// </summary>
+        public enum DecodePacketsData
+        {
+            X = 1,
+            Y = 2,
+            End = 3,
+        };
+
+        /// <summary>
         /// 向触控板发送文本信息
         /// </summary>
         /// <param name="deviceID"></param>

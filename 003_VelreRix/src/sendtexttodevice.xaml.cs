@@ -1,6 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
-using ImportDll;
+using static VelreRix.ImportDll;
 
 namespace VelreRix
 {
