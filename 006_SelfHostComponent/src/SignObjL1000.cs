@@ -8,37 +8,6 @@ using Newtonsoft.Json;
 
 namespace SelfHostComponent
 {
-    /// <summary>
-    /// 裝置類型的枚舉定義
-    /// </summary>
-    enum DEVICE_TYPE_ID
-    {
-        PPL1000_DEVICE = 0
-    }
-
-    /// <summary>
-    /// @ingroup CLASS
-    /// @struct tagPACKETS
-    /// @brief 送回給上層應用程式的 Ink point 資訊
-    /// </summary>
-    public struct tagPACKETS
-    {
-        public uint Press;				///< 筆尖壓力
-        public uint X;					///< X 座標
-        public uint Y;					///< Y 座標
-        public int bStrokeEnd;			///< 用來表示是否為 Stroke (Pen Down to Up) 的最後一個 Ink point
-        public int btn;					///< Ink point 序號
-    }
-
-    /// <summary>
-    /// 可以取得裝置解析度
-    /// </summary>
-    public struct tagPPAXIS
-    {
-        public uint axMax;
-        public uint axMin;
-    }
-
     internal class SignObjL1000 : SignObjInterface
     {
         private static string g_decodeFilePath;
