@@ -6,5 +6,4 @@ cd "$(dirname "$0")"
 dotnet build SignaturePads.sln -nologo
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-export MONO_IOMAP=all
-xvfb-run -a -s "-screen 0 1280x800x24" mono "$runner" */tests/bin/Debug/net48/*.Tests.dll
+xvfb-run -a -s "-screen 0 1280x800x24" mono "$runner" */tests/bin/Debug/net48/*.Tests.dll -noshadow

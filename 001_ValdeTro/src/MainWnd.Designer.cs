@@ -61,6 +61,8 @@ namespace ValdeTro
             this.groupBox3 = new System.Windows.Forms.GroupBox();
             this.panelDrawArea = new System.Windows.Forms.Panel();
             this.SendTextToDeviceBtn = new System.Windows.Forms.Button();
+            this.CalL398Btn = new System.Windows.Forms.Button();
+            this.btnOK = new System.Windows.Forms.Button();
             this.groupBox2.SuspendLayout();
             this.groupBox3.SuspendLayout();
             this.SuspendLayout();
@@ -111,6 +113,8 @@ namespace ValdeTro
             this.groupBox2.BackColor = System.Drawing.SystemColors.Control;
             this.groupBox2.BackgroundImage = ((System.Drawing.Image)(resources.GetObject("groupBox2.BackgroundImage")));
             this.groupBox2.Controls.Add(this.SendTextToDeviceBtn);
+            this.groupBox2.Controls.Add(this.CalL398Btn);
+            this.groupBox2.Controls.Add(this.btnOK);
             this.groupBox2.Controls.Add(this.FPFeatureL398Btn);
             this.groupBox2.Controls.Add(this.EnableVideoBtn);
             this.groupBox2.Controls.Add(this.FPSCB);
@@ -654,6 +658,26 @@ namespace ValdeTro
             this.SendTextToDeviceBtn.Text = "Send Text To Device";
             this.SendTextToDeviceBtn.UseVisualStyleBackColor = true;
             this.SendTextToDeviceBtn.Click += new System.EventHandler(this.SendTextToDeviceBtn_Click);
+            // 
+            // btnOK
+            // 
+            this.btnOK.Location = new System.Drawing.Point(617, 171);
+            this.btnOK.Name = "btnOK";
+            this.btnOK.Size = new System.Drawing.Size(74, 25);
+            this.btnOK.TabIndex = 51;
+            this.btnOK.Text = "OK";
+            this.btnOK.UseVisualStyleBackColor = true;
+            this.btnOK.Click += new System.EventHandler(this.btnOK_Click);
+            // 
+            // CalL398Btn
+            // 
+            this.CalL398Btn.Location = new System.Drawing.Point(472, 3);
+            this.CalL398Btn.Name = "CalL398Btn";
+            this.CalL398Btn.Size = new System.Drawing.Size(164, 22);
+            this.CalL398Btn.TabIndex = 52;
+            this.CalL398Btn.Text = "Calibrate";
+            this.CalL398Btn.UseVisualStyleBackColor = true;
+            this.CalL398Btn.Click += new System.EventHandler(this.CalL398Btn_Click);
             // 
             // MainWnd
             // 

@@ -1,0 +1,181 @@
+using System;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Xunit;
+
+namespace ValdeTro.Tests
+{
+    /// <summary>
+    /// The jobs whose code 001 held from the start and that a started pad makes reachable: pen
+    /// style and colour, clip, device info and About, the data stored on the pad, video, and the
+    /// L401F fingerprint feature and text.
+    /// </summary>
+    public class PadJobsTests
+    {
+        private static MainWndDriver Started(string model, bool ink)
+        {
+            MainWndDriver d = new MainWndDriver(ink ? MainWndDriver.PenFile(MainWndDriver.Stroke) : null, model);
+            d.Click("L398InitBtn");
+            if (ink)
+            {
+                Assert.True(MainWndDriver.WaitFor(() => ImportDll.PPL398_GetTotalPacketsNumber(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE) == 4));
+                // The pen lifts a moment after the last sample.
+                System.Threading.Thread.Sleep(200);
+            }
+            return d;
+        }
+
+        /// <summary>
+        /// Clicks Save Drawing Image and returns the saved bitmap; the file is deleted.
+        /// </summary>
+        private static Bitmap Save(MainWndDriver d)
+        {
+            d.Click("SaveImageL398Btn");
+            Assert.EndsWith(", result : 0", d.Status);
+            string path = d.Status.Substring(0, d.Status.LastIndexOf(", result : "));
+            Bitmap bmp;
+            using (Bitmap file = new Bitmap(path))
+                bmp = new Bitmap(file);
+            MainWndDriver.DeleteNative(path);
+            return bmp;
+        }
+
+        [Fact]
+        public void PenStyleAndColour_DrawTheSavedInk()
+        {
+            using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(MainWndDriver.Stroke), "L370/L398"))
+            {
+                d.Click("L398InitBtn");
+                d.Select("combL398Style", "1 Fixed width");
+                Assert.Equal("0", d.Status);
+                d.Select("combL398Color", "Red");
+                Assert.Equal("0", d.Status);
+                Assert.True(MainWndDriver.WaitFor(() => ImportDll.PPL398_GetTotalPacketsNumber(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE) == 4));
+
+                using (Bitmap bmp = Save(d))
+                {
+                    int red = 0;
+                    for (int x = 0; x < bmp.Width; x++)
+                        for (int y = 0; y < bmp.Height; y++)
+                            if (bmp.GetPixel(x, y).ToArgb() == Color.Red.ToArgb())
+                                red++;
+                    Assert.True(red > 100);
+                }
+            }
+        }
+
+        [Fact]
+        public void Clip_SavesTheInkWithTheMargins()
+        {
+            using (MainWndDriver d = Started("L370/L398", true))
+            {
+                d.Get<TextBox>("textClipX").Text = "10";
+                d.Get<TextBox>("textClipY").Text = "5";
+                d.Click("SetClipL398Btn");
+                Assert.Equal("0", d.Status);
+
+                // The stroke spans 40..160 x 40..100; pen width 3 adds a pixel on each side.
+                using (Bitmap bmp = Save(d))
+                    Assert.Equal(new Size(121 + 2 * 11, 61 + 2 * 6), bmp.Size);
+            }
+        }
+
+        [Fact]
+        public void DeviceInfoAndAbout()
+        {
+            using (MainWndDriver d = Started("L370/L398", false))
+            {
+                d.Select("combL398DevInfo", "6");
+                d.Click("GetDevInfL398Btn");
+                Assert.Equal("Device Name: L398", d.Status);
+                d.Select("combL398DevInfo", "2");
+                d.Click("GetDevInfL398Btn");
+                Assert.Equal("Device X Range : 0 - 65535", d.Status);
+                d.Click("AboutL398Btn");
+            }
+        }
+
+        [Fact]
+        public void PadData_UploadDownloadAndDelete()
+        {
+            // The app uploads "<current directory>\sample.txt", a plain file name here.
+            string sample = Environment.CurrentDirectory + "\\sample.txt";
+            File.WriteAllText(sample, "sample data");
+            try
+            {
+                using (MainWndDriver d = Started("L500", false))
+                {
+                    d.Select("combL398GetCert", "2");
+                    d.Click("GetCertL398Btn");
+                    Assert.Equal("upload sample.txt into device, return=0", d.Status);
+
+                    d.Select("combL398ReadCert", "2");
+                    d.Click("ReadCertL398Btn");
+                    Assert.EndsWith(", return=0", d.Status);
+                    string downloaded = d.Status.Substring("download device data to ".Length, d.Status.Length - "download device data to ".Length - ", return=0".Length);
+                    Assert.Equal("sample data", File.ReadAllText(downloaded));
+                    MainWndDriver.DeleteNative(downloaded);
+
+                    d.Select("combL398DelFile", "2");
+                    d.Click("DelFileL398Btn");
+                    Assert.Equal("return=0", d.Status);
+                    d.Click("ReadCertL398Btn");
+                    Assert.EndsWith(", return=-1", d.Status);
+                }
+            }
+            finally
+            {
+                File.Delete(sample);
+            }
+        }
+
+        [Fact]
+        public void Video_EnableThenSave()
+        {
+            using (MainWndDriver d = Started("E640", false))
+            {
+                Assert.False(d.Get<Button>("SaveVideoBtn").Enabled);
+                d.Click("EnableVideoBtn");
+                Assert.Equal("Disable", d.Get<Button>("EnableVideoBtn").Text);
+                d.Select("VideoFormatCB", "WMV");
+                d.Click("SaveVideoBtn");
+                // The stand-in records no video (-16); without recording enabled it gives -18.
+                Assert.EndsWith(".wmv, result : -16", d.Status);
+
+                d.Click("EnableVideoBtn");
+                Assert.False(d.Get<Button>("SaveVideoBtn").Enabled);
+            }
+        }
+
+        [Fact]
+        public void L401F_FingerprintFeatureAndSendText()
+        {
+            using (MainWndDriver d = Started("L401F", false))
+            {
+                string caption = null, text = null;
+                MainWndDriver.WhenModal(f =>
+                {
+                    caption = f.Text;
+                    text = (string)f.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(f);
+                });
+                d.Click("FPFeatureL398Btn");
+                Assert.Equal("FingerPrint Feature Base64 Data", caption);
+                // The stand-in has no fingerprint sensor.
+                Assert.Equal("Empty Data !", text);
+
+                MainWndDriver.WhenModal(f =>
+                {
+                    f.Controls.Find("tb_text_1", true)[0].Text = "Hello pad";
+                    ((Button)f.Controls.Find("btnConfirm", true)[0]).PerformClick();
+                });
+                d.Click("SendTextToDeviceBtn");
+                ImportDll.DisplayStringList sent = (ImportDll.DisplayStringList)d.Field("m_displayTextListOnDevice");
+                Assert.Equal(14, sent.ActualLength);
+                Assert.Equal("Hello pad", sent.Items[0].Str);
+            }
+        }
+    }
+}
