@@ -101,12 +101,12 @@ Partial Public Class MainWnd
         rx = x And &HFFFF
         ' Dividing by 65536 moves the high half of wParam down, and the mask keeps 16 bits. With
         ' wParam = 0x80004000, rx = 16384 and ry = 32768.
-        ry = (x / (&HFFFF + 1)) And &HFFFF
+        ry = (x \ (&HFFFF + 1)) And &HFFFF
         'convert to current panel size
         rx = (rx / &HFFFF * panelDrawArea.Width) And &HFFFF
         ry = (ry / &HFFFF * panelDrawArea.Height) And &HFFFF
         y = time And &HFFFF
-        status = (time / (&HFFFF + 1)) And &HFFFF
+        status = (time \ (&HFFFF + 1)) And &HFFFF
 
         ' Only a state of exactly 1 counts as pen-down. Every other value is reported as pen-up.
         If status = 1 Then
@@ -376,9 +376,7 @@ Partial Public Class MainWnd
         parameter = Me.combL398Style.SelectedIndex
         retValue = ImportDll.PPL398_SetPenStyle(m_deviceID, parameter)
 
-        ' After any L398 style change the width list is left disabled. The raw return value is
-        ' shown as status.
-        Me.combWidth.Enabled = False
+        ' The raw return value is shown as status.
         Me.textL398Status.Text = retValue.ToString()
     End Sub
 

@@ -451,13 +451,11 @@ Partial Public Class MainWnd
 	End Sub
 
 	''' <summary>
-	''' Sends the style combo index straight to the SDK as the style code, then disables the width
-	''' combo.
+	''' Sends the style combo index straight to the SDK as the style code.
 	''' </summary>
 	Private Sub SetNaturePenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPNature_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -467,7 +465,6 @@ Partial Public Class MainWnd
 	Private Sub SetL500PenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPL500_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -477,7 +474,6 @@ Partial Public Class MainWnd
 	Private Sub SetL501FPenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPL501F_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -487,7 +483,6 @@ Partial Public Class MainWnd
 	Private Sub SetW300PenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPW300_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -497,7 +492,6 @@ Partial Public Class MainWnd
 	Private Sub SetL1000PenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPL1000_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -507,7 +501,6 @@ Partial Public Class MainWnd
 	Private Sub SetLC700PenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPLC700_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -517,7 +510,6 @@ Partial Public Class MainWnd
 	Private Sub SetE640PenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPE640_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 
@@ -527,7 +519,6 @@ Partial Public Class MainWnd
 	Private Sub SetL401FPenStyle()
 		Dim selectIndex As UInteger = CType(Me.combL398Style.SelectedIndex, UInteger)
 		Dim retVal As Integer = ImportDll.PPL401F_SetPenStyle(m_deviceID, selectIndex)
-		Me.combWidth.Enabled = False
 		Me.textL398Status.Text = retVal.ToString
 	End Sub
 

@@ -306,12 +306,13 @@ Partial Public Class MainWnd
 #Region "FingerPrint Feature"
 
     Private Sub FPFeatureBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FPFeatureBtn.Click
-        ' The native string is copied into a managed string by PtrToStringAnsi. A zero pointer
-        ' shows "Empty Data !" instead.
-        strBuf = ImportDll.PPL401F_GetFPFeatureBase64Data(m_deviceID)    ' Get FingerPrint Feature Base64 Data  
+        ' The native string is copied into a managed string by PtrToStringAnsi and released. A
+        ' zero pointer shows "Empty Data !" instead. strBuf keeps the encoded data for Decode.
+        Dim fpBuf As IntPtr = ImportDll.PPL401F_GetFPFeatureBase64Data(m_deviceID)    ' Get FingerPrint Feature Base64 Data  
         Dim userFPFeature As String
-        If strBuf <> System.IntPtr.Zero Then
-            userFPFeature = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(strBuf)
+        If fpBuf <> System.IntPtr.Zero Then
+            userFPFeature = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(fpBuf)
+            ImportDll.PPL401F_FreeFPFeatureBase64Data(m_deviceID, fpBuf)
         Else
             userFPFeature = "Empty Data !"
         End If

@@ -163,6 +163,8 @@ Public Class SendTextToDevice
     ' Method to update current display text list
     Public Sub UpdateDisplayTextList(displayTextList As DisplayStringList)
         m_currentDisplayStrList = displayTextList
+        ' The lines are copied, so editing here leaves the caller's list as it was.
+        m_currentDisplayStrList.Items = CType(displayTextList.Items.Clone(), DisplayString())
     End Sub
 
     ' Method to get current display text list (if all are empty strings, set ActualLength to 0)

@@ -1,0 +1,130 @@
+Imports System.Drawing
+Imports System.IO
+
+''' <summary>The rules, branches and error paths the jobs rest on.</summary>
+Public Class RuleTests
+
+    Private Const Stroke As String = "20 40 300" & vbLf & "60 40 400" & vbLf & "100 40 500" & vbLf
+
+    <Fact>
+    Public Sub GetSize_WithNoPackets_DisablesGetPoint()
+        Using pad As New Pad("L370/L398")
+            pad.Click("GetSizeL398Btn")
+            Assert.Equal("0", pad.Status)
+            Assert.False(pad.Ctl(Of Button)("GetPointL398Btn").Enabled)
+            Assert.Empty(pad.Ctl(Of ComboBox)("combL398GetPoint").Items)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClipBoxes_KeepOnlyDigits()
+        Using pad As New Pad("L370/L398")
+            pad.Ctl(Of TextBox)("textClipX").Text = "1a2-3"
+            pad.Ctl(Of TextBox)("textClipY").Text = "4.5"
+            Assert.Equal("123", pad.Ctl(Of TextBox)("textClipX").Text)
+            Assert.Equal("45", pad.Ctl(Of TextBox)("textClipY").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Decode_CancelledSaveDialog_KeepsTheEncodingForAnotherTry()
+        Using pad As New Pad("L500", Stroke)
+            pad.WaitPackets(3)
+            pad.Click("EncodeL398Btn")
+            Pad.WhenShown(Function(f) f.Text = "Save As", Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+            pad.Click("DecodeL398Btn")
+            Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".bmp")
+            Pad.SaveAs(file)
+            pad.Click("DecodeL398Btn")
+            Pad.TakeImage(file).Dispose()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Decode_AfterFingerprintFeature_StillDecodes()
+        Using pad As New Pad("L401F", Stroke)
+            pad.WaitPackets(3)
+            pad.Pick("combL398Encode", "INK")
+            pad.Click("EncodeL398Btn")
+            Pad.WhenShown(Function(f) TypeOf f IsNot MainWnd, Sub(f) f.Close())
+            pad.Click("FPFeatureBtn")
+            pad.Click("DecodeL398Btn")
+            Assert.StartsWith("index = 0, X = 20, Y = 40, End = 0", pad.Ctl(Of RichTextBox)("textBoxfile").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveImage_EachFormat_L1000AlsoWritesAJpgPreview()
+        Using pad As New Pad("L1000", Stroke)
+            pad.WaitPackets(3)
+            For Each format As String In {"BMP", "JPG", "PNG", "GIF", "TIFF", "PDF", "SVG"}
+                pad.Pick("combL398Image", format)
+                pad.Click("SaveImageL398Btn")
+                Assert.EndsWith("." & format.ToLower() & ", result = 0", pad.Status)
+                Dim saved As String = pad.SavedPath
+                If format = "PDF" OrElse format = "SVG" Then Pad.TakeImage(Path.ChangeExtension(saved, ".jpg")).Dispose()
+                Pad.TakeImage(saved).Dispose()
+            Next
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("L1000")>
+    <InlineData("L401F")>
+    Public Sub PadFingerprintCaptured_KeepsTheSignature(ByVal model As String)
+        Using pad As New Pad(model, Stroke & vbLf & "key 2" & vbLf)
+            Assert.True(Pad.WaitFor(Function() pad.Status = "FingerPrint Image captured completed."), pad.Status)
+            If model = "L1000" Then
+                Dim signWnd As Form = Application.OpenForms.OfType(Of L1000SignWndForm)().Single()
+                Assert.Equal(pad.Status, signWnd.Controls.Find("L1000_tbStatus", True)(0).Text)
+            End If
+            pad.Click("GetSizeL398Btn")
+            Assert.Equal("3", pad.Status)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendText_LineWidth_WideCharactersCountTwo()
+        Using pad As New Pad("L401F")
+            Dim kept As New List(Of Integer)
+            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
+                          Sub(f)
+                              Dim line As TextBox = CType(f.Controls.Find("tb_text_1", True)(0), TextBox)
+                              line.Text = New String("x"c, 50)
+                              kept.Add(line.Text.Length)
+                              line.Text = "ab" & New String(ChrW(&H5B57), 30)
+                              kept.Add(line.Text.Length)
+                              CType(f.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+                          End Sub)
+            pad.Click("SendTextToDeviceBtn")
+            Assert.Equal({48, 2 + 23}, kept)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendText_AllLinesCleared_SendsNothingAndKeepsTheLastList()
+        Using pad As New Pad("L401F")
+            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
+                          Sub(f)
+                              CType(f.Controls.Find("btnDefault", True)(0), Button).PerformClick()
+                              CType(f.Controls.Find("btnConfirm", True)(0), Button).PerformClick()
+                          End Sub)
+            pad.Click("SendTextToDeviceBtn")
+            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
+                          Sub(f)
+                              CType(f.Controls.Find("btnClear", True)(0), Button).PerformClick()
+                              CType(f.Controls.Find("btnConfirm", True)(0), Button).PerformClick()
+                          End Sub)
+            pad.Click("SendTextToDeviceBtn")
+            Dim firstLine As String = Nothing
+            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
+                          Sub(f)
+                              firstLine = f.Controls.Find("tb_text_1", True)(0).Text
+                              CType(f.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+                          End Sub)
+            pad.Click("SendTextToDeviceBtn")
+            Assert.Equal("Name: Test User", firstLine)
+        End Using
+    End Sub
+
+End Class
