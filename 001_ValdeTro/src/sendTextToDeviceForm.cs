@@ -220,6 +220,8 @@ namespace ValdeTro
         public void UpdateDisplayTextList(DisplayStringList displayTextList)
         {
             m_currentDisplayStrList = displayTextList;
+            // The lines are copied, so editing here leaves the caller's list as it was.
+            m_currentDisplayStrList.Items = (DisplayString[])displayTextList.Items.Clone();
         }
 
         public DisplayStringList GetDisplayTextList()
