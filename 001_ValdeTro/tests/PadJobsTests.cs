@@ -175,6 +175,16 @@ namespace ValdeTro.Tests
                 ImportDll.DisplayStringList sent = (ImportDll.DisplayStringList)d.Field("m_displayTextListOnDevice");
                 Assert.Equal(14, sent.ActualLength);
                 Assert.Equal("Hello pad", sent.Items[0].Str);
+
+                // All lines cleared: nothing is sent, and the last sent lines are kept.
+                MainWndDriver.WhenModal(f =>
+                {
+                    ((Button)f.Controls.Find("btnClear", true)[0]).PerformClick();
+                    ((Button)f.Controls.Find("btnConfirm", true)[0]).PerformClick();
+                });
+                d.Click("SendTextToDeviceBtn");
+                sent = (ImportDll.DisplayStringList)d.Field("m_displayTextListOnDevice");
+                Assert.Equal("Hello pad", sent.Items[0].Str);
             }
         }
     }
