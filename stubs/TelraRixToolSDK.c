@@ -7,18 +7,29 @@
  * canvas, the pen settings and the pen packets. The pen: when TELRARIX_PEN names a text file, it is
  * replayed about a second after a device is initialised, from a thread of its own; each line
  * "x y pressure" is a pen sample in canvas pixels, a blank line lifts the pen, "key N" presses pad
- * key N (the status callback gets N). 0 is success, errors are negative (ERROR_ID).
+ * key N (the status callback gets N), "fp TEXT" puts a finger on the sensor (TEXT's bytes are the
+ * fingerprint feature; the status callback gets 2). Images other than BMP, PDF and SVG, and videos,
+ * are written by Debian's ffmpeg. 0 is success, errors are negative (ERROR_ID).
  */
+#define _GNU_SOURCE
+#include <errno.h>
+#include <fcntl.h>
 #include <pthread.h>
+#include <signal.h>
+#include <spawn.h>
+#include <stddef.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <time.h>
 #include <unistd.h>
+#include <sys/wait.h>
+
+extern char **environ;
 
 enum { OK = 0, ERR_FAIL = -1, ERR_SAVEFAIL = -6, ERR_PARAM = -7, ERR_NOREADY = -14,
-       ERR_NOTSUPPORTED = -16, ERR_NOVIDEO = -18 };
+       ERR_NOVIDEO = -18 };
 
 typedef struct { int32_t btn, X, Y, Press, bStrokeEnd; } PACKETS;                  /* 20 bytes */
 typedef struct { int32_t axMin, axMax; } PPAXIS;                                    /* 8 bytes */
@@ -37,7 +48,8 @@ static struct dev {
     PT *dec; int ndec;                   /* packets of the last format-6 decode */
     uint32_t r, g, b, style, width;
     int clip; uint32_t hmargin, vmargin;
-    int led, showver, video, mouse, fpthreshold;
+    int led, showver, video, vfrom, mouse, fpthreshold;   /* vfrom: first packet of the recording */
+    char *fp;                            /* fingerprint feature of the last capture */
     void *fphwnd; int fpx, fpy, fpw, fph;
     char *slot[6]; size_t slotlen[6];    /* stored pad data, slots 1..5 */
     DISPLAYSTRINGLIST text; uint8_t tr, tg, tb;
@@ -121,11 +133,17 @@ static void *replay(void *arg)
         while (alive && fgets(line, sizeof line, f)) {
             int x, y, pr, key;
             char *s = line + strspn(line, " \t\r\n");
-            if (sscanf(s, "key %d", &key) == 1) {
+            int fp = !strncmp(s, "fp ", 3);
+            if (fp || sscanf(s, "key %d", &key) == 1) {
                 STATUSCB cb;
                 pthread_mutex_lock(&mx);
                 alive = devs[j.dev].init && devs[j.dev].gen == j.gen;
                 cb = alive ? devs[j.dev].status : NULL;
+                if (alive && fp) {
+                    free(devs[j.dev].fp);
+                    devs[j.dev].fp = strndup(s + 3, strcspn(s + 3, "\r\n"));
+                    key = 2;
+                }
                 pthread_mutex_unlock(&mx);
                 if (cb) cb(key);
             } else if (sscanf(s, "%d %d %d", &x, &y, &pr) == 3) {
@@ -160,6 +178,9 @@ static int start(int32_t d, void *hwnd, int32_t w, int32_t h)
     p->ch = h;
     p->n = 0;
     p->calibrating = 0;
+    p->clip = p->hmargin = p->vmargin = p->mouse = p->video = p->vfrom = 0;   /* a fresh device */
+    free(p->fp);
+    p->fp = NULL;
     struct job *j = malloc(sizeof *j);
     *j = (struct job){ d, p->gen, NULL };
     pthread_mutex_unlock(&mx);
@@ -176,14 +197,53 @@ static int start(int32_t d, void *hwnd, int32_t w, int32_t h)
     return 1;
 }
 
-/* ---- Images: the strokes on a white canvas, written as a 24-bit BMP ---------------------------- */
+/* ---- Images: the strokes on a white canvas; BMP itself, PDF and SVG as vectors, the rest by ffmpeg -- */
 
 static void put32(unsigned char *b, uint32_t v) { b[0] = v; b[1] = v >> 8; b[2] = v >> 16; b[3] = v >> 24; }
 
-/* Draws pts with p's pen colour, width and clip on a white cw x ch canvas into path. */
-static int32_t drawbmp(const struct dev *p, const PT *pts, int n, int cw, int ch, const char *path, int32_t dpi)
+/* Runs ffmpeg with args, feeding it len bytes of in on its standard input when in is set. True when
+   it wrote its output. */
+static int ffmpeg(const char **args, const void *in, size_t len)
 {
-    int w = cw, h = ch, ox = 0, oy = 0, pw = p->width ? p->width : 1, half = pw / 2;
+    const char *argv[32] = { "ffmpeg", "-nostdin", "-loglevel", "error", "-y" };
+    int k = 5, fd[2] = { -1, -1 }, st = 0;
+    while (*args && k < 31) argv[k++] = *args++;
+    argv[k] = NULL;
+    if (in && pipe2(fd, O_CLOEXEC))
+        return 0;
+    posix_spawn_file_actions_t fa;
+    posix_spawn_file_actions_init(&fa);
+    if (in) posix_spawn_file_actions_adddup2(&fa, fd[0], 0);
+    pid_t pid;
+    int ok = posix_spawnp(&pid, "ffmpeg", &fa, NULL, (char *const *)argv, environ) == 0;
+    posix_spawn_file_actions_destroy(&fa);
+    if (in) {   /* SIGPIPE, should ffmpeg stop reading, is held back and dropped */
+        sigset_t pipeset, old;
+        struct timespec now = { 0, 0 };
+        sigemptyset(&pipeset);
+        sigaddset(&pipeset, SIGPIPE);
+        pthread_sigmask(SIG_BLOCK, &pipeset, &old);
+        close(fd[0]);
+        for (size_t done = 0; ok && done < len;) {
+            ssize_t w = write(fd[1], (const char *)in + done, len - done);
+            if (w <= 0) ok = 0; else done += w;
+        }
+        close(fd[1]);
+        sigtimedwait(&pipeset, NULL, &now);
+        pthread_sigmask(SIG_SETMASK, &old, NULL);
+    }
+    while (ok && waitpid(pid, &st, 0) < 0)
+        ok = errno == EINTR;
+    return ok && WIFEXITED(st) && WEXITSTATUS(st) == 0;
+}
+
+/* The image's size and the offset of the strokes in it: the canvas, or with clip on, the strokes'
+   bounding box with the pen's half width and the margins around it. */
+struct area { int w, h, ox, oy; };
+static struct area area(const struct dev *p, const PT *pts, int n, int cw, int ch)
+{
+    struct area a = { cw, ch, 0, 0 };
+    int half = (p->width ? p->width : 1) / 2;
     if (p->clip && n > 0) {
         int x0 = pts[0].x, x1 = x0, y0 = pts[0].y, y1 = y0;
         for (int i = 1; i < n; i++) {
@@ -192,40 +252,109 @@ static int32_t drawbmp(const struct dev *p, const PT *pts, int n, int cw, int ch
             if (pts[i].y < y0) y0 = pts[i].y;
             if (pts[i].y > y1) y1 = pts[i].y;
         }
-        w = x1 - x0 + 1 + 2 * (half + (int)p->hmargin);
-        h = y1 - y0 + 1 + 2 * (half + (int)p->vmargin);
-        ox = half + p->hmargin - x0;
-        oy = half + p->vmargin - y0;
+        a = (struct area){ x1 - x0 + 1 + 2 * (half + (int)p->hmargin), y1 - y0 + 1 + 2 * (half + (int)p->vmargin),
+                           half + p->hmargin - x0, half + p->vmargin - y0 };
     }
-    if (!path || !*path || w < 1 || h < 1 || w > 30000 || h > 30000)
-        return ERR_PARAM;
-    size_t stride = ((size_t)w * 3 + 3) & ~(size_t)3, size = stride * h;
-    unsigned char *img = malloc(54 + size), *px = img + 54;
-    memset(px, 255, size);
+    return a;
+}
+
+/* Draws pts with p's pen colour and width into px, a (w, h) canvas of 24-bit pixels (blue, green,
+   red), top row first, rows stride bytes apart. */
+static void render(const struct dev *p, const PT *pts, int n, struct area a, unsigned char *px, ptrdiff_t stride)
+{
+    int pw = p->width ? p->width : 1, half = pw / 2;
     for (int i = 0; i < n; i++) {
-        const PT *a = i > 0 && !pts[i - 1].end ? &pts[i - 1] : &pts[i], *b = &pts[i];
-        int dx = b->x - a->x, dy = b->y - a->y, steps = abs(dx) > abs(dy) ? abs(dx) : abs(dy);
-        for (int s = 0; s <= steps; s++) {
-            int cx = a->x + ox + (steps ? dx * s / steps : 0), cy = a->y + oy + (steps ? dy * s / steps : 0);
+        const PT *s = i > 0 && !pts[i - 1].end ? &pts[i - 1] : &pts[i], *e = &pts[i];
+        int dx = e->x - s->x, dy = e->y - s->y, steps = abs(dx) > abs(dy) ? abs(dx) : abs(dy);
+        for (int k = 0; k <= steps; k++) {
+            int cx = s->x + a.ox + (steps ? dx * k / steps : 0), cy = s->y + a.oy + (steps ? dy * k / steps : 0);
             for (int ey = -half; ey <= half; ey++)
                 for (int ex = -half; ex <= half; ex++) {
                     int x = cx + ex, y = cy + ey;
                     if (4 * (ex * ex + ey * ey) > pw * pw && (ex || ey)) continue;
-                    if (x < 0 || y < 0 || x >= w || y >= h) continue;
-                    unsigned char *q = px + (size_t)(h - 1 - y) * stride + x * 3;
+                    if (x < 0 || y < 0 || x >= a.w || y >= a.h) continue;
+                    unsigned char *q = px + y * stride + x * 3;
                     q[0] = p->b; q[1] = p->g; q[2] = p->r;
                 }
         }
     }
+}
+
+/* Writes the strokes as vector lines, one path per stroke: PDF (fmt 7) or SVG (fmt 8). */
+static int vector(const struct dev *p, const PT *pts, int n, struct area a, FILE *f, int pdf)
+{
+    long at[5] = { 0 }, len = 0;
+    char *body = NULL;
+    size_t size = 0;
+    FILE *m = open_memstream(&body, &size);
+    if (!m) return 0;
+    unsigned pw = p->width ? p->width : 1, r = p->r * 1000 / 255, g = p->g * 1000 / 255, b = p->b * 1000 / 255;
+    if (pdf)   /* colour parts from 0 to 1, written without the locale's decimal point */
+        fprintf(m, "%u.%03u %u.%03u %u.%03u RG %u w 1 J 1 j\n", r / 1000, r % 1000, g / 1000, g % 1000, b / 1000, b % 1000, pw);
+    for (int i = 0; i < n; i++) {   /* a stroke starts at its first point twice, so a dot shows too */
+        int x = pts[i].x + a.ox, y = pdf ? a.h - (pts[i].y + a.oy) : pts[i].y + a.oy, first = i == 0 || pts[i - 1].end;
+        if (first && pdf)
+            fprintf(m, "%d %d m", x, y);
+        else if (first)
+            fprintf(m, "<polyline fill=\"none\" stroke=\"#%02x%02x%02x\" stroke-width=\"%u\" stroke-linecap=\"round\""
+                       " stroke-linejoin=\"round\" points=\"%d,%d", p->r, p->g, p->b, pw, x, y);
+        fprintf(m, pdf ? " %d %d l" : " %d,%d", x, y);
+        if (pts[i].end || i == n - 1) fputs(pdf ? " S\n" : "\"/>\n", m);
+    }
+    fclose(m);
+    if (!pdf)
+        fprintf(f, "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"%d\" height=\"%d\" viewBox=\"0 0 %d %d\">\n"
+                   "<rect width=\"100%%\" height=\"100%%\" fill=\"white\"/>\n%s</svg>\n", a.w, a.h, a.w, a.h, body);
+    else {
+        fputs("%PDF-1.4\n", f);
+        at[1] = ftell(f); fputs("1 0 obj << /Type /Catalog /Pages 2 0 R >> endobj\n", f);
+        at[2] = ftell(f); fputs("2 0 obj << /Type /Pages /Kids [3 0 R] /Count 1 >> endobj\n", f);
+        at[3] = ftell(f); fprintf(f, "3 0 obj << /Type /Page /Parent 2 0 R /MediaBox [0 0 %d %d] /Contents 4 0 R >> endobj\n", a.w, a.h);
+        at[4] = ftell(f); fprintf(f, "4 0 obj << /Length %zu >> stream\n%s\nendstream endobj\n", size, body);
+        len = ftell(f);
+        fputs("xref\n0 5\n0000000000 65535 f \n", f);
+        for (int i = 1; i <= 4; i++) fprintf(f, "%010ld 00000 n \n", at[i]);
+        fprintf(f, "trailer << /Size 5 /Root 1 0 R >>\nstartxref\n%ld\n%%%%EOF\n", len);
+    }
+    free(body);
+    return 1;
+}
+
+/* Draws pts with p's pen colour, width and clip on a white cw x ch canvas into path, as the image
+   format fmt asks: 1 BMP, 2 JPG, 3 PNG, 4 GIF, 5 TIFF, 7 PDF, 8 SVG. */
+static int32_t drawimage(const struct dev *p, const PT *pts, int n, int cw, int ch, const char *path, int32_t dpi, uint32_t fmt)
+{
+    static const char *codec[] = { "", "", "mjpeg", "png", "gif", "tiff" };
+    struct area a = area(p, pts, n, cw, ch);
+    if (!path || !*path || a.w < 1 || a.h < 1 || a.w > 30000 || a.h > 30000)
+        return ERR_PARAM;
+    if (fmt == 7 || fmt == 8) {
+        FILE *f = fopen(path, "wb");
+        int ok = f && vector(p, pts, n, a, f, fmt == 7);
+        if (f && fclose(f)) ok = 0;
+        return ok ? OK : ERR_SAVEFAIL;
+    }
+    size_t stride = ((size_t)a.w * 3 + 3) & ~(size_t)3, size = stride * a.h;
+    unsigned char *img = malloc(54 + size), *px = img + 54;
+    memset(px, 255, size);
+    /* BMP rows run bottom up: start at the last row and step back */
+    render(p, pts, n, a, px + (a.h - 1) * stride, -(ptrdiff_t)stride);
     uint32_t ppm = (dpi == 0 ? 150 : dpi == 1 ? 300 : dpi) * 10000 / 254;
     memset(img, 0, 54);
     img[0] = 'B'; img[1] = 'M';
     put32(img + 2, 54 + size); put32(img + 10, 54); put32(img + 14, 40);
-    put32(img + 18, w); put32(img + 22, h); img[26] = 1; img[28] = 24;
+    put32(img + 18, a.w); put32(img + 22, a.h); img[26] = 1; img[28] = 24;
     put32(img + 34, size); put32(img + 38, ppm); put32(img + 42, ppm);
-    FILE *f = fopen(path, "wb");
+    char tmp[] = "/tmp/telrarix-XXXXXX.bmp";
+    int fd = fmt == 1 ? -1 : mkstemps(tmp, 4);
+    FILE *f = fmt == 1 ? fopen(path, "wb") : fd >= 0 ? fdopen(fd, "wb") : NULL;
     int ok = f && fwrite(img, 54 + size, 1, f) == 1;
     if (f && fclose(f)) ok = 0;
+    if (fmt != 1 && fd >= 0) {
+        const char *args[] = { "-i", tmp, "-f", "image2", "-update", "1", "-c:v", codec[fmt], path, NULL };
+        ok = ok && ffmpeg(args, NULL, 0);
+        unlink(tmp);
+    }
     free(img);
     return ok ? OK : ERR_SAVEFAIL;
 }
@@ -234,13 +363,29 @@ static int32_t drawbmp(const struct dev *p, const PT *pts, int n, int cw, int ch
 
 static const char b64[] = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789+/";
 
+/* The Base64 text of len bytes of raw, in a new buffer. */
+static char *base64(const unsigned char *raw, size_t len)
+{
+    char *out = malloc((len + 2) / 3 * 4 + 1);
+    size_t k = 0;
+    for (size_t i = 0; i < len; i += 3) {
+        uint32_t v = raw[i] << 16 | (i + 1 < len ? raw[i + 1] << 8 : 0) | (i + 2 < len ? raw[i + 2] : 0);
+        out[k++] = b64[v >> 18];
+        out[k++] = b64[v >> 12 & 63];
+        out[k++] = i + 1 < len ? b64[v >> 6 & 63] : '=';
+        out[k++] = i + 2 < len ? b64[v & 63] : '=';
+    }
+    out[k] = 0;
+    return out;
+}
+
 static char *encode(int32_t d, uint32_t fmt)
 {
     char *out = NULL;
     pthread_mutex_lock(&mx);
     struct dev *p = ready(d);
     if (p && fmt >= 1 && fmt <= 6) {
-        size_t len = 16 + 16 * (size_t)p->n, k = 0;
+        size_t len = 16 + 16 * (size_t)p->n;
         unsigned char *raw = malloc(len);
         memcpy(raw, "TRX1", 4);
         put32(raw + 4, p->cw); put32(raw + 8, p->ch); put32(raw + 12, p->n);
@@ -248,15 +393,7 @@ static char *encode(int32_t d, uint32_t fmt)
             put32(raw + 16 + 16 * i, p->pts[i].x); put32(raw + 20 + 16 * i, p->pts[i].y);
             put32(raw + 24 + 16 * i, p->pts[i].press); put32(raw + 28 + 16 * i, p->pts[i].end);
         }
-        out = malloc((len + 2) / 3 * 4 + 1);
-        for (size_t i = 0; i < len; i += 3) {
-            uint32_t v = raw[i] << 16 | (i + 1 < len ? raw[i + 1] << 8 : 0) | (i + 2 < len ? raw[i + 2] : 0);
-            out[k++] = b64[v >> 18];
-            out[k++] = b64[v >> 12 & 63];
-            out[k++] = i + 1 < len ? b64[v >> 6 & 63] : '=';
-            out[k++] = i + 2 < len ? b64[v & 63] : '=';
-        }
-        out[k] = 0;
+        out = base64(raw, len);
         free(raw);
     }
     pthread_mutex_unlock(&mx);
@@ -307,7 +444,7 @@ static int32_t decode(int32_t d, uint32_t fmt, const uint16_t *enc, const uint16
             free(p->dec);
             p->dec = pts, p->ndec = pts ? n : 0, pts = NULL;
         } else if (pts) {
-            r = fmt >= 1 && fmt <= 5 ? drawbmp(p, pts, n, cw, ch, path, 0) : ERR_PARAM;
+            r = fmt >= 1 && fmt <= 5 ? drawimage(p, pts, n, cw, ch, path, 0, fmt) : ERR_PARAM;
         }
         free(pts);
     }
@@ -330,7 +467,45 @@ static int32_t saveimage(int32_t d, uint32_t fmt, const uint16_t *name, int32_t 
     pthread_mutex_lock(&mx);
     struct dev *p = ready(d);
     if (p)
-        r = (fmt >= 1 && fmt <= 5) || fmt == 7 || fmt == 8 ? drawbmp(p, p->pts, p->n, p->cw, p->ch, path, dpi) : ERR_PARAM;
+        r = (fmt >= 1 && fmt <= 5) || fmt == 7 || fmt == 8 ? drawimage(p, p->pts, p->n, p->cw, p->ch, path, dpi, fmt) : ERR_PARAM;
+    pthread_mutex_unlock(&mx);
+    free(path);
+    return r;
+}
+
+/* Renders the packets recorded since EnableSaveVideoData as frames of the signature growing stroke
+   by stroke and has ffmpeg write them as an MP4 (fmt 1) or WMV (fmt 2) at fps, the index of the
+   apps' frame rate list. */
+static int32_t savevideo(int32_t d, uint32_t fmt, int32_t fps, const uint16_t *name)
+{
+    static const int rates[] = { 5, 10, 15, 20, 25, 30, 60, 90, 120, 150 };
+    char *path = utf8(name), size[32], rate[8];
+    int32_t r = ERR_NOREADY;
+    pthread_mutex_lock(&mx);
+    struct dev *p = ready(d);
+    if (p && (!p->video || p->n <= p->vfrom))
+        r = ERR_NOVIDEO;
+    else if (p && (fmt < 1 || fmt > 2 || fps < 1 || fps > 10 || !*path))
+        r = ERR_PARAM;
+    else if (p) {
+        PT *pts = p->pts + p->vfrom;
+        int n = p->n - p->vfrom, frames = 0;
+        struct area a = { p->cw + (p->cw & 1), p->ch + (p->ch & 1), 0, 0 };   /* even, as the codecs need */
+        size_t len = (size_t)a.w * a.h * 3;
+        unsigned char *video = NULL;
+        for (int i = 0; i < n; i++)
+            if (pts[i].end || i == n - 1) {
+                video = realloc(video, len * ++frames);
+                memset(video + len * (frames - 1), 255, len);
+                render(p, pts, i + 1, a, video + len * (frames - 1), a.w * 3);
+            }
+        snprintf(size, sizeof size, "%dx%d", a.w, a.h);
+        snprintf(rate, sizeof rate, "%d", rates[fps - 1]);
+        const char *args[] = { "-f", "rawvideo", "-pix_fmt", "bgr24", "-s", size, "-r", rate, "-i", "-", "-pix_fmt", "yuv420p",
+                               "-c:v", fmt == 1 ? "libx264" : "wmv2", "-f", fmt == 1 ? "mp4" : "asf", path, NULL };
+        r = a.w > 1 && a.h > 1 && ffmpeg(args, video, len * frames) ? OK : ERR_SAVEFAIL;
+        free(video);
+    }
     pthread_mutex_unlock(&mx);
     free(path);
     return r;
@@ -423,7 +598,7 @@ ON_DEV(d, if (idx < 0 || idx > 5) r = ERR_PARAM;
 
 static int64_t stop(int32_t d) ON_DEV(d, p->init = 0; p->gen++; p->n = 0; p->calibrating = 0)
 static int32_t count(int32_t d) ON_DEV(d, r = p->n)
-static int32_t clear(int32_t d) ON_DEV(d, p->n = 0)
+static int32_t clear(int32_t d) ON_DEV(d, p->n = p->vfrom = 0)
 static int32_t packets(int32_t d, PACKETS *k)
 ON_DEV(d, int i = k ? k->btn : -1;
           if (i < 0 || i >= p->n) r = ERR_PARAM;
@@ -437,10 +612,7 @@ ON_DEV(d, if (cr > 255 || cg > 255 || cb > 255) r = ERR_PARAM; else { p->r = cr;
 static int32_t penstyle(int32_t d, uint32_t s) ON_DEV(d, if (s > 1) r = ERR_PARAM; else p->style = s)
 static int32_t penwidth(int32_t d, uint32_t w) ON_DEV(d, if (w < 1 || w > 8) r = ERR_PARAM; else p->width = w)
 static int32_t setclip(int32_t d, int32_t on, uint32_t h, uint32_t v) ON_DEV(d, p->clip = on != 0; p->hmargin = h; p->vmargin = v)
-static int32_t enablevideo(int32_t d, int32_t on) ON_DEV(d, p->video = on != 0)
-/* Recording a video file is beyond this stand-in: with recording enabled it says so. */
-static int32_t savevideo(int32_t d, uint32_t fmt, int32_t fps, const uint16_t *name)
-ON_DEV(d, r = !p->video ? ERR_NOVIDEO : fmt < 1 || fmt > 2 || fps < 1 || !name || !*name ? ERR_PARAM : ERR_NOTSUPPORTED)
+static int32_t enablevideo(int32_t d, int32_t on) ON_DEV(d, p->video = on != 0; p->vfrom = p->n)
 static int32_t statuscb(int32_t d, STATUSCB cb) ON_DEV(d, p->status = cb)
 static int64_t realtimecb(int32_t d, REALTIMECB cb) ON_DEV(d, p->realtime = cb)
 static int64_t canvas(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h)
@@ -530,8 +702,15 @@ FPAREA(PPL501F) FPAREA(PPL1000) FPAREA(PPL401F)
 int32_t PPL1000_EnableMouse(int32_t d, int32_t on) { return mouse(d, on); }
 int32_t PPL1000_SetCaptureFPImageThresholdValue(int32_t d, int32_t v) { return fpthreshold(d, v); }
 
-/* No fingerprint sensor here, so no feature data is ever captured. */
-char *PPL401F_GetFPFeatureBase64Data(int32_t d) { (void)d; return NULL; }
+/* The Base64 of the last captured fingerprint's feature data ("fp" in the pen file), NULL before. */
+char *PPL401F_GetFPFeatureBase64Data(int32_t d)
+{
+    pthread_mutex_lock(&mx);
+    struct dev *p = ready(d);
+    char *s = p && p->fp ? base64((unsigned char *)p->fp, strlen(p->fp)) : NULL;
+    pthread_mutex_unlock(&mx);
+    return s;
+}
 void PPL401F_FreeFPFeatureBase64Data(int32_t d, char *s) { (void)d; free(s); }
 int32_t PPL401F_SendTextToDevice(int32_t d, const DISPLAYSTRINGLIST *l, uint8_t r, uint8_t g, uint8_t b) { return sendtext(d, l, r, g, b); }
 
