@@ -16,10 +16,6 @@ namespace ValdeTro
         private IntPtr strBuf = IntPtr.Zero;
         private bool m_bEnableSaveVideo = true;
         private ImportDll.DisplayStringList m_displayTextListOnDevice = ImportDll.DisplayStringList.Create();
-        /// <summary>
-        /// Releases the pad and closes the window.
-        /// </summary>
-        private System.Windows.Forms.Button btnOK;
 
         public MainWnd()
         {
@@ -652,7 +648,8 @@ namespace ValdeTro
         }
 
         /// <summary>
-        /// L398 and L500: every control except the fingerprint and send-text buttons.
+        /// L398 and L500: every control except the fingerprint and send-text buttons. Calibrate
+        /// (CalDlg) is for the L398 only.
         /// </summary>
         private void EnableL398Btn(bool bEnable)
         {
@@ -672,6 +669,7 @@ namespace ValdeTro
             OpenLedL398Btn.Enabled = bEnable;
             CloseLEDL398Btn.Enabled = bEnable;
             ShowVerL398Btn.Enabled = bEnable;
+            CalL398Btn.Enabled = bEnable && m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE;
             panelDrawArea.Enabled = bEnable;
             RealTimeDataTextblock.Enabled = bEnable;
             RealTimeDataLabel.Enabled = bEnable;

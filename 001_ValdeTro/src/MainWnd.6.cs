@@ -7,8 +7,6 @@ namespace ValdeTro
 {
     public partial class MainWnd : System.Windows.Forms.Form
     {
-        private System.Windows.Forms.Button CalL398Btn;
-
         #region EncodeL398Btn_Click
         /// <summary>
         /// Encodes the pen packets of the current model in the format chosen in combL398Encode and

@@ -671,6 +671,7 @@ namespace ValdeTro
             // 
             // CalL398Btn
             // 
+            this.CalL398Btn.Enabled = false;
             this.CalL398Btn.Location = new System.Drawing.Point(472, 3);
             this.CalL398Btn.Name = "CalL398Btn";
             this.CalL398Btn.Size = new System.Drawing.Size(164, 22);

@@ -76,6 +76,8 @@ namespace ValdeTro
         private System.Windows.Forms.Button EnableVideoBtn;
         private System.Windows.Forms.Button FPFeatureL398Btn;
         private System.Windows.Forms.Button SendTextToDeviceBtn;
+        private System.Windows.Forms.Button CalL398Btn;
+        private System.Windows.Forms.Button btnOK;
 
         protected override void Dispose(bool disposing)
         {

@@ -152,6 +152,8 @@ namespace VelreRix
             // This must be called before the window loads, because Loaded fills the boxes from
             // this list.
             m_currentDisplayStrList = displayTextList;
+            // The lines are copied, so editing here leaves the caller's list as it was.
+            m_currentDisplayStrList.Items = (DisplayString[])displayTextList.Items.Clone();
         }
 
         public DisplayStringList GetDisplayTextList()

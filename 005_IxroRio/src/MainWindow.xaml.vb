@@ -898,14 +898,14 @@ Public Partial Class MainWindow
         Dim lRealTimeValue As UInteger = lParam.ToUInt32()
 
         Dim nPosX As Long = wRealTimeValue And 65535
-        Dim nPosY As Long = (wRealTimeValue / 65536) And 65535
+        Dim nPosY As Long = (wRealTimeValue \ 65536) And 65535
         ' Scales the raw 0-65535 axis onto the 600 x 360 DrawRegion. For example, a raw X of
         ' 32768 gives about 300 and a raw Y of 49152 gives 270. The And converts the Double
         ' result back to Long.
         nPosX = ((nPosX / 65535) * Me.DrawRegion.Width) And 65535
         nPosY = ((nPosY / 65535) * Me.DrawRegion.Height) And 65535
         Dim nPress As Long = lRealTimeValue And 65535
-        Dim nBUpDown As Long = (lRealTimeValue / 65536) And 65535
+        Dim nBUpDown As Long = (lRealTimeValue \ 65536) And 65535
         ' A pen-state value of 1 is shown as pen-down. Every other value, including 0, is
         ' shown as pen-up.
         If (nBUpDown = 1) Then
@@ -3066,11 +3066,12 @@ Public Partial Class MainWindow
 
     Private Sub FPFeatureBtn_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles FPFeatureBtn.Click
         ' Only EnableL401FBtn enables this button, so m_deviceID is L401F here. The result is
-        ' written into the shared strBuf field.
-        strBuf = PPL401F_GetFPFeatureBase64Data(m_deviceID)
+        ' copied into a managed string and released. strBuf keeps the encoded data for Decode.
+        Dim fpBuf As IntPtr = PPL401F_GetFPFeatureBase64Data(m_deviceID)
         Dim strMsg As String = Nothing
-        If (strBuf <> IntPtr.Zero) Then
-            strMsg = Marshal.PtrToStringAnsi(strBuf)
+        If (fpBuf <> IntPtr.Zero) Then
+            strMsg = Marshal.PtrToStringAnsi(fpBuf)
+            PPL401F_FreeFPFeatureBase64Data(m_deviceID, fpBuf)
 
         Else
             strMsg = "Empty Data !"

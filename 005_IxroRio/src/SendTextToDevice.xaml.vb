@@ -108,6 +108,8 @@ Partial Public Class SendTextToDevice
 
 	Public Sub UpdateDisplayTextList(displayTextList As DisplayStringList)
 		m_currentDisplayStrList = displayTextList
+		' The lines are copied, so editing here leaves the caller's list as it was.
+		m_currentDisplayStrList.Items = CType(displayTextList.Items.Clone(), DisplayString())
 	End Sub
 
 	Public Function GetDisplayTextList() As DisplayStringList
