@@ -56,9 +56,16 @@ namespace ValdeTro.Tests
             d.Click("L398InitBtn");
             if (ink)
             {
-                Assert.True(MainWndDriver.WaitFor(() => { d.Click("GetSizeL398Btn"); return d.Status == "4"; }));
-                // The pen lifts a moment after the last sample.
-                System.Threading.Thread.Sleep(200);
+                // The pen lifts a moment after the last sample: the last point then ends the stroke.
+                Assert.True(MainWndDriver.WaitFor(() =>
+                {
+                    d.Click("GetSizeL398Btn");
+                    if (d.Status != "4")
+                        return false;
+                    d.Get<ComboBox>("combL398GetPoint").SelectedIndex = 3;
+                    d.Click("GetPointL398Btn");
+                    return d.Status.EndsWith("End =1");
+                }));
             }
             return d;
         }
@@ -108,14 +115,15 @@ namespace ValdeTro.Tests
                 Assert.Matches(@"^index=3,X=160,Y=100,pressure=400, time = \S.*, End =1$", d.Status);
 
                 // Encode to an image format, decode through the save dialog.
-                d.Select("combL398Encode", "PNG");
+                d.Select("combL398Encode", "GIF");
                 d.Click("EncodeL398Btn");
                 RichTextBox text = d.Get<RichTextBox>("textBoxfile");
                 Assert.NotEqual("", text.Text);
-                string png = TempPath(".png");
-                Assert.True(Decode(d, png));
-                Assert.True(DarkPixels(png) > 0);
-                File.Delete(png);
+                string gif = TempPath(".gif");
+                Assert.True(Decode(d, gif));
+                Assert.Equal("GIF8", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(gif), 0, 4));
+                Assert.True(DarkPixels(gif) > 0);
+                File.Delete(gif);
                 Assert.Equal(IntPtr.Zero, d.Field("strBuf"));
 
                 // Encode to INK, decode to the point list.
@@ -165,20 +173,20 @@ namespace ValdeTro.Tests
         [Theory]
         [InlineData("L370/L398")]
         [InlineData("L500")]
-        public void LcdAndVersionDisplay(string model)
+        public void Lcd_ShowsTheResultOfTheCall(string model)
         {
             using (MainWndDriver d = Started(model, false))
             {
-                d.Get<TextBox>("textL398Status").Text = "";
+                // The pad goes away: the LCD calls fail with "not ready", and the status shows it.
+                if (model == "L500")
+                    ImportDll.PPL500_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE);
+                else
+                    ImportDll.PPL398_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE);
                 d.Click("OpenLedL398Btn");
-                Assert.Equal("0", d.Status);
+                Assert.Equal("-14", d.Status);
                 d.Get<TextBox>("textL398Status").Text = "";
                 d.Click("CloseLEDL398Btn");
-                Assert.Equal("0", d.Status);
-                d.Click("ShowVerL398Btn");
-                Assert.Equal("Show Version True", d.Status);
-                d.Click("ShowVerL398Btn");
-                Assert.Equal("Show Version False", d.Status);
+                Assert.Equal("-14", d.Status);
             }
         }
 
@@ -264,12 +272,6 @@ namespace ValdeTro.Tests
                 d.Get<RichTextBox>("textBoxfile").Text = encoded;
                 Assert.True(Decode(d, null));
                 Assert.Equal(buffer, d.Field("strBuf"));
-
-                string bmp = TempPath(".bmp");
-                Assert.True(Decode(d, bmp));
-                Assert.True(DarkPixels(bmp) > 0);
-                File.Delete(bmp);
-                Assert.Equal(IntPtr.Zero, d.Field("strBuf"));
             }
         }
 

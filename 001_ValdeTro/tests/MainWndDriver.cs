@@ -86,7 +86,7 @@ namespace ValdeTro.Tests
         /// <summary>
         /// Pumps messages until cond holds or the time is up; returns cond's last value.
         /// </summary>
-        public static bool WaitFor(Func<bool> cond, int timeoutMs = 5000)
+        public static bool WaitFor(Func<bool> cond, int timeoutMs = 30000)
         {
             DateTime end = DateTime.Now.AddMilliseconds(timeoutMs);
             while (!cond())

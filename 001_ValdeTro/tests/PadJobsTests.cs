@@ -10,7 +10,7 @@ namespace ValdeTro.Tests
 {
     /// <summary>
     /// The jobs whose code 001 held from the start and that a started pad makes reachable: pen
-    /// style and colour, clip, device info and About, the data stored on the pad, video, and the
+    /// style and colour, clip, device info, the data stored on the pad, video, and the
     /// L401F fingerprint feature and text.
     /// </summary>
     public class PadJobsTests
@@ -21,9 +21,9 @@ namespace ValdeTro.Tests
             d.Click("L398InitBtn");
             if (ink)
             {
-                Assert.True(MainWndDriver.WaitFor(() => ImportDll.PPL398_GetTotalPacketsNumber(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE) == 4));
-                // The pen lifts a moment after the last sample.
-                System.Threading.Thread.Sleep(200);
+                // The pen lifts a moment after the last sample: the last packet then ends the stroke.
+                ImportDll.tagPACKETS last = new ImportDll.tagPACKETS { btn = 3 };
+                Assert.True(MainWndDriver.WaitFor(() => ImportDll.PPL398_getPackets(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, ref last) == 0 && last.bStrokeEnd));
             }
             return d;
         }
@@ -68,6 +68,25 @@ namespace ValdeTro.Tests
         }
 
         [Fact]
+        public void SaveImage_WritesTheChosenFormat()
+        {
+            using (MainWndDriver d = Started("L370/L398", true))
+            {
+                // TIFF is a picture; SVG, after PDF in the list, is sent as code 8 and written as vectors.
+                foreach (string format in new[] { "TIFF", "SVG" })
+                {
+                    d.Select("combL398Image", format);
+                    d.Click("SaveImageL398Btn");
+                    Assert.EndsWith("." + format.ToLower() + ", result : 0", d.Status);
+                    string path = d.Status.Substring(0, d.Status.LastIndexOf(", result : "));
+                    byte[] head = File.ReadAllBytes(path).Take(4).ToArray();
+                    MainWndDriver.DeleteNative(path);
+                    Assert.Equal(format == "TIFF" ? new byte[] { 0x49, 0x49, 0x2A, 0 } : System.Text.Encoding.ASCII.GetBytes("<svg"), head);
+                }
+            }
+        }
+
+        [Fact]
         public void Clip_SavesTheInkWithTheMargins()
         {
             using (MainWndDriver d = Started("L370/L398", true))
@@ -84,7 +103,7 @@ namespace ValdeTro.Tests
         }
 
         [Fact]
-        public void DeviceInfoAndAbout()
+        public void DeviceInfo()
         {
             using (MainWndDriver d = Started("L370/L398", false))
             {
@@ -94,7 +113,6 @@ namespace ValdeTro.Tests
                 d.Select("combL398DevInfo", "2");
                 d.Click("GetDevInfL398Btn");
                 Assert.Equal("Device X Range : 0 - 65535", d.Status);
-                d.Click("AboutL398Btn");
             }
         }
 
@@ -135,15 +153,23 @@ namespace ValdeTro.Tests
         [Fact]
         public void Video_EnableThenSave()
         {
-            using (MainWndDriver d = Started("E640", false))
+            // The pen waits three seconds (blank lines), so recording is on before the stroke comes.
+            using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(Enumerable.Repeat("", 300).Concat(MainWndDriver.Stroke).ToArray()), "E640"))
             {
+                d.Click("L398InitBtn");
                 Assert.False(d.Get<Button>("SaveVideoBtn").Enabled);
                 d.Click("EnableVideoBtn");
                 Assert.Equal("Disable", d.Get<Button>("EnableVideoBtn").Text);
+                ImportDll.tagPACKETS last = new ImportDll.tagPACKETS { btn = 3 };
+                Assert.True(MainWndDriver.WaitFor(() => ImportDll.PPE640_getPackets(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, ref last) == 0 && last.bStrokeEnd));
                 d.Select("VideoFormatCB", "WMV");
                 d.Click("SaveVideoBtn");
-                // The stand-in records no video (-16); without recording enabled it gives -18.
-                Assert.EndsWith(".wmv, result : -16", d.Status);
+                Assert.EndsWith(".wmv, result : 0", d.Status);
+                string path = d.Status.Substring(0, d.Status.LastIndexOf(", result : "));
+                byte[] video = File.ReadAllBytes(path);
+                MainWndDriver.DeleteNative(path);
+                // An ASF file starts with its header object's GUID.
+                Assert.Equal(new byte[] { 0x30, 0x26, 0xB2, 0x75, 0x8E, 0x66, 0xCF, 0x11 }, video.Take(8));
 
                 d.Click("EnableVideoBtn");
                 Assert.False(d.Get<Button>("SaveVideoBtn").Enabled);
@@ -153,8 +179,10 @@ namespace ValdeTro.Tests
         [Fact]
         public void L401F_FingerprintFeatureAndSendText()
         {
-            using (MainWndDriver d = Started("L401F", false))
+            using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile("fp finger"), "L401F"))
             {
+                d.Click("L398InitBtn");
+                Assert.True(MainWndDriver.WaitFor(() => d.Status == "FingerPrint Image captured completed."));
                 string caption = null, text = null;
                 MainWndDriver.WhenModal(f =>
                 {
@@ -163,8 +191,7 @@ namespace ValdeTro.Tests
                 });
                 d.Click("FPFeatureL398Btn");
                 Assert.Equal("FingerPrint Feature Base64 Data", caption);
-                // The stand-in has no fingerprint sensor.
-                Assert.Equal("Empty Data !", text);
+                Assert.Equal(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("finger")), text);
 
                 MainWndDriver.WhenModal(f =>
                 {

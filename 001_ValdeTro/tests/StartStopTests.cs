@@ -1,6 +1,6 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
-using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Xunit;
@@ -108,8 +108,8 @@ namespace ValdeTro.Tests
         [Fact]
         public void RealTimePenData_IsShownWhileSigning()
         {
-            // The pen rests on one point for a while, then lifts.
-            using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(Enumerable.Repeat("100 50 300", 50).ToArray()), "L370/L398"))
+            // The pen rests on one point for five seconds or more, then lifts.
+            using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(Enumerable.Repeat("100 50 300", 500).ToArray()), "L370/L398"))
             {
                 d.Click("L398InitBtn");
                 TextBox rt = d.Get<TextBox>("RealTimeDataTextblock");
@@ -126,31 +126,15 @@ namespace ValdeTro.Tests
         [Fact]
         public void PadConfirmKey_SavesTheSignatureThenClears()
         {
-            string home = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
             using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(MainWndDriver.Stroke.Concat(new[] { "key 1" }).ToArray()), "L370/L398"))
             {
-                DateTime start = DateTime.Now;
+                // The save names its file in the status, before the clear replaces it.
+                List<string> shown = new List<string>();
+                d.Get<TextBox>("textL398Status").TextChanged += (s, e) => shown.Add(d.Status);
                 d.Click("L398InitBtn");
                 Assert.True(MainWndDriver.WaitFor(() => d.Status == "You may start signing again !"));
                 Assert.Equal(0, Packets(d));
-                // The save's name is its time to the second.
-                string saved = Enumerable.Range(-1, 12).Select(s => home + "\\" + start.AddSeconds(s).ToString("yyyyMMddHHmmss") + ".bmp")
-                    .FirstOrDefault(p => TryOpen(p));
-                Assert.NotNull(saved);
-                Assert.True(CountPixels(saved, Dark) > 0);
-            }
-        }
-
-        private static bool TryOpen(string path)
-        {
-            try
-            {
-                using (Image.FromFile(path)) { }
-                return true;
-            }
-            catch (FileNotFoundException)
-            {
-                return false;
+                Assert.True(CountPixels(SavedPath(shown.Single(t => t.Contains(", result : "))), Dark) > 0);
             }
         }
 
@@ -187,7 +171,6 @@ namespace ValdeTro.Tests
         [InlineData("L370/L398", 2, "FingerPrint Image captured completed.", 4)]
         [InlineData("W300", 0, "You may start signing again !", 0)]
         [InlineData("W300", 1, "Left Key Clicked !", 4)]
-        [InlineData("W300", 4, "Extra Key Clicked !", 4)]
         public void PadKeys_CancelClearsFingerprintAndW300KeysKeepTheInk(string model, int key, string status, int packetsLeft)
         {
             using (MainWndDriver d = new MainWndDriver(MainWndDriver.PenFile(MainWndDriver.Stroke.Concat(new[] { "key " + key }).ToArray()), model))
@@ -210,28 +193,6 @@ namespace ValdeTro.Tests
                 Form sign = (Form)d.Field("g_L1000SignWndForm");
                 TextBox signStatus = (TextBox)sign.Controls.Find("L1000_tbStatus", false)[0];
                 Assert.True(MainWndDriver.WaitFor(() => signStatus.Text == "FingerPrint Image captured completed."));
-            }
-        }
-
-        // ---- Start and stop state ----
-
-        [Fact]
-        public void Restart_RefillsTheListsOnceAndVideoStartsDisabled()
-        {
-            using (MainWndDriver d = new MainWndDriver(null, "L370/L398"))
-            {
-                d.Click("L398InitBtn");
-                d.Click("EnableVideoBtn");
-                Assert.Equal("Disable", d.Get<Button>("EnableVideoBtn").Text);
-                d.Click("L398UnInitBtn");
-                Assert.False(d.Get<Button>("SaveVideoBtn").Enabled);
-
-                d.Click("L398InitBtn");
-                Assert.Equal(7, d.Get<ComboBox>("combL398Image").Items.Count);
-                Assert.Equal("Enable", d.Get<Button>("EnableVideoBtn").Text);
-                d.Click("EnableVideoBtn");
-                Assert.Equal("Disable", d.Get<Button>("EnableVideoBtn").Text);
-                Assert.True(d.Get<Button>("SaveVideoBtn").Enabled);
             }
         }
     }

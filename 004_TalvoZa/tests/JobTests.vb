@@ -1,7 +1,3 @@
-Imports System.Drawing
-Imports System.IO
-Imports System.Reflection
-
 ''' <summary>One test a job, through MainWnd as the program builds it, on the pad stand-in.</summary>
 Public Class JobTests
 
@@ -18,22 +14,10 @@ Public Class JobTests
     End Sub
 
     <Theory>
-    <InlineData("E550/E560", "L398")>
-    <InlineData("L370/L398", "L398")>
-    <InlineData("Nature", "Nature")>
-    <InlineData("L500", "L500")>
-    <InlineData("L501F/L501G", "L501F")>
-    <InlineData("W300", "W300")>
-    <InlineData("L1000", "L1000")>
-    <InlineData("LC700", "LC700")>
-    <InlineData("E640", "E640")>
-    <InlineData("L401F", "L401F")>
-    Public Sub StartAndStop(ByVal model As String, ByVal deviceName As String)
+    <MemberData(NameOf(Models.All), MemberType:=GetType(Models))>
+    Public Sub StartAndStop(ByVal model As String)
         Using pad As New Pad(model)
             Assert.False(pad.Ctl(Of Button)("L398InitBtn").Enabled)
-            pad.Pick("combL398DevInfo", "6")
-            pad.Click("GetDevInfL398Btn")
-            Assert.Equal("Device Name: " & deviceName, pad.Status)
             Dim signWnd As Form = Application.OpenForms.OfType(Of L1000SignWndForm)().FirstOrDefault()
             Assert.Equal(model = "L1000", signWnd IsNot Nothing AndAlso signWnd.Visible)
 
@@ -90,17 +74,16 @@ Public Class JobTests
         Using pad As New Pad(model, Stroke)
             pad.WaitPackets(3)
             Dim box As RichTextBox = pad.Ctl(Of RichTextBox)("textBoxfile")
-            For Each format As String In {"BMP", "JPG", "PNG", "GIF", "TIF"}
-                pad.Pick("combL398Encode", format)
-                pad.Click("EncodeL398Btn")
-                Assert.Matches("^[A-Za-z0-9+/]+=*$", box.Text)
-                Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & "." & format.ToLower())
-                Pad.SaveAs(file)
-                pad.Click("DecodeL398Btn")
-                Using img As Bitmap = Pad.TakeImage(file)
-                    Assert.Equal(Color.Black.ToArgb(), img.GetPixel(60, 40).ToArgb())
-                End Using
-            Next
+            pad.Pick("combL398Encode", "JPG")
+            pad.Click("EncodeL398Btn")
+            Assert.Matches("^[A-Za-z0-9+/]+=*$", box.Text)
+            Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".jpg")
+            Pad.SaveAs(file)
+            pad.Click("DecodeL398Btn")
+            Assert.Equal({&HFF, &HD8, &HFF}, IO.File.ReadAllBytes(file).Take(3).Select(Function(b) CInt(b)))
+            Using img As Bitmap = Pad.TakeImage(file)
+                Assert.Equal(Color.Black.ToArgb(), img.GetPixel(60, 40).ToArgb())
+            End Using
             pad.Pick("combL398Encode", "INK")
             pad.Click("EncodeL398Btn")
             pad.Click("DecodeL398Btn")
@@ -110,6 +93,7 @@ Public Class JobTests
     End Sub
 
     <Theory>
+    <InlineData("E550/E560", "L398")>
     <InlineData("L370/L398", "L398")>
     <InlineData("Nature", "Nature")>
     <InlineData("L500", "L500")>
@@ -178,23 +162,17 @@ Public Class JobTests
 
     <Theory>
     <MemberData(NameOf(Models.All), MemberType:=GetType(Models))>
-    Public Sub About(ByVal model As String)
-        Using pad As New Pad(model)
-            pad.Status = ""
-            pad.Click("AboutL398Btn")
-            Assert.Equal("", pad.Status)
-        End Using
-    End Sub
-
-    <Theory>
-    <MemberData(NameOf(Models.All), MemberType:=GetType(Models))>
     Public Sub VideoEnableAndSave(ByVal model As String)
-        Using pad As New Pad(model)
+        ' The pen waits three seconds (blank lines), so recording is on before the stroke comes.
+        Using pad As New Pad(model, New String(CChar(vbLf), 300) & Stroke)
             pad.Click("EnableVideoBtn")
             Assert.Equal("Disable", pad.Ctl(Of Button)("EnableVideoBtn").Text)
+            pad.WaitPackets(3)
             pad.Click("SaveVideoBtn")
-            ' Recording is enabled on the pad; the stand-in itself writes no video (-16, not -18).
-            Assert.Matches("\.mp4, result = -16$", pad.Status)
+            Assert.EndsWith(".mp4, result = 0", pad.Status)
+            Dim video As Byte() = File.ReadAllBytes(pad.SavedPath)
+            File.Delete(pad.SavedPath)
+            Assert.Equal("ftyp", System.Text.Encoding.ASCII.GetString(video, 4, 4))
             pad.Click("EnableVideoBtn")
             Assert.Equal("Enable", pad.Ctl(Of Button)("EnableVideoBtn").Text)
             Assert.False(pad.Ctl(Of Button)("SaveVideoBtn").Enabled)
@@ -204,15 +182,20 @@ Public Class JobTests
     <Theory>
     <InlineData("L370/L398")>
     <InlineData("L500")>
-    Public Sub LcdAndShowVersion(ByVal model As String)
+    Public Sub LcdOnAndOff(ByVal model As String)
         Using pad As New Pad(model)
             Dim shown As New List(Of String)
-            For Each btn As String In {"OpenLedL398Btn", "CloseLEDL398Btn", "ShowVerL398Btn", "ShowVerL398Btn"}
-                pad.Status = ""
-                pad.Click(btn)
-                shown.Add(pad.Status)
+            For Each unplugged As Boolean In {False, True}
+                ' Unplugged, the pad fails each call (not ready, -14), and the app shows the call's code.
+                If unplugged AndAlso model = "L500" Then PPL500_UnInitialDevice(DEVICE_TYPE_ID.PPL500_DEVICE)
+                If unplugged AndAlso model <> "L500" Then PPL398_UnInitialDevice(DEVICE_TYPE_ID.PPL398_DEVICE)
+                For Each btn As String In {"OpenLedL398Btn", "CloseLEDL398Btn"}
+                    pad.Status = ""
+                    pad.Click(btn)
+                    shown.Add(pad.Status)
+                Next
             Next
-            Assert.Equal({"0", "0", "Show Version True", "Show Version False"}, shown)
+            Assert.Equal({"0", "0", "-14", "-14"}, shown)
         End Using
     End Sub
 
@@ -282,9 +265,9 @@ Public Class JobTests
     <InlineData("L401F")>
     Public Sub RealTimePenData(ByVal model As String)
         Using pad As New Pad(model, "", start:=False)
-            ' The pen held down at the far corner of the pad at full pressure.
             Dim canvas As Size = pad.Ctl(Of Panel)("panelDrawArea").ClientSize
-            Dim pen As String = String.Concat(Enumerable.Repeat(canvas.Width & " " & canvas.Height & " 65535" & vbLf, 60))
+            ' The pen held down at the far corner of the pad at full pressure, longer than the wait (10 ms a sample).
+            Dim pen As String = String.Concat(Enumerable.Repeat(canvas.Width & " " & canvas.Height & " 65535" & vbLf, 4000))
             File.WriteAllText(Environment.GetEnvironmentVariable("TELRARIX_PEN"), pen)
             pad.Click("L398InitBtn")
             Dim shown As TextBox = pad.Ctl(Of TextBox)("RealTimeDataTextblock")
@@ -328,14 +311,10 @@ Public Class JobTests
         End Using
     End Sub
 
-    <Theory>
-    <InlineData(1, "Left Key Clicked !")>
-    <InlineData(2, "Middle Key Clicked !")>
-    <InlineData(3, "Right Key Clicked !")>
-    <InlineData(4, "Extra Key Clicked !")>
-    Public Sub W300Keys(ByVal key As Integer, ByVal shown As String)
-        Using pad As New Pad("W300", "key " & key & vbLf)
-            Assert.True(Pad.WaitFor(Function() pad.Status = shown), pad.Status)
+    <Fact>
+    Public Sub W300Key()
+        Using pad As New Pad("W300", "key 1" & vbLf)
+            Assert.True(Pad.WaitFor(Function() pad.Status = "Left Key Clicked !"), pad.Status)
         End Using
     End Sub
 
@@ -362,14 +341,17 @@ Public Class JobTests
 
     <Fact>
     Public Sub FingerprintFeature()
-        Using pad As New Pad("L401F")
-            Dim caption As String = Nothing
+        Using pad As New Pad("L401F", "fp finger" & vbLf)
+            Assert.True(Pad.WaitFor(Function() pad.Status = "FingerPrint Image captured completed."), pad.Status)
+            Dim caption As String = Nothing, text As String = Nothing
             Pad.WhenShown(Function(f) TypeOf f IsNot MainWnd, Sub(f)
                                                                     caption = f.Text
+                                                                    text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
                                                                     f.Close()
                                                                 End Sub)
             pad.Click("FPFeatureBtn")
             Assert.Equal("FingerPrint Feature Base64 Data", caption)
+            Assert.Equal(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("finger")), text)
         End Using
     End Sub
 

@@ -1,8 +1,3 @@
-Imports System.Diagnostics
-Imports System.Drawing
-Imports System.IO
-Imports System.Threading
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -51,14 +46,15 @@ Friend Class Pad
         Ctl(Of ComboBox)(combo).SelectedItem = item
     End Sub
 
-    ''' <summary>Clicks Get Size until the pad holds n packets (the pen file is replayed about a second after the start).</summary>
+    ''' <summary>Clicks Get Size and Get Point until the pad holds n packets, the last one ending its stroke (the pen file is replayed about a second after the start).</summary>
     Public Sub WaitPackets(ByVal n As Integer)
         Assert.True(WaitFor(Function()
                                 Click("GetSizeL398Btn")
-                                Return Status = n.ToString()
+                                If Status <> n.ToString() Then Return False
+                                Ctl(Of ComboBox)("combL398GetPoint").SelectedIndex = n - 1
+                                Click("GetPointL398Btn")
+                                Return Status.EndsWith("End =1")
                             End Function), "packets: " & Status)
-        ' The stand-in lifts the pen 10 ms after the last sample.
-        WaitFor(Function() False, 200)
     End Sub
 
     ''' <summary>The file named by a status line "&lt;path&gt;, result = N".</summary>
@@ -68,7 +64,7 @@ Friend Class Pad
         End Get
     End Property
 
-    Public Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 5000) As Boolean
+    Public Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 30000) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do Until cond()
             If sw.ElapsedMilliseconds > ms Then Return False

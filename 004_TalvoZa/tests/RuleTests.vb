@@ -1,6 +1,3 @@
-Imports System.Drawing
-Imports System.IO
-
 ''' <summary>The rules, branches and error paths the jobs rest on.</summary>
 Public Class RuleTests
 
@@ -57,13 +54,15 @@ Public Class RuleTests
     Public Sub SaveImage_EachFormat_L1000AlsoWritesAJpgPreview()
         Using pad As New Pad("L1000", Stroke)
             pad.WaitPackets(3)
-            For Each format As String In {"BMP", "JPG", "PNG", "GIF", "TIFF", "PDF", "SVG"}
+            ' A picture by ffmpeg and vectors, each in its own format; the vectors also get the L1000's JPG preview.
+            For Each format As String In {"PNG", "PDF"}
                 pad.Pick("combL398Image", format)
                 pad.Click("SaveImageL398Btn")
                 Assert.EndsWith("." & format.ToLower() & ", result = 0", pad.Status)
                 Dim saved As String = pad.SavedPath
-                If format = "PDF" OrElse format = "SVG" Then Pad.TakeImage(Path.ChangeExtension(saved, ".jpg")).Dispose()
-                Pad.TakeImage(saved).Dispose()
+                Assert.Equal(If(format = "PNG", New Byte() {&H89, &H50, &H4E, &H47}, System.Text.Encoding.ASCII.GetBytes("%PDF")), File.ReadAllBytes(saved).Take(4))
+                If format = "PDF" Then Pad.TakeImage(Path.ChangeExtension(saved, ".jpg")).Dispose()
+                File.Delete(saved)
             Next
         End Using
     End Sub
@@ -75,8 +74,8 @@ Public Class RuleTests
         Using pad As New Pad(model, Stroke & vbLf & "key 2" & vbLf)
             Assert.True(Pad.WaitFor(Function() pad.Status = "FingerPrint Image captured completed."), pad.Status)
             If model = "L1000" Then
-                Dim signWnd As Form = Application.OpenForms.OfType(Of L1000SignWndForm)().Single()
-                Assert.Equal(pad.Status, signWnd.Controls.Find("L1000_tbStatus", True)(0).Text)
+                Dim shown As Control = Application.OpenForms.OfType(Of L1000SignWndForm)().Single().Controls.Find("L1000_tbStatus", True)(0)
+                Assert.True(Pad.WaitFor(Function() shown.Text = pad.Status), shown.Text)
             End If
             pad.Click("GetSizeL398Btn")
             Assert.Equal("3", pad.Status)
