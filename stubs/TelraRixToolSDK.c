@@ -15,7 +15,6 @@
 #include <errno.h>
 #include <fcntl.h>
 #include <pthread.h>
-#include <signal.h>
 #include <spawn.h>
 #include <stddef.h>
 #include <stdint.h>
@@ -217,20 +216,13 @@ static int ffmpeg(const char **args, const void *in, size_t len)
     pid_t pid;
     int ok = posix_spawnp(&pid, "ffmpeg", &fa, NULL, (char *const *)argv, environ) == 0;
     posix_spawn_file_actions_destroy(&fa);
-    if (in) {   /* SIGPIPE, should ffmpeg stop reading, is held back and dropped */
-        sigset_t pipeset, old;
-        struct timespec now = { 0, 0 };
-        sigemptyset(&pipeset);
-        sigaddset(&pipeset, SIGPIPE);
-        pthread_sigmask(SIG_BLOCK, &pipeset, &old);
+    if (in) {   /* Mono ignores SIGPIPE: should ffmpeg stop reading, write fails instead */
         close(fd[0]);
         for (size_t done = 0; ok && done < len;) {
             ssize_t w = write(fd[1], (const char *)in + done, len - done);
             if (w <= 0) ok = 0; else done += w;
         }
         close(fd[1]);
-        sigtimedwait(&pipeset, NULL, &now);
-        pthread_sigmask(SIG_SETMASK, &old, NULL);
     }
     while (ok && waitpid(pid, &st, 0) < 0)
         ok = errno == EINTR;

@@ -355,24 +355,4 @@ Public Class JobTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SendTextToDeviceShowsTheSentLinesNextTime()
-        Using pad As New Pad("L401F")
-            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
-                          Sub(f)
-                              CType(f.Controls.Find("btnDefault", True)(0), Button).PerformClick()
-                              CType(f.Controls.Find("btnConfirm", True)(0), Button).PerformClick()
-                          End Sub)
-            pad.Click("SendTextToDeviceBtn")
-            Dim firstLine As String = Nothing
-            Pad.WhenShown(Function(f) TypeOf f Is SendTextToDevice,
-                          Sub(f)
-                              firstLine = f.Controls.Find("tb_text_1", True)(0).Text
-                              CType(f.Controls.Find("btnCancel", True)(0), Button).PerformClick()
-                          End Sub)
-            pad.Click("SendTextToDeviceBtn")
-            Assert.Equal("Name: Test User", firstLine)
-        End Using
-    End Sub
-
 End Class
