@@ -1,10 +1,12 @@
 /*
  * TelraRixToolSDK.c: a plain stand-in for the signature pad SDK TelraRixToolSDK.dll, not the SDK.
  * The SDK is a device driver that cannot be had here; this file lets 001_ValdeTro and 004_TalvoZa
- * run on Mono. stubs/TelraRixToolSDK.targets compiles it into libTelraRixToolSDK.so beside them.
- * It exports only the functions those two programs call (declared in 003_VelreRix/src/ImportDll.cs
- * and 005_IxroRio/src/ImportDll.vb), with the declared types. Per device id it keeps the state, the
- * canvas, the pen settings and the pen packets. The pen: when TELRARIX_PEN names a text file, it is
+ * run on Mono. stubs/TelraRixToolSDK.targets compiles it into libTelraRixToolSDK.so beside them, and
+ * into libTelraRixToolSDKProxyDll.so, 006's proxy DLL, beside 006's tests. It exports only the
+ * functions those programs call (declared in 003_VelreRix/src/ImportDll.cs and
+ * 005_IxroRio/src/ImportDll.vb; 006's L398 and L500 classes call a subset), with the declared
+ * types. Per device id it keeps the state, the canvas, the pen settings and the pen packets. The
+ * pen: when TELRARIX_PEN names a text file, it is
  * replayed about a second after a device is initialised, from a thread of its own; each line
  * "x y pressure" is a pen sample in canvas pixels, a blank line lifts the pen, "key N" presses pad
  * key N (the status callback gets N), "fp TEXT" puts a finger on the sensor (TEXT's bytes are the

@@ -112,7 +112,21 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            return PPL500_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
+            bool apiReturn;
+            apiReturn = PPL500_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
+            return apiReturn;
+        }
+
+        //判斷是否為L500
+        public override bool IsValid()
+        {
+            IntPtr pMem;
+            PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, 1, out pMem);
+
+            if (pMem.ToInt32() == 0)
+                return true;
+
+            return false;
         }
 
         public override bool UninitialDevice()
@@ -123,17 +137,6 @@ namespace SelfHostComponent
                 return false;
 
             return true;
-        }
-
-        public override bool IsValid()
-        {
-            IntPtr pMem;
-            PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, 1, out pMem);
-
-            if (pMem.ToInt32() == 0)
-                return true;
-
-            return false;
         }
 
         public override void Clear()
@@ -197,6 +200,55 @@ namespace SelfHostComponent
             PPL500_SetPenColor(DEVICE_TYPE_ID.PPL500_DEVICE, (UInt32)R, (UInt32)G, (UInt32)B);
         }
 
+        public override string SaveDeviceData(string path, int index)
+        {
+            StringBuilder iPath = new StringBuilder();
+            String preString = path.Substring(0, 2);
+            if (path.Contains(":\\") || preString.CompareTo(@"\\") == 0)
+            {
+                iPath.Append(path);
+            }
+            else
+            {
+                iPath.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
+            }
+
+            int apiReturn = PPL500_SaveDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, iPath, index);
+            if (apiReturn == 0)
+            {
+                return iPath.ToString();
+            }
+
+            return apiReturn.ToString();
+        }
+
+        public override string ReadDeviceData(string path, int index)
+        {
+            StringBuilder iPath = new StringBuilder();
+            String preString = path.Substring(0, 2);
+            if (path.Contains(":\\") || preString.CompareTo(@"\\") == 0)
+            {
+                iPath.Append(path);
+            }
+            else
+            {
+                iPath.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
+            }
+
+            int apiReturn = PPL500_ReadDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, iPath, index);
+            if (apiReturn == 0)
+            {
+                return iPath.ToString();
+            }
+
+            return apiReturn.ToString();
+        }
+
+        public override string ClearDeviceData(int index)
+        {
+            return PPL500_ClearDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, index).ToString();
+        }
+
         public override string Encode(int type)
         {
             IntPtr base64Data = PPL500_PacketsBase64Encode(DEVICE_TYPE_ID.PPL500_DEVICE, type);
@@ -230,7 +282,7 @@ namespace SelfHostComponent
                         NoPressureInk ink = new NoPressureInk();
                         ink.x = x;
                         ink.y = y;
-                        ink.bStrokeEnd = strokeEnd != 0;
+                        ink.bStrokeEnd = strokeEnd == 0 ? false : true;
                         inkList.Add(ink);
                     }
                     jsonString = JsonConvert.SerializeObject(inkList);
@@ -268,7 +320,8 @@ namespace SelfHostComponent
                 else
                     return "false";
             }
-            else if (type == 2 || type == 3)
+
+            else if (type == 2)
             {
                 tagPPAXIS pMem;
                 PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, type, out pMem);
@@ -276,6 +329,16 @@ namespace SelfHostComponent
                 pMemStrBuilder.AppendFormat("{0},{1}", pMem.axMin, pMem.axMax);
                 return pMemStrBuilder.ToString();
             }
+
+            else if (type == 3)
+            {
+                tagPPAXIS pMem;
+                PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, type, out pMem);
+                StringBuilder pMemStrBuilder = new StringBuilder();
+                pMemStrBuilder.AppendFormat("{0},{1}", pMem.axMin, pMem.axMax);
+                return pMemStrBuilder.ToString();
+            }
+
             else if (type == 4)
             {
                 IntPtr pMem;
@@ -284,12 +347,21 @@ namespace SelfHostComponent
                 pMemStrBuilder.AppendFormat("{0},{1}", 0, pMem.ToInt32());
                 return pMemStrBuilder.ToString();
             }
-            else if (type == 5 || type == 6)
+
+            else if (type == 5)
             {
                 StringBuilder pMem = new StringBuilder(256);
                 PPL500_getDeviceInfoString(DEVICE_TYPE_ID.PPL500_DEVICE, type, pMem);
                 return pMem.ToString();
             }
+
+            else if (type == 6)
+            {
+                StringBuilder pMem = new StringBuilder(256);
+                PPL500_getDeviceInfoString(DEVICE_TYPE_ID.PPL500_DEVICE, type, pMem);
+                return pMem.ToString();
+            }
+
             else if (type == 7)
             {
                 IntPtr pMem;
@@ -299,6 +371,7 @@ namespace SelfHostComponent
                 pMemStrBuilder.AppendFormat("{1}.{0}", temp & 0xFFFF, (temp >> 16) & 0xFFFF);
                 return pMemStrBuilder.ToString();
             }
+
             else if (type == 8)
             {
                 IntPtr pMem;
@@ -329,7 +402,16 @@ namespace SelfHostComponent
 
         public override String SaveDrawImage(int type, int dpi, string path)
         {
-            StringBuilder iPath = FullPath(path);
+            StringBuilder iPath = new StringBuilder();
+            String preString = path.Substring(0, 2);
+            if (path.Contains(":\\") || preString.CompareTo(@"\\") == 0)
+            {
+                iPath.Append(path);
+            }
+            else
+            {
+                iPath.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
+            }
 
             int apiReturn = PPL500_SaveDrawingImage(DEVICE_TYPE_ID.PPL500_DEVICE, (UInt32)type, iPath, dpi);
             if (apiReturn == 0)
@@ -394,12 +476,10 @@ namespace SelfHostComponent
         {
             StringBuilder buf = new StringBuilder(PPL500_SIGN_API_PAD_ID_LENGTH + 1);
             PPL500_GetHWPadID(DEVICE_TYPE_ID.PPL500_DEVICE, buf);
+            //Padid後面有為\x00
             return buf.ToString().Substring(0, PPL500_SIGN_API_PAD_ID_LENGTH);
         }
 
-        /// <summary>
-        /// Shows or hides the firmware version on the pad's screen.
-        /// </summary>
         public override void DisplayDeviceInfoInLCD(bool bShow)
         {
             PPL500_DisplayHWVersion(DEVICE_TYPE_ID.PPL500_DEVICE, Convert.ToInt32(bShow));
@@ -415,40 +495,18 @@ namespace SelfHostComponent
             PPL500_OpenLed(DEVICE_TYPE_ID.PPL500_DEVICE);
         }
 
-        public override string SaveDeviceData(string path, int index)
-        {
-            StringBuilder iPath = FullPath(path);
-
-            int apiReturn = PPL500_SaveDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, iPath, index);
-            if (apiReturn == 0)
-            {
-                return iPath.ToString();
-            }
-
-            return apiReturn.ToString();
-        }
-
-        public override string ReadDeviceData(string path, int index)
-        {
-            StringBuilder iPath = FullPath(path);
-
-            int apiReturn = PPL500_ReadDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, iPath, index);
-            if (apiReturn == 0)
-            {
-                return iPath.ToString();
-            }
-
-            return apiReturn.ToString();
-        }
-
-        public override string ClearDeviceData(int index)
-        {
-            return PPL500_ClearDeviceData(DEVICE_TYPE_ID.PPL500_DEVICE, index).ToString();
-        }
-
         public override string SaveDrawVideo(int type, int fpsIndex, string path)
         {
-            StringBuilder iPath = FullPath(path);
+            StringBuilder iPath = new StringBuilder();
+            String preString = path.Substring(0, 2);
+            if (path.Contains(":\\") || preString.CompareTo(@"\\") == 0)
+            {
+                iPath.Append(path);
+            }
+            else
+            {
+                iPath.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
+            }
 
             int apiReturn = PPL500_SaveDrawingVideo(DEVICE_TYPE_ID.PPL500_DEVICE, type, fpsIndex, iPath);
             if (apiReturn == 0)
@@ -467,24 +525,6 @@ namespace SelfHostComponent
                 return "false";
             }
             return "true";
-        }
-
-        /// <summary>
-        /// An absolute or UNC path is kept; any other path is taken under the Documents folder.
-        /// </summary>
-        private static StringBuilder FullPath(string path)
-        {
-            StringBuilder iPath = new StringBuilder();
-            String preString = path.Substring(0, 2);
-            if (path.Contains(":\\") || preString.CompareTo(@"\\") == 0)
-            {
-                iPath.Append(path);
-            }
-            else
-            {
-                iPath.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
-            }
-            return iPath;
         }
     }
 }
