@@ -4,7 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
-using System.Runtime.InteropServices;
 using System.ServiceModel;
 using System.ServiceModel.Description;
 using System.ServiceModel.Web;
@@ -57,11 +56,8 @@ namespace SelfHostComponent.Tests
             Environment.SetEnvironmentVariable("TELRARIX_PEN", null);
             File.Delete(penFile);
             foreach (string path in written)
-                unlink(path);
+                File.Delete(path);
         }
-
-        [DllImport("libc")]
-        private static extern int unlink(string path);
 
         private HttpWebResponse Send(string method, string path, string body = null)
         {
@@ -107,7 +103,7 @@ namespace SelfHostComponent.Tests
 
         /// <summary>
         /// Starts pad id on a 400x300 canvas with a pen that draws these lines ("x y pressure",
-        /// "" lifts the pen), and waits for the last of its samples.
+        /// "" lifts the pen) about a second later.
         /// </summary>
         private void StartPad(int id, params string[] pen)
         {
