@@ -480,8 +480,13 @@ namespace ValdeTro
                 // status shows this result, not the result of the JPG preview write.
                 pressureFlag = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, imageType, sb, rDpi);
 
-                // Image.FromFile keeps the file locked until Dispose, and it throws if the library
-                // wrote no file at that path.
+                // Image.FromFile keeps the file locked until Dispose. When the library wrote no file
+                // at that path, only the status is shown.
+                if (!System.IO.File.Exists(strSaveFileJPG))
+                {
+                    textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + pressureFlag;
+                    return;
+                }
                 Image imgSave = Image.FromFile(@strSaveFileJPG);
                 // Drawing with CreateGraphics is not kept; the panel's next repaint erases it.
                 Graphics panelGraphic = panelDrawArea.CreateGraphics();
