@@ -189,7 +189,8 @@ namespace ValdeTro
 
         private void btnConfirm_Click(object sender, EventArgs e)
         {
-            for (int i = 0; i < m_currentDisplayStrList.ActualLength; i++)
+            m_currentDisplayStrList.ActualLength = LINE_COUNT;
+            for (int i = 0; i < LINE_COUNT; i++)
             {
                 TextBox tb = FindTextBox(i + 1);
                 if (tb != null)
