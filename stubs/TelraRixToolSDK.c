@@ -609,7 +609,7 @@ static int32_t setclip(int32_t d, int32_t on, uint32_t h, uint32_t v) ON_DEV(d, 
 static int32_t enablevideo(int32_t d, int32_t on) ON_DEV(d, p->video = on != 0; p->vfrom = p->n)
 static int32_t statuscb(int32_t d, STATUSCB cb) ON_DEV(d, p->status = cb)
 static int64_t realtimecb(int32_t d, REALTIMECB cb) ON_DEV(d, p->realtime = cb)
-static int64_t canvas(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h)
+static int32_t canvas(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h)
 ON_DEV(d, (void)x; (void)y; if (w < 1 || h < 1) r = ERR_PARAM; else { p->cw = w; p->ch = h; })
 static int32_t led(int32_t d, int on) ON_DEV(d, p->led = on)
 static int32_t showver(int32_t d, int32_t on) ON_DEV(d, p->showver = on != 0)
@@ -665,7 +665,7 @@ ALL(COMMON)
 INITIAL(PPL398) INITIAL(PPL500) INITIAL(PPL501F) INITIAL(PPW300) INITIAL(PPL1000) INITIAL(PPLC700) INITIAL(PPE640) INITIAL(PPL401F)
 
 intptr_t PPNature_InitialDevice(int32_t d, void *hwnd) { return start(d, hwnd, 0, 0) ? OK : ERR_NOREADY; }
-int64_t PPNature_SetCanvasSize(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h) { return canvas(d, x, y, w, h); }
+int32_t PPNature_SetCanvasSize(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h) { return canvas(d, x, y, w, h); }
 
 #define REALTIME(P) int64_t P##_RealTimeSignatureDataCallback(int32_t d, REALTIMECB cb) { return realtimecb(d, cb); }
 REALTIME(PPL398) REALTIME(PPL500) REALTIME(PPL501F) REALTIME(PPW300) REALTIME(PPLC700) REALTIME(PPE640) REALTIME(PPL401F)

@@ -418,7 +418,7 @@ namespace VelreRix
         /// <param name="deviceID"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPNature_UnInitialDevice", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPNature_UnInitialDevice(DEVICE_TYPE_ID deviceID);
+        public static extern int PPNature_UnInitialDevice(DEVICE_TYPE_ID deviceID);
 
         /// <summary>
         /// 代理签名设备的SetCanvasSize
@@ -430,7 +430,7 @@ namespace VelreRix
         /// <param name="ulCanvasHeight"> 签名区域高度</param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPNature_SetCanvasSize", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPNature_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
+        public static extern int PPNature_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
 
         /// <summary>
         /// 代理签名设备的getDeviceInfo
@@ -669,7 +669,7 @@ namespace VelreRix
         /// <param name="ulCanvasHeight">签名区域高度</param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL398_SetCanvasSize", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL398_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
+        public static extern int PPL398_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
 
         /// <summary>
         /// 代理签名设备的getDeviceInfo
@@ -1051,7 +1051,7 @@ namespace VelreRix
         /// <param name="ulCanvasHeight">签名区域高度</param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL500_SetCanvasSize", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL500_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
+        public static extern int PPL500_SetCanvasSize(DEVICE_TYPE_ID deviceID, int x, int y, int ulCanvasWidth, int ulCanvasHeight);
 
         /// <summary>
         /// 代理签名设备的getDeviceInfo
