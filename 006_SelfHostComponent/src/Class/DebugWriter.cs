@@ -87,6 +87,11 @@ namespace SelfHostComponent.Class
         /// <param name="logtitle">Log message title to be display together</param>
         public static void WriteLogWithByteArray(byte[] byte_array, String logtitle)
         {
+            if (!bOn)
+            {
+                return;
+            }
+
             String conver_byte_array_to_hex = "";
             for (int i = 0; i < byte_array.Length; i++)
             {
