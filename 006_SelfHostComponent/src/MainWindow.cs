@@ -458,27 +458,34 @@ namespace SelfHostComponent
 
         private void SetAutoLaunchOnStartup(bool bChecked)
         {
-            RegistryKey rk = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\Run", true);
-            if (bChecked)
+            try
             {
-                string s2 = System.Reflection.Assembly.GetExecutingAssembly().Location.ToString();
-                string s3 = string.Empty;
-                if (s2.Contains("_NA"))
+                RegistryKey rk = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\Run", true);
+                if (bChecked)
                 {
-                    s3 = s2.Replace("SelfHostComponent_NA.exe", "SHCLauncher.exe AutoRun");
+                    string s2 = System.Reflection.Assembly.GetExecutingAssembly().Location.ToString();
+                    string s3 = string.Empty;
+                    if (s2.Contains("_NA"))
+                    {
+                        s3 = s2.Replace("SelfHostComponent_NA.exe", "SHCLauncher.exe AutoRun");
+                    }
+                    else
+                    {
+                        s3 = s2.Replace("SelfHostComponent.exe", "SHCLauncher.exe AutoRun");
+                    }
+
+                     rk.SetValue("TelraRixSDK_SelfHostComponent", s3);
                 }
                 else
                 {
-                    s3 = s2.Replace("SelfHostComponent.exe", "SHCLauncher.exe AutoRun");
+                    rk.DeleteValue("TelraRixSDK_SelfHostComponent", false);
                 }
-
-                 rk.SetValue("TelraRixSDK_SelfHostComponent", s3);
+                rk.Close();
             }
-            else
+            catch (Exception exp)
             {
-                rk.DeleteValue("TelraRixSDK_SelfHostComponent", false);
+                DebugWriter.WriteLog("Exception : " + exp.Message);
             }
-            rk.Close();
         }
 
         /// <summary>
