@@ -444,9 +444,9 @@ namespace SelfHostComponent
 
         public override string VersionID()
         {
-            StringBuilder buffer3 = new StringBuilder();
+            StringBuilder buffer3 = new StringBuilder(256);
             PPL501F_GetHWVersionID((DEVICE_TYPE_ID)(0), buffer3);
-            return buffer3.ToString().Substring(0, 8);
+            return buffer3.ToString().Substring(0, Math.Min(8, buffer3.Length));
         }
 
         public override string PenID()
@@ -461,7 +461,7 @@ namespace SelfHostComponent
         {
             StringBuilder buffer = new StringBuilder(11);
             PPL501F_GetHWPadID((DEVICE_TYPE_ID)(0), buffer);
-            return buffer.ToString().Substring(0, 10);
+            return buffer.ToString().Substring(0, Math.Min(10, buffer.Length));
         }
 
         public override int GetDeviceConfirmOrCancelKeyStatus()
