@@ -401,7 +401,7 @@ namespace SelfHostComponent
             StringBuilder buf = new StringBuilder(11);
             PPLC700_GetHWPadID(DEVICE_TYPE_ID.PPLC700_DEVICE, buf);
             //Padid後面有為\x00
-            return buf.ToString().Substring(0, 10);
+            return buf.ToString(0, Math.Min(10, buf.Length));
         }
 
         public override int GetDeviceConfirmOrCancelKeyStatus()
