@@ -2129,6 +2129,11 @@ namespace VelreRix
                 // This writes the file in the format the user chose. The return value replaces any
                 // result from the JPG side copy, so only this call's result is shown.
                 ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, fileName, cur_dpi);
+                if (!File.Exists(sFileTemp))
+                {
+                    this.textL398Status.Text = sSaveFileName + ", result : " + ret;
+                    return;
+                }
                 ImageBrush imgBrush = new ImageBrush();
                 // sFileTemp points to the JPG copy for PDF and SVG and to the saved file for every
                 // other format. The file must already exist on disk when the Uri is loaded.

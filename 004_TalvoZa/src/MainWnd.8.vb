@@ -82,6 +82,10 @@ Partial Public Class MainWnd
             ' nRes here replaces the preview's result, so the status line reports only the
             ' main save.
             nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, drawingImageIndex, fileStr, dpiIndex)
+            If Not System.IO.File.Exists(tmpfilepath) Then
+                textL398Status.Text = filepath + ", result = " + nRes.ToString()
+                Return
+            End If
 
             ' FromFile keeps the file locked until Dispose, so the preview image is released
             ' straight after drawing.

@@ -2985,6 +2985,10 @@ Public Partial Class MainWindow
             ' Always writes the requested format to sbImagePath, after any JPG companion has
             ' been written.
             nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, uSeleImage, sbImagePath, nDPI)
+            If Not File.Exists(filePath) Then
+                textL398Status.Text = strFullPath + ", result = " + nRet.ToString()
+                Return
+            End If
             Dim imageBrush As ImageBrush = New ImageBrush()
             ' The preview stays as the DrawRegion background until Clear or UnInitial puts
             ' back a plain brush. The path must be absolute because of UriKind.Absolute.
