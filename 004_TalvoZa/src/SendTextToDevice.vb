@@ -131,6 +131,7 @@ Public Class SendTextToDevice
     ' Confirm button Click event: Convert input to displayTextList and close form
     Private Sub btnConfirm_Click(sender As Object, e As EventArgs)
         ' Convert input to displayTextList
+        m_currentDisplayStrList.ActualLength = LINE_COUNT
         For i As Integer = 0 To m_currentDisplayStrList.ActualLength - 1
             Dim tb = FindTextBox(i + 1)
             If tb IsNot Nothing Then

@@ -86,6 +86,7 @@ Partial Public Class SendTextToDevice
 	End Sub
 
 	Private Sub btnConfirm_Click(sender As Object, e As RoutedEventArgs)
+		m_currentDisplayStrList.ActualLength = m_defaultDisplayStrList.ActualLength
 		For i As Integer = 0 To m_currentDisplayStrList.ActualLength - 1
 			Dim tb As TextBox = TryCast(FindName($"tb_text_{i + 1}"), TextBox)
 			If tb IsNot Nothing Then
