@@ -733,7 +733,7 @@ namespace ValdeTro
             {
                 ImportDll.PPL401F_GetHWPadID(m_deviceID, sbPadID);
             }
-            textL398Status.Text = sbPadID.ToString(0, 10);
+            textL398Status.Text = sbPadID.ToString(0, Math.Min(10, sbPadID.Length));
         }
 
         private void PenIDL398Btn_Click(object sender, EventArgs e)

@@ -1744,10 +1744,9 @@ namespace VelreRix
                 ImportDll.PPL401F_GetHWPadID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, csID);
             }
 
-            // ToString(0, 10) needs at least 10 characters in the buffer. For the models without a
-            // branch above, the builder stays empty and this call throws
-            // ArgumentOutOfRangeException.
-            this.textL398Status.Text = csID.ToString(0, 10);
+            // At most 10 characters are shown. For the models without a branch above, the builder
+            // stays empty and so does the status.
+            this.textL398Status.Text = csID.ToString(0, Math.Min(10, csID.Length));
         }
 
         private void PenIDL398Btn_Click(object sender, RoutedEventArgs e)

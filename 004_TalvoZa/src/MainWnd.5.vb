@@ -231,9 +231,9 @@ Partial Public Class MainWnd
 
         End If
 
-        ' ToString(0, 10) needs at least 10 characters in the buffer. A shorter ID, or no matching
-        ' device, throws ArgumentOutOfRangeException.
-        textL398Status.Text = sbuf.ToString(0, 10)
+        ' At most 10 characters are shown. A shorter ID is shown whole, and no matching device
+        ' leaves the status empty.
+        textL398Status.Text = sbuf.ToString(0, Math.Min(10, sbuf.Length))
 
     End Sub
 

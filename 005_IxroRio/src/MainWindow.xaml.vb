@@ -236,10 +236,8 @@ Public Partial Class MainWindow
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
             PPL401F_GetHWPadID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPadID)
         End If
-        ' ToString(0, 10) needs at least 10 characters in the builder and throws otherwise.
-        ' The pad ID is therefore expected to be exactly 10 characters, and nothing is printed
-        ' past them.
-        Me.textL398Status.Text = sbPadID.ToString(0, 10)
+        ' At most 10 characters are shown, and a shorter pad ID is shown whole.
+        Me.textL398Status.Text = sbPadID.ToString(0, Math.Min(10, sbPadID.Length))
     End Sub
 
     Private Sub PenIDL398Btn_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)

@@ -461,7 +461,7 @@ namespace SelfHostComponent
         {
             StringBuilder buf = new StringBuilder(PPL398_SIGN_API_VERSION_LENGTH + 1);
             PPL398_GetHWVersionID(DEVICE_TYPE_ID.PPL398_DEVICE, buf);
-            return buf.ToString().Substring(0, PPL398_SIGN_API_VERSION_LENGTH);
+            return buf.ToString().Substring(0, Math.Min(PPL398_SIGN_API_VERSION_LENGTH, buf.Length));
         }
 
         public override string PenID()
@@ -477,7 +477,7 @@ namespace SelfHostComponent
             StringBuilder buf = new StringBuilder(PPL398_SIGN_API_PAD_ID_LENGTH + 1);
             PPL398_GetHWPadID(DEVICE_TYPE_ID.PPL398_DEVICE, buf);
             //Padid後面有為\x00
-            return buf.ToString().Substring(0, PPL398_SIGN_API_PAD_ID_LENGTH);
+            return buf.ToString().Substring(0, Math.Min(PPL398_SIGN_API_PAD_ID_LENGTH, buf.Length));
         }
 
         public override void DisplayDeviceInfoInLCD(bool bShow)
