@@ -87,6 +87,20 @@ namespace ValdeTro.Tests
         }
 
         [Fact]
+        public void UnpluggedL1000_PadIdAndSaveShowTheResult()
+        {
+            using (MainWndDriver d = Started("L1000", false))
+            {
+                // The pad is gone: it gives no ID and writes no image, and the status says so.
+                ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE);
+                d.Click("PadIDL398Btn");
+                Assert.Equal("", d.Status);
+                d.Click("SaveImageL398Btn");
+                Assert.EndsWith(", result : -14", d.Status);
+            }
+        }
+
+        [Fact]
         public void Clip_SavesTheInkWithTheMargins()
         {
             using (MainWndDriver d = Started("L370/L398", true))

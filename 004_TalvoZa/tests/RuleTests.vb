@@ -67,6 +67,18 @@ Public Class RuleTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UnpluggedL1000_PadIdAndSaveShowTheResult()
+        Using pad As New Pad("L1000")
+            ' The pad is gone: it gives no ID and writes no image, and the status says so.
+            PPL1000_UnInitialDevice(DEVICE_TYPE_ID.PPL1000_DEVICE)
+            pad.Click("PadIDL398Btn")
+            Assert.Equal("", pad.Status)
+            pad.Click("SaveImageL398Btn")
+            Assert.EndsWith(", result = -14", pad.Status)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("L1000")>
     <InlineData("L401F")>

@@ -231,6 +231,11 @@ namespace SelfHostComponent.Tests
             Assert.Equal("PAD0000002", Get("PadID"));
             Assert.Equal("PEN0000002", Get("PenID"));
             Assert.Equal("V1.00.00", Get("VersionID"));
+
+            // A pad that gives no ID (the LC700, unplugged) gets an empty one, not a failed call.
+            StartPad(3);
+            SignObjLC700.PPLC700_UnInitialDevice(DEVICE_TYPE_ID.PPLC700_DEVICE);
+            Assert.Equal("", Get("PadID"));
         }
 
         [Fact]
