@@ -248,7 +248,7 @@ namespace SelfHostComponent
             //attach menu to icon
             ni.ContextMenu = trayIconMenu;
 
-            ni.MouseDown += new MouseEventHandler(ni_MouseClick);
+            ni.MouseDown += new MouseEventHandler(ni_MouseDown);
             DebugWriter.WriteLog("TrayIconInitial...done");
         }
 
@@ -336,9 +336,9 @@ namespace SelfHostComponent
             DebugWriter.WriteLog("trayIconMenu_Click...done");
         }
 
-        private void ni_MouseClick(object sender, MouseEventArgs e)
+        private void ni_MouseDown(object sender, MouseEventArgs e)
         {
-            DebugWriter.WriteLog("ni_MouseClick...");
+            DebugWriter.WriteLog("ni_MouseDown...");
             try
             {
                 if (e.Button == System.Windows.Forms.MouseButtons.Right)
@@ -354,7 +354,7 @@ namespace SelfHostComponent
             {
                 DebugWriter.WriteLog("Eexception : " + exp.Message);
             }
-            DebugWriter.WriteLog("ni_MouseClick...done");
+            DebugWriter.WriteLog("ni_MouseDown...done");
         }
 
         private bool StartService()
@@ -463,18 +463,18 @@ namespace SelfHostComponent
                 RegistryKey rk = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\Run", true);
                 if (bChecked)
                 {
-                    string s2 = System.Reflection.Assembly.GetExecutingAssembly().Location.ToString();
-                    string s3 = string.Empty;
-                    if (s2.Contains("_NA"))
+                    string exePath = System.Reflection.Assembly.GetExecutingAssembly().Location.ToString();
+                    string autoRunCommand = string.Empty;
+                    if (exePath.Contains("_NA"))
                     {
-                        s3 = s2.Replace("SelfHostComponent_NA.exe", "SHCLauncher.exe AutoRun");
+                        autoRunCommand = exePath.Replace("SelfHostComponent_NA.exe", "SHCLauncher.exe AutoRun");
                     }
                     else
                     {
-                        s3 = s2.Replace("SelfHostComponent.exe", "SHCLauncher.exe AutoRun");
+                        autoRunCommand = exePath.Replace("SelfHostComponent.exe", "SHCLauncher.exe AutoRun");
                     }
 
-                     rk.SetValue("TelraRixSDK_SelfHostComponent", s3);
+                     rk.SetValue("TelraRixSDK_SelfHostComponent", autoRunCommand);
                 }
                 else
                 {
@@ -497,9 +497,9 @@ namespace SelfHostComponent
             _iniPath += @"\SelfHostComponent.ini";   
 
             IniFile _ini = new IniFile(_iniPath);
-            string bAutoLaunch = _ini.Read("AutoLaunch", "Settings");
+            string autoLaunch = _ini.Read("AutoLaunch", "Settings");
 
-            if (bAutoLaunch.Equals("yes", StringComparison.OrdinalIgnoreCase))
+            if (autoLaunch.Equals("yes", StringComparison.OrdinalIgnoreCase))
             {
                 return true;
             }
@@ -518,8 +518,8 @@ namespace SelfHostComponent
             _iniPath += @"\SelfHostComponent.ini";
 
             IniFile _ini = new IniFile(_iniPath);
-            string s1 = _ini.Read("StartWebService", "Settings");
-            if (s1.Equals("yes", StringComparison.OrdinalIgnoreCase))
+            string startWebService = _ini.Read("StartWebService", "Settings");
+            if (startWebService.Equals("yes", StringComparison.OrdinalIgnoreCase))
             {
                 bStartService = true;
             }
@@ -528,8 +528,8 @@ namespace SelfHostComponent
                 bStartService = false;
             }
  
-            string s2 = _ini.Read("StartWebServiceWithSSL", "Settings");
-            if (s2.Equals("yes", StringComparison.OrdinalIgnoreCase))
+            string startWebServiceWithSSL = _ini.Read("StartWebServiceWithSSL", "Settings");
+            if (startWebServiceWithSSL.Equals("yes", StringComparison.OrdinalIgnoreCase))
             {
                 if(bStartService)
                 {

@@ -423,10 +423,10 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            bool akl = false;
+            bool initialised = false;
             DEVICE_TYPE_ID deviceid = (DEVICE_TYPE_ID)id;
-            akl = PPL1000_InitialDevice(deviceid, hWnd, 0, 0, width, height);
-            return akl;
+            initialised = PPL1000_InitialDevice(deviceid, hWnd, 0, 0, width, height);
+            return initialised;
         }
 
         public override bool IsValid()
@@ -523,9 +523,9 @@ namespace SelfHostComponent
         public override string Decode(int type, string encodeString, string path)
         {
             StringBuilder encodeBuilder = new StringBuilder(encodeString);
-            StringBuilder fielNameStr = new StringBuilder(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
-            g_decodeFilePath = fielNameStr.ToString();
-            PPL1000_Base64Decode(DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)type, encodeBuilder, fielNameStr);
+            StringBuilder filePath = new StringBuilder(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
+            g_decodeFilePath = filePath.ToString();
+            PPL1000_Base64Decode(DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)type, encodeBuilder, filePath);
 
             // 6: 不含壓力的筆跡
             if (type == 6)
@@ -538,16 +538,16 @@ namespace SelfHostComponent
                 {
                     for (int i = 0; i < size; i++)
                     {
-                        int lx, ly, stromEnd;
+                        int x, y, strokeEnd;
 
-                        lx = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 1);
-                        ly = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 2);
-                        stromEnd = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 3);
+                        x = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 1);
+                        y = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 2);
+                        strokeEnd = PPL1000_GetDecodePacketsData(DEVICE_TYPE_ID.PPL1000_DEVICE, i, 3);
 
                         NoPressureInk ink = new NoPressureInk();
-                        ink.x = lx;
-                        ink.y = ly;
-                        ink.bStrokeEnd = stromEnd != 0;
+                        ink.x = x;
+                        ink.y = y;
+                        ink.bStrokeEnd = strokeEnd != 0;
 
                         inkList.Add(ink);
                     }
@@ -658,8 +658,8 @@ namespace SelfHostComponent
         public override string SaveDrawImage(int type, int dpi, string path)
         {
             StringBuilder save_path = new StringBuilder();
-            string isPathFlag = path.Substring(0, 2);
-            if (path.Contains(":\\") || isPathFlag.CompareTo(@"\\") == 0)
+            string pathPrefix = path.Substring(0, 2);
+            if (path.Contains(":\\") || pathPrefix.CompareTo(@"\\") == 0)
             {
                 save_path.Append(path);
             }
@@ -680,7 +680,7 @@ namespace SelfHostComponent
 
         public override string GetInks()
         {
-            List<TelraRixEvent> inkList = new List<TelraRixEvent>();
+            List<TelraRixEvent> eventList = new List<TelraRixEvent>();
             Class.DebugWriter.WriteLog("GetInks() : enter...");
             try
             {
@@ -694,7 +694,7 @@ namespace SelfHostComponent
                     TelraRixEvent pEvent = new TelraRixEvent();
                     pEvent.type = EventType.INK;
                     pEvent.base64Image = lastEncodeContent;
-                    inkList.Add(pEvent);
+                    eventList.Add(pEvent);
                     Class.DebugWriter.WriteLog("GetInks() : lastEncodeContent length = " + lastEncodeContent.Length);
                 }
 
@@ -705,12 +705,12 @@ namespace SelfHostComponent
             }
             catch (Exception e)
             {
-                JsonConvert.SerializeObject(inkList);
+                JsonConvert.SerializeObject(eventList);
             }
 
-            Class.DebugWriter.WriteLog("GetInks() : eventList count = " + inkList.Count);
-            string result = JsonConvert.SerializeObject(inkList);
-            inkList.Clear();
+            Class.DebugWriter.WriteLog("GetInks() : eventList count = " + eventList.Count);
+            string result = JsonConvert.SerializeObject(eventList);
+            eventList.Clear();
             return result;
         }
 
@@ -734,8 +734,8 @@ namespace SelfHostComponent
         public override string SaveDrawVideo(int type, int fpsIndex, string path)
         {
             StringBuilder save_path = new StringBuilder();
-            string isPathFlag = path.Substring(0, 2);
-            if (path.Contains(":\\") || isPathFlag.CompareTo(@"\\") == 0)
+            string pathPrefix = path.Substring(0, 2);
+            if (path.Contains(":\\") || pathPrefix.CompareTo(@"\\") == 0)
             {
                 save_path.Append(path);
             }
@@ -756,7 +756,7 @@ namespace SelfHostComponent
 
         public override string GetDrawingVideoBase64Data()
         {
-            List<TelraRixEvent> inkList = new List<TelraRixEvent>();
+            List<TelraRixEvent> eventList = new List<TelraRixEvent>();
             Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : enter...");
             try
             {
@@ -771,7 +771,7 @@ namespace SelfHostComponent
                     pEvent.base64Image = strVideoData;
                     pEvent.base64ImageLength = strVideoData.Length;
                     
-                    inkList.Add(pEvent);
+                    eventList.Add(pEvent);
                     Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : data size = " + strVideoData.Length);
                 }
                 else
@@ -786,12 +786,12 @@ namespace SelfHostComponent
             }
             catch (Exception e)
             {
-                JsonConvert.SerializeObject(inkList);
+                JsonConvert.SerializeObject(eventList);
             }
 
-            Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : eventList count = " + inkList.Count);
-            string result = JsonConvert.SerializeObject(inkList);
-            inkList.Clear();
+            Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : eventList count = " + eventList.Count);
+            string result = JsonConvert.SerializeObject(eventList);
+            eventList.Clear();
             return result;
         }
 

@@ -367,8 +367,8 @@ namespace SelfHostComponent
                 IntPtr pMem;
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);
                 StringBuilder pMemStrBuilder = new StringBuilder();
-                Int32 temp = pMem.ToInt32();
-                pMemStrBuilder.AppendFormat("{1}.{0}", temp & 0xFFFF, (temp >> 16) & 0xFFFF);
+                Int32 version = pMem.ToInt32();
+                pMemStrBuilder.AppendFormat("{1}.{0}", version & 0xFFFF, (version >> 16) & 0xFFFF);
                 return pMemStrBuilder.ToString();
             }
 
@@ -434,11 +434,11 @@ namespace SelfHostComponent
                 if ((iEncodeContent != IntPtr.Zero) && !(Marshal.PtrToStringAnsi(iEncodeContent).Equals(lastEncodeContent)))
                 {
                     lastEncodeContent = Marshal.PtrToStringAnsi(iEncodeContent);
-                    TelraRixEvent evnet = new TelraRixEvent();
-                    evnet.type = EventType.INK;
-                    evnet.base64Image = lastEncodeContent;
-                    evnet.base64ImageLength = lastEncodeContent.Length;
-                    eventList.Add(evnet);
+                    TelraRixEvent inkEvent = new TelraRixEvent();
+                    inkEvent.type = EventType.INK;
+                    inkEvent.base64Image = lastEncodeContent;
+                    inkEvent.base64ImageLength = lastEncodeContent.Length;
+                    eventList.Add(inkEvent);
 
                     DebugWriter.WriteLog("GetInks() : lastEncodeContent length = " + lastEncodeContent.Length);
                 }

@@ -354,8 +354,8 @@ namespace SelfHostComponent
                                         PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, type, out lpOutput);
 
                                         StringBuilder sb = new StringBuilder();
-                                        int valueA = lpOutput.ToInt32();
-                                        sb.AppendFormat("{1}.{0}", valueA & 0xffff, (valueA >> 16) & 0xffff);
+                                        int version = lpOutput.ToInt32();
+                                        sb.AppendFormat("{1}.{0}", version & 0xffff, (version >> 16) & 0xffff);
                                         return sb.ToString();
                                     }
                                     else
@@ -444,9 +444,9 @@ namespace SelfHostComponent
 
         public override string VersionID()
         {
-            StringBuilder buffer3 = new StringBuilder(256);
-            PPL501F_GetHWVersionID((DEVICE_TYPE_ID)(0), buffer3);
-            return buffer3.ToString().Substring(0, Math.Min(8, buffer3.Length));
+            StringBuilder version = new StringBuilder(256);
+            PPL501F_GetHWVersionID((DEVICE_TYPE_ID)(0), version);
+            return version.ToString().Substring(0, Math.Min(8, version.Length));
         }
 
         public override string PenID()
@@ -466,9 +466,9 @@ namespace SelfHostComponent
 
         public override int GetDeviceConfirmOrCancelKeyStatus()
         {
-            int re = PPL501F_GetDeviceConfirmOrCancelKeyStatus((DEVICE_TYPE_ID)(0));
-            DebugWriter.WriteLog("GetDeviceConfirmOrCancelKeyStatus() : nKeyStatus = " + re);
-            return re;
+            int keyStatus = PPL501F_GetDeviceConfirmOrCancelKeyStatus((DEVICE_TYPE_ID)(0));
+            DebugWriter.WriteLog("GetDeviceConfirmOrCancelKeyStatus() : nKeyStatus = " + keyStatus);
+            return keyStatus;
         }
 
         public override string SaveDrawVideo(int type, int fpsIndex, string path)

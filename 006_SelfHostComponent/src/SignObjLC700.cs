@@ -310,8 +310,8 @@ namespace SelfHostComponent
                 IntPtr pMem;
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
                 StringBuilder pMemStrBuilder = new StringBuilder();
-                Int32 temp = pMem.ToInt32();
-                pMemStrBuilder.AppendFormat("{1}.{0}", temp & 0xFFFF, (temp >> 16) & 0xFFFF);
+                Int32 version = pMem.ToInt32();
+                pMemStrBuilder.AppendFormat("{1}.{0}", version & 0xFFFF, (version >> 16) & 0xFFFF);
                 return pMemStrBuilder.ToString();
             }
 
@@ -374,10 +374,10 @@ namespace SelfHostComponent
                 if ((iEncodeContent != IntPtr.Zero) && !(Marshal.PtrToStringAnsi(iEncodeContent).Equals(lastEncodeContent)))
                 {
                     lastEncodeContent = Marshal.PtrToStringAnsi(iEncodeContent);
-                    TelraRixEvent evnet = new TelraRixEvent();
-                    evnet.type = EventType.INK;
-                    evnet.base64Image = lastEncodeContent;
-                    eventList.Add(evnet);
+                    TelraRixEvent inkEvent = new TelraRixEvent();
+                    inkEvent.type = EventType.INK;
+                    inkEvent.base64Image = lastEncodeContent;
+                    eventList.Add(inkEvent);
 
                     DebugWriter.WriteLog("GetInks() : lastEncodeContent = " + lastEncodeContent);
                 }
@@ -445,11 +445,11 @@ namespace SelfHostComponent
                 if (iEncodeContent != IntPtr.Zero)
                 {
                     string sBase64VideoData = Marshal.PtrToStringAnsi(iEncodeContent);
-                    TelraRixEvent evnet = new TelraRixEvent();
-                    evnet.type = EventType.INK;
-                    evnet.base64Image = sBase64VideoData;
-                    evnet.base64ImageLength = sBase64VideoData.Length;
-                    eventList.Add(evnet);
+                    TelraRixEvent inkEvent = new TelraRixEvent();
+                    inkEvent.type = EventType.INK;
+                    inkEvent.base64Image = sBase64VideoData;
+                    inkEvent.base64ImageLength = sBase64VideoData.Length;
+                    eventList.Add(inkEvent);
 
                     DebugWriter.WriteLog("GetDrawingVideoBase64Data() : data size = " + sBase64VideoData.Length);
                 }

@@ -278,9 +278,9 @@ namespace SelfHostComponent
             return currentActiveSignObj.SetDisplayedFPImageAt(nCanvasWidth, nCanvasHeight, nLeft, nTop, nWidth, nHeight);
         }
 
-        public static string GetFingerPrintImage(bool bEnable)
+        public static string GetFingerPrintImage(bool bFPImageOnly)
         {
-            return currentActiveSignObj.GetFingerPrintImage(bEnable);
+            return currentActiveSignObj.GetFingerPrintImage(bFPImageOnly);
         }
 
         public static string PWC_Navigate(string url)

@@ -127,7 +127,7 @@ namespace SelfHostComponent
         public static extern int PPNature_GetDeviceConfirmOrCancelKeyStatus(DEVICE_TYPE_ID deviceID);
 
         [DllImport("TelraRixToolSDKProxyDll.dll", EntryPoint = "PPNature_SaveDrawingVideo", CharSet = CharSet.Unicode, ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPLNature_SaveDrawingVideo(DEVICE_TYPE_ID deviceID, int nVideoEncodingFormat, int nVideoFPSIndex, StringBuilder strVideoOutputFilePath);
+        public static extern int PPNature_SaveDrawingVideo(DEVICE_TYPE_ID deviceID, int nVideoEncodingFormat, int nVideoFPSIndex, StringBuilder strVideoOutputFilePath);
 
         [DllImport("TelraRixToolSDKProxyDll.dll", CharSet = CharSet.Ansi, ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
         public static extern IntPtr PPNature_GetDrawingVideoBase64Data(DEVICE_TYPE_ID deviceID);
@@ -416,8 +416,8 @@ namespace SelfHostComponent
                 IntPtr pOutput;
                 PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, type, out pOutput);
                 StringBuilder strDevice = new StringBuilder();
-                int nMask = pOutput.ToInt32();
-                strDevice.AppendFormat("{1}.{0}", nMask & 0xFFFF, (nMask >> 16) & 0xFFFF);
+                int version = pOutput.ToInt32();
+                strDevice.AppendFormat("{1}.{0}", version & 0xFFFF, (version >> 16) & 0xFFFF);
 
                 return strDevice.ToString();
             }
@@ -451,8 +451,8 @@ namespace SelfHostComponent
         {
             StringBuilder ImageName = new StringBuilder();
 
-            string strTemp = path.Substring(0, 2);
-            if (path.Contains(@":\") || strTemp.CompareTo(@"\\") == 0)
+            string pathPrefix = path.Substring(0, 2);
+            if (path.Contains(@":\") || pathPrefix.CompareTo(@"\\") == 0)
                 ImageName.Append(path);
             else
                 ImageName.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
@@ -518,12 +518,12 @@ namespace SelfHostComponent
         {
             StringBuilder ImageName = new StringBuilder();
 
-            string strTemp = path.Substring(0, 2);
-            if (path.Contains(@":\") || strTemp.CompareTo(@"\\") == 0)
+            string pathPrefix = path.Substring(0, 2);
+            if (path.Contains(@":\") || pathPrefix.CompareTo(@"\\") == 0)
                 ImageName.Append(path);
             else
                 ImageName.Append(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\\" + path);
-            int returnCode = PPLNature_SaveDrawingVideo(DEVICE_TYPE_ID.PPNature_DEVICE, type, fpsIndex, ImageName);
+            int returnCode = PPNature_SaveDrawingVideo(DEVICE_TYPE_ID.PPNature_DEVICE, type, fpsIndex, ImageName);
             if (returnCode == 0)
                 return ImageName.ToString();
             else

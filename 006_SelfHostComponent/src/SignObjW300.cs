@@ -382,9 +382,9 @@ namespace SelfHostComponent
         {
             StringBuilder sbPath = new StringBuilder();
 
-            string first = path.Substring(0, 2);
+            string pathPrefix = path.Substring(0, 2);
 
-            if (path.Contains(":\\") || (first.CompareTo("\\\\") == 0))
+            if (path.Contains(":\\") || (pathPrefix.CompareTo("\\\\") == 0))
             {
                 sbPath.Append(path);
             }
@@ -452,9 +452,9 @@ namespace SelfHostComponent
         {
             StringBuilder sbPath = new StringBuilder();
 
-            string first = path.Substring(0, 2);
+            string pathPrefix = path.Substring(0, 2);
 
-            if (path.Contains(":\\") || (first.CompareTo("\\\\") == 0))
+            if (path.Contains(":\\") || (pathPrefix.CompareTo("\\\\") == 0))
             {
                 sbPath.Append(path);
             }
