@@ -432,30 +432,30 @@ namespace ValdeTro
             string dpi = comboBox_dpi.Items[dpiindex].ToString();
 
             int rDpi = dpiindex;
-            int pressureFlag = 0;
+            int saveResult = 0;
 
             // Second shift from the zero based combo index to the one based format codes. Example:
             // SVG is index 6, becomes 7 above and 8 here.
             imageType += 1;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                pressureFlag = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                pressureFlag = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                pressureFlag = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                pressureFlag = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                pressureFlag = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
@@ -466,25 +466,25 @@ namespace ValdeTro
                 if (imageType == 7)
                 {
                     strSaveFileJPG = strSaveFileJPG.Replace(".pdf", ".jpg");
-                    StringBuilder strBuf = new StringBuilder(strSaveFileJPG);
-                    pressureFlag = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, strBuf, rDpi);
+                    StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
+                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, jpgPath, rDpi);
                 }
                 else if(imageType == 8)
                 {
                     strSaveFileJPG = strSaveFileJPG.Replace(".svg", ".jpg");
-                    StringBuilder strBuf = new StringBuilder(strSaveFileJPG);
-                    pressureFlag = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, strBuf, rDpi);
+                    StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
+                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, jpgPath, rDpi);
                 }
 
-                // This call writes the format the user picked and overwrites pressureFlag, so the
+                // This call writes the format the user picked and overwrites saveResult, so the
                 // status shows this result, not the result of the JPG preview write.
-                pressureFlag = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, imageType, sb, rDpi);
 
                 // Image.FromFile keeps the file locked until Dispose. When the library wrote no file
                 // at that path, only the status is shown.
                 if (!System.IO.File.Exists(strSaveFileJPG))
                 {
-                    textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + pressureFlag;
+                    textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + saveResult;
                     return;
                 }
                 Image imgSave = Image.FromFile(@strSaveFileJPG);
@@ -507,21 +507,21 @@ namespace ValdeTro
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                pressureFlag = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                pressureFlag = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, imageType, sb, rDpi);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                pressureFlag = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, imageType, sb, rDpi);
             }
 
 
             // The status always reports the path built from the chosen extension, even for the
             // L1000 JPG preview path.
-            textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + pressureFlag;
+            textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + saveResult;
         }
         #endregion
 

@@ -218,7 +218,7 @@ namespace ValdeTro
             this.SaveVideoBtn.TabIndex = 45;
             this.SaveVideoBtn.Text = "Save Drawing Video";
             this.SaveVideoBtn.UseVisualStyleBackColor = true;
-            this.SaveVideoBtn.Click += new System.EventHandler(this.button1_Click);
+            this.SaveVideoBtn.Click += new System.EventHandler(this.SaveVideoBtn_Click);
             // 
             // RealTimeDataTextblock
             // 

@@ -740,9 +740,9 @@ namespace ValdeTro
 
             selStart = textClipX.SelectionStart;
 
-            // Replaces every match of rg with nothing. Setting Text from inside the handler raises
+            // Replaces every match of nonDigitRegex with nothing. Setting Text from inside the handler raises
             // TextChanged again, but the second pass finds nothing left to replace.
-            textClipX.Text = rg.Replace(textClipX.Text, "");
+            textClipX.Text = nonDigitRegex.Replace(textClipX.Text, "");
 
             if (textClipX.SelectionStart == 0)
             {
@@ -762,8 +762,8 @@ namespace ValdeTro
 
             selStart = textClipY.SelectionStart;
 
-            // Removes what rg matches, the same way as in the X clip box.
-            textClipY.Text = rg.Replace(textClipY.Text, "");
+            // Removes what nonDigitRegex matches, the same way as in the X clip box.
+            textClipY.Text = nonDigitRegex.Replace(textClipY.Text, "");
 
             if (textClipY.SelectionStart == 0)
             {
@@ -806,44 +806,44 @@ namespace ValdeTro
 		
 			// Convert.ToInt32(true) gives 1. This is the "on" value passed as the centre-image
 			// flag.
-			int iSaveCneterImage = Convert.ToInt32(true);
+			int iSaveCenterImage = Convert.ToInt32(true);
 
             Int32 iReturn = 0;
             if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE))
             {
-                iReturn = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE))
             {
-                iReturn = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE))
             {
-                iReturn = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE))
             {
-                iReturn = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE))
             {
-                iReturn = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE))
             {
-                iReturn = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE))
             {
-                iReturn = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE))
             {
-                iReturn = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE))
             {
-                iReturn = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, iSaveCneterImage, ClipX, ClipY);
+                iReturn = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, iSaveCenterImage, ClipX, ClipY);
             }
 
             textL398Status.Text = iReturn.ToString();
@@ -924,7 +924,7 @@ namespace ValdeTro
         /// Saves the drawing as a video in the user's Documents folder, named by the current time,
         /// in the format and frame rate chosen in the combo boxes.
         /// </summary>
-        private void button1_Click(object sender, EventArgs e)
+        private void SaveVideoBtn_Click(object sender, EventArgs e)
         {
             // A selected index of -1 throws OverflowException. Index 0 means mp4 and index 1 means
             // wmv. Any other index keeps the ".mp4" extension but still sends its own format

@@ -134,6 +134,6 @@ namespace ValdeTro
                 }
             }
         }
-        private static Regex rg = new Regex(@"[^0-9]+");
+        private static Regex nonDigitRegex = new Regex(@"[^0-9]+");
     }
 }

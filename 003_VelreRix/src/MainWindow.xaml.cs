@@ -1751,28 +1751,28 @@ namespace VelreRix
 
         private void PenIDL398Btn_Click(object sender, RoutedEventArgs e)
         {
-            uint csID = 0;
+            uint idLen = 0;
             // The pen ID text buffer holds 32 characters, and the same size is passed to the SDK.
-            // The numeric ID returned through csID is not displayed.
-            StringBuilder csWhich = new StringBuilder(32);
+            // The length returned through idLen is not displayed.
+            StringBuilder penId = new StringBuilder(32);
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ImportDll.PPL398_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, csWhich, 32, ref csID);
+                ImportDll.PPL398_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, penId, 32, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ImportDll.PPL500_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, csWhich, 32, ref csID);
+                ImportDll.PPL500_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, penId, 32, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ImportDll.PPL501F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, csWhich, 32, ref csID);
+                ImportDll.PPL501F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, penId, 32, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ImportDll.PPL401F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, csWhich, 32, ref csID);
+                ImportDll.PPL401F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, penId, 32, ref idLen);
             }
 
-            this.textL398Status.Text = ((StringBuilder)csWhich).ToString();
+            this.textL398Status.Text = ((StringBuilder)penId).ToString();
         }
 
         private void VersionL398Btn_Click(object sender, RoutedEventArgs e)
@@ -2030,34 +2030,34 @@ namespace VelreRix
             // what these index checks depend on. Reordering the items changes which format is
             // requested.
             uint format = Convert.ToUInt32(combL398Image.SelectedIndex);
-            String sFilter = ".bmp";
+            String extension = ".bmp";
             if (format == 0)
             {
-                sFilter = ".bmp";
+                extension = ".bmp";
             }
             else if (format == 1)
             {
-                sFilter = ".jpg";
+                extension = ".jpg";
             }
             else if (format == 2)
             {
-                sFilter = ".png";
+                extension = ".png";
             }
             else if (format == 3)
             {
-                sFilter = ".gif";
+                extension = ".gif";
             }
             else if (format == 4)
             {
-                sFilter = ".tiff";
+                extension = ".tiff";
             }
             else if (format == 5)
             {
-                sFilter = ".pdf";
+                extension = ".pdf";
             }
             else if (format == 6)
             {
-                sFilter = ".svg";
+                extension = ".svg";
             }
 
             // This maps the image combo index to the SDK format code before the common +1 below.
@@ -2067,7 +2067,7 @@ namespace VelreRix
 
             // The file name is built from the current time to the second. Two saves within the
             // same second produce the same path.
-            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + sFilter;
+            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
             string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + sTemp;
             StringBuilder fileName = new StringBuilder(sSaveFileName);
 
@@ -2583,17 +2583,17 @@ namespace VelreRix
             // with field 1 for X, 2 for Y and 3 for the stroke-end flag.
             int PacketsNum = ImportDll.PPL398_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             // The Base64 text in the box is replaced by the point list, so decoding it again is
             // not possible without re-encoding.
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPL398_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -2661,15 +2661,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPNature_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPNature_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -2737,15 +2737,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPL500_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPL500_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -2813,15 +2813,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPL501F_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPL501F_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -2889,15 +2889,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPW300_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPW300_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -2962,15 +2962,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPL1000_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPL1000_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -3035,15 +3035,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPLC700_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPLC700_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -3108,15 +3108,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPE640_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPE640_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -3181,15 +3181,15 @@ namespace VelreRix
 
             int PacketsNum = ImportDll.PPL401F_GetTotalDecodePacketsNumber(m_deviceID);
 
-            StringBuilder pass = new StringBuilder();
+            StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
                 int x = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 1);
                 int y = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 2);
                 int e = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 3);
-                pass.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
+                points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
-            this.textBoxfile.Text = pass.ToString();
+            this.textBoxfile.Text = points.ToString();
 
             ImportDll.PPL401F_PacketsBase64EncodeFree(m_deviceID, strBuf);
             strBuf = IntPtr.Zero;
@@ -3498,20 +3498,20 @@ namespace VelreRix
             this.textL398Status.Text = "";
             // Get Cert slots are also numbered from 1. The file name is relative, so sample.txt is
             // resolved against the process working directory.
-            int Btn = combL398GetCert.SelectedIndex + 1;
+            int packageType = combL398GetCert.SelectedIndex + 1;
             StringBuilder fileName = new StringBuilder("sample.txt");
             int ret = 0;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret = ImportDll.PPL398_SaveDeviceData(m_deviceID, fileName, Btn);
+                ret = ImportDll.PPL398_SaveDeviceData(m_deviceID, fileName, packageType);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret = ImportDll.PPL500_SaveDeviceData(m_deviceID, fileName, Btn);
+                ret = ImportDll.PPL500_SaveDeviceData(m_deviceID, fileName, packageType);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret = ImportDll.PPL501F_SaveDeviceData(m_deviceID, fileName, Btn);
+                ret = ImportDll.PPL501F_SaveDeviceData(m_deviceID, fileName, packageType);
             }
             this.textL398Status.Text = "upload sample.txt into device, return=" + ret.ToString();
         }
@@ -3597,39 +3597,39 @@ namespace VelreRix
 
             // The enable argument is passed as 1 (true). This path has no way to turn clipping
             // off.
-            int res = Convert.ToInt32(true);
+            int clipBlank = Convert.ToInt32(true);
             int ret = 0;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                ret = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, res, Clip_x, Clip_y);
+                ret = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, clipBlank, Clip_x, Clip_y);
             }
             this.textL398Status.Text =ret.ToString();
 
@@ -3770,7 +3770,7 @@ namespace VelreRix
             this.textL398Status.Text = ret1.ToString();
         }
 
-        private void button1_Click(object sender, RoutedEventArgs e)
+        private void okbtn_Click(object sender, RoutedEventArgs e)
         {
             // This path uninitialises explicitly and then closes. Close also fires
             // MainWindow_Closing, which raises the UnInit click a second time for the same device.
@@ -3825,17 +3825,17 @@ namespace VelreRix
         {
             // Video index 0 is MP4 and 1 is WMV. The SDK receives them as 1 and 2.
             uint format = Convert.ToUInt32(this.ComboVideo.SelectedIndex);
-            string sFilter = ".mp4";
+            string extension = ".mp4";
             if (format == 0)
             {
-                sFilter = ".mp4";
+                extension = ".mp4";
             }
             else if (format == 1)
             {
-                sFilter = ".wmv";
+                extension = ".wmv";
             }
 
-            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + sFilter;
+            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
             string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + sTemp;
             StringBuilder fileName = new StringBuilder(sSaveFileName);
 
@@ -3843,7 +3843,7 @@ namespace VelreRix
             // call.
             int sel = comboBox_FPS.SelectedIndex;
             ComboBoxItem cb = (ComboBoxItem)comboBox_FPS.SelectedItem;
-            String strdpi = cb.Content.ToString();
+            String fpsText = cb.Content.ToString();
             // The FPS combo index is sent as 1 for 30 fps and 2 for 60 fps, not as the frame rate
             // itself.
             int cur_fps = sel + 1;
