@@ -370,11 +370,11 @@ Partial Public Class MainWnd
 
     Private Sub SetL398PenStyle()
         Dim retValue As Integer
-        Dim parameter As UInteger
+        Dim penStyle As UInteger
         ' The list index is passed directly as the style value: 0 is pressure sensitivity and 1 is
         ' fixed width, as the item texts show.
-        parameter = Me.combL398Style.SelectedIndex
-        retValue = ImportDll.PPL398_SetPenStyle(m_deviceID, parameter)
+        penStyle = Me.combL398Style.SelectedIndex
+        retValue = ImportDll.PPL398_SetPenStyle(m_deviceID, penStyle)
 
         ' The raw return value is shown as status.
         Me.textL398Status.Text = retValue.ToString()

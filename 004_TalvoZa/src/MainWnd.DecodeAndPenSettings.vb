@@ -400,7 +400,7 @@ Partial Public Class MainWnd
 	''' </summary>
 	Private Sub SetPenColor()
 		Dim colorName As String
-		Dim tmpRed As UInteger = 0
+		Dim red As UInteger = 0
 		Dim green As UInteger = 0
 		Dim blue As UInteger = 0
 		' With no selection nothing is sent to the device and the status is left as it was.
@@ -409,42 +409,42 @@ Partial Public Class MainWnd
 		End If
 		colorName = Me.combL398Color.SelectedItem.ToString
 		If colorName.CompareTo("Red") = 0 Then
-			tmpRed = 255
+			red = 255
 		ElseIf colorName.CompareTo("Green") = 0 Then
 			green = 255
 		ElseIf colorName.CompareTo("Blue") = 0 Then
 			blue = 255
 		ElseIf colorName.CompareTo("Yellow") = 0 Then
-			tmpRed = 255
+			red = 255
 			green = 255
 		ElseIf colorName.CompareTo("White") = 0 Then
-			tmpRed = 255
+			red = 255
 			green = 255
 			blue = 255
 		Else
-			tmpRed = 0
+			red = 0
 			green = 0
 			blue = 0
 		End If
 		Dim retVal As Integer = 0
 		If m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE Then
-			retVal = ImportDll.PPL398_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPL398_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE) Then
-			retVal = ImportDll.PPNature_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPNature_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE) Then
-			retVal = ImportDll.PPL500_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPL500_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-			retVal = ImportDll.PPL501F_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPL501F_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE) Then
-			retVal = ImportDll.PPW300_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPW300_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE) Then
-			retVal = ImportDll.PPL1000_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPL1000_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE) Then
-			retVal = ImportDll.PPLC700_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPLC700_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE) Then
-			retVal = ImportDll.PPE640_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPE640_SetPenColor(m_deviceID, red, green, blue)
 		ElseIf (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-			retVal = ImportDll.PPL401F_SetPenColor(m_deviceID, tmpRed, green, blue)
+			retVal = ImportDll.PPL401F_SetPenColor(m_deviceID, red, green, blue)
 		End If
 		' Shows the raw SDK return code. For a device ID not listed above it stays 0.
 		Me.textL398Status.Text = retVal.ToString
@@ -609,59 +609,59 @@ Partial Public Class MainWnd
 	''' 0, no case matches and the status is left unchanged.
 	''' </summary>
 	Private Sub GetL398DeviceInfo()
-		Dim curStatu As Integer = Me.combL398DevInfo.SelectedIndex + 1
-		Select Case (curStatu)
+		Dim nInfoId As Integer = Me.combL398DevInfo.SelectedIndex + 1
+		Select Case (nInfoId)
 			Case 1
-				Dim vFuncID As IntPtr
+				Dim infoValue As IntPtr
 				' For code 1, a returned value of 0 means the pad is connected. Any other value is
 				' reported as failed.
-				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, vFuncID)
-				If (vFuncID.ToInt32 = 0) Then
+				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
+				If (infoValue.ToInt32 = 0) Then
 					Me.textL398Status.Text = "Device Connection : Successful"
 				Else
 					Me.textL398Status.Text = "Device Connection : Failed"
 				End If
 			Case 2
 				Dim vppAXIS As ImportDll.tagPPAXIS
-				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, vppAXIS)
+				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, vppAXIS)
 				Dim sb As New StringBuilder
 				sb.AppendFormat("Device X Range : {0} - {1}", vppAXIS.axMin, vppAXIS.axMax)
 				Me.textL398Status.Text = sb.ToString
 			Case 3
 				Dim vppAXIS As ImportDll.tagPPAXIS
 				' Codes 2 and 3 fill the same axis structure, for X and Y respectively.
-				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, vppAXIS)
+				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, vppAXIS)
 				Dim sb As New StringBuilder
 				sb.AppendFormat("Device Y Range : {0} - {1}", vppAXIS.axMin, vppAXIS.axMax)
 				Me.textL398Status.Text = sb.ToString
 			Case 4
-				Dim vFuncID As IntPtr
-				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, vFuncID)
+				Dim infoValue As IntPtr
+				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
 				Dim sb As New StringBuilder
 				' The pressure range always starts at 0. The SDK returns only the upper bound.
-				sb.AppendFormat("Device Pressure Range : {0} - {1}", 0, vFuncID.ToInt32)
+				sb.AppendFormat("Device Pressure Range : {0} - {1}", 0, infoValue.ToInt32)
 				Me.textL398Status.Text = sb.ToString
 			Case 5
 				' The MAX_PATH capacity is the room the SDK gets to write the vendor or name
 				' string.
 				Dim stringbuf As New StringBuilder(MAX_PATH)
-				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, stringbuf)
+				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, stringbuf)
 				Me.textL398Status.Text = "Device Vendor: " & stringbuf.ToString
 			Case 6
 				Dim stringbuf As New StringBuilder(MAX_PATH)
-				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, stringbuf)
+				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, stringbuf)
 				Me.textL398Status.Text = "Device Name: " & stringbuf.ToString
 			Case 7
-				Dim vFuncID As IntPtr
-				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, curStatu, vFuncID)
+				Dim infoValue As IntPtr
+				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
 				Dim sb As New StringBuilder
-				Dim V As Integer = vFuncID.ToInt32()
+				Dim V As Integer = infoValue.ToInt32()
 				' The low 16 bits go after the dot and the high 16 bits before it. For example,
 				' 0x00020005 gives high 2 and low 5 and shows as 2.5.
-				Dim v_main As Integer = (V And &HFFFF)
-				Dim v_minor As Long = ((V / 65536) And &HFFFF)
+				Dim vMinor As Integer = (V And &HFFFF)
+				Dim vMajor As Long = ((V / 65536) And &HFFFF)
 				' The placeholders are swapped on purpose, so the high word prints first.
-				sb.AppendFormat("{1}.{0}", v_main, v_minor)
+				sb.AppendFormat("{1}.{0}", vMinor, vMajor)
 				Me.textL398Status.Text = sb.ToString
 		End Select
 	End Sub

@@ -554,7 +554,7 @@ Partial Public Class MainWnd
 
     ''' <summary>
     ''' Passes the clip size from the two boxes to the SetSaveCenterImageClip function of the model
-    ''' in m_deviceID, with bSave always 1, and shows the raw return code.
+    ''' in m_deviceID, with bClipBlank always 1, and shows the raw return code.
     ''' </summary>
     Private Sub SetClipL398Btn_Click(sender As Object, e As EventArgs) Handles SetClipL398Btn.Click
         ' An empty box leaves the value at 0. The TextChanged handlers keep only digits, but a
@@ -571,29 +571,29 @@ Partial Public Class MainWnd
         End If
 
         ' Convert.ToInt32(True) is 1, not the -1 that CInt(True) gives in Visual Basic, so the
-        ' native call always receives 1 as bSave.
-        Dim bSave As Integer = Convert.ToInt32((True))
+        ' native call always receives 1 as bClipBlank.
+        Dim bClipBlank As Integer = Convert.ToInt32((True))
         Dim nRet As Integer = 0
         ' At most one branch runs. For an m_deviceID that matches none of them, no call is made
         ' and the status shows 0.
         If (m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            nRet = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPL398_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE Then
-            nRet = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPNature_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE Then
-            nRet = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPL500_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE Then
-            nRet = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPL501F_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE Then
-            nRet = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPW300_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE Then
-            nRet = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPL1000_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE Then
-            nRet = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPLC700_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE Then
-            nRet = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPE640_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE Then
-            nRet = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, bSave, nClipX, nClipY)
+            nRet = ImportDll.PPL401F_SetSaveCenterImageClip(m_deviceID, bClipBlank, nClipX, nClipY)
         End If
 
         textL398Status.Text = nRet.ToString

@@ -239,22 +239,22 @@ Partial Public Class MainWnd
 
     Private Sub PenIDL398Btn_Click(sender As Object, e As EventArgs) Handles PenIDL398Btn.Click
 
-        Dim uiLenr As UInteger = 0UI
-        ' The capacity 32 must match the 32UI size passed to GetHWPenID below. uiLenr receives the
+        Dim penIdLen As UInteger = 0UI
+        ' The capacity 32 must match the 32UI size passed to GetHWPenID below. penIdLen receives the
         ' length the device reports.
         Dim sbuf As StringBuilder = New StringBuilder(32)
 
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            PPL398_GetHWPenID(m_deviceID, sbuf, 32UI, uiLenr)
+            PPL398_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            PPL500_GetHWPenID(m_deviceID, sbuf, 32UI, uiLenr)
+            PPL500_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            PPL501F_GetHWPenID(m_deviceID, sbuf, 32UI, uiLenr)
+            PPL501F_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            PPL401F_GetHWPenID(m_deviceID, sbuf, 32UI, uiLenr)
+            PPL401F_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
 
         End If
 

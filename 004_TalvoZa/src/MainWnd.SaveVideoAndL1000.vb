@@ -66,41 +66,41 @@ Partial Public Class MainWnd
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE Then
             nRes = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, drawingImageIndex, fileStr, dpiIndex)
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE Then
-            Dim tmpfilepath As String = filepath
+            Dim previewPath As String = filepath
             ' Codes 7 and 8 are PDF and SVG, which Image.FromFile cannot load. A JPEG copy
             ' (code 2) is saved next to the file for the panel preview; for other formats
-            ' tmpfilepath stays the saved file itself.
+            ' previewPath stays the saved file itself.
             If drawingImageIndex = 7 Then
-                tmpfilepath = tmpfilepath.Replace(".pdf", ".jpg")  '先用 JPEG 类型存储一张 PDF预览图片
-                Dim tmpfileStr As New StringBuilder(tmpfilepath)
+                previewPath = previewPath.Replace(".pdf", ".jpg")  '先用 JPEG 类型存储一张 PDF预览图片
+                Dim tmpfileStr As New StringBuilder(previewPath)
                 nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tmpfileStr, dpiIndex)
             ElseIf drawingImageIndex = 8 Then
-                tmpfilepath = tmpfilepath.Replace(".svg", ".jpg")  '先用 JPEG 类型存储一张 SVG 预览图片
-                Dim tmpfileStr As New StringBuilder(tmpfilepath)
+                previewPath = previewPath.Replace(".svg", ".jpg")  '先用 JPEG 类型存储一张 SVG 预览图片
+                Dim tmpfileStr As New StringBuilder(previewPath)
                 nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tmpfileStr, dpiIndex)
             End If
             ' nRes here replaces the preview's result, so the status line reports only the
             ' main save.
             nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, drawingImageIndex, fileStr, dpiIndex)
-            If Not System.IO.File.Exists(tmpfilepath) Then
+            If Not System.IO.File.Exists(previewPath) Then
                 textL398Status.Text = filepath + ", result = " + nRes.ToString()
                 Return
             End If
 
             ' FromFile keeps the file locked until Dispose, so the preview image is released
             ' straight after drawing.
-            Dim picker As Image = System.Drawing.Image.FromFile(tmpfilepath)
+            Dim previewImage As Image = System.Drawing.Image.FromFile(previewPath)
             Dim drawGraphics As Graphics = Graphics.FromHwnd(panelDrawArea.Handle)
             Dim scalingFactor As Integer = panelDrawArea.Width
             ' The image is scaled to the panel width with its aspect ratio kept. For a 500 px
             ' wide panel and a 1180x620 image, newHeight = CInt(500*620/1180) = 263.
-            Dim newHeight As Integer = CInt(scalingFactor * picker.Height / picker.Width)
-            ' Centres the image vertically: with a panel height of 400 and newHeight 263, oftY
+            Dim newHeight As Integer = CInt(scalingFactor * previewImage.Height / previewImage.Width)
+            ' Centres the image vertically: with a panel height of 400 and newHeight 263, offsetY
             ' = 137 >> 1 = 68. The offset goes negative when the scaled image is taller than
             ' the panel.
-            Dim oftY As Integer = (panelDrawArea.Height - newHeight) >> 1
-            drawGraphics.DrawImage(picker, 0, oftY, scalingFactor, newHeight)
-            picker.Dispose()
+            Dim offsetY As Integer = (panelDrawArea.Height - newHeight) >> 1
+            drawGraphics.DrawImage(previewImage, 0, offsetY, scalingFactor, newHeight)
+            previewImage.Dispose()
             drawGraphics.Dispose()
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE Then
             nRes = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, drawingImageIndex, fileStr, dpiIndex)
@@ -228,19 +228,19 @@ Partial Public Class MainWnd
             End If
         End If
 
-        Dim tmpWidth As Integer = 107
-        Dim tmpHeight As Integer = 150
+        Dim fpWidth As Integer = 107
+        Dim fpHeight As Integer = 150
         ' Centres the 107x150 fingerprint area in the 1180x620 device area: x0 = 1073 >> 1 =
         ' 536, y0 = 470 >> 1 = 235.
-        Dim x0 As Integer = (deviceSize.Width - tmpWidth) >> 1  '设置指纹图片显示在 PP-L1000 签名板上刚好位于屏幕中央
-        Dim y0 As Integer = (deviceSize.Height - tmpHeight) >> 1
+        Dim x0 As Integer = (deviceSize.Width - fpWidth) >> 1  '设置指纹图片显示在 PP-L1000 签名板上刚好位于屏幕中央
+        Dim y0 As Integer = (deviceSize.Height - fpHeight) >> 1
 
         '调用直接 Windows 屏幕刷新指纹图片到 PP-L1000 签名板
-        Dim ntmp As Integer = ImportDll.PPL1000_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, m_L1000SignWndForm.Handle, x0, y0, tmpWidth, tmpHeight)
+        Dim fpResult As Integer = ImportDll.PPL1000_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, m_L1000SignWndForm.Handle, x0, y0, fpWidth, fpHeight)
         ' Any result other than 0 or -14 stops setup, positive values included. -14 lets setup
         ' continue but skips the callback and threshold below.
-        If ntmp <> 0 AndAlso ntmp <> -14 Then   ' < 0 是一种错误代码，如果对跟踪板设置图片到屏幕上，提示功能不支持 if < 0 then is a error
-            Dim message As String = "PPL1000_SetDisplayedFPImageAt(), error = " & ntmp.ToString()
+        If fpResult <> 0 AndAlso fpResult <> -14 Then   ' < 0 是一种错误代码，如果对跟踪板设置图片到屏幕上，提示功能不支持 if < 0 then is a error
+            Dim message As String = "PPL1000_SetDisplayedFPImageAt(), error = " & fpResult.ToString()
             MessageBox.Show(message, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
@@ -252,7 +252,7 @@ Partial Public Class MainWnd
         EnableL1000Btn(True)
         panelDrawArea.BackColor = Color.White  '查验 PPL1000_SetDisplayedImageAt(), error = -14 时，应用此背景
 
-        If ntmp = -14 Then
+        If fpResult = -14 Then
             textL398Status.Text = "No Finger Print Feature !"
         Else
             ' The delegate is kept in a field so it stays reachable for as long as the form

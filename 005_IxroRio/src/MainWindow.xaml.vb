@@ -241,17 +241,17 @@ Public Partial Class MainWindow
     End Sub
 
     Private Sub PenIDL398Btn_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
-        Dim penID As UInteger = 0
+        Dim penIdLen As UInteger = 0
         Dim sbPenID As System.Text.StringBuilder = New System.Text.StringBuilder(32)
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
             ' 32 is the capacity given to sbPenID and must match the StringBuilder size above.
-            PPL398_GetHWPenID(DEVICE_TYPE_ID.PPL398_DEVICE, sbPenID, 32, penID)
+            PPL398_GetHWPenID(DEVICE_TYPE_ID.PPL398_DEVICE, sbPenID, 32, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            PPL500_GetHWPenID(DEVICE_TYPE_ID.PPL500_DEVICE, sbPenID, 32, penID)
+            PPL500_GetHWPenID(DEVICE_TYPE_ID.PPL500_DEVICE, sbPenID, 32, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            PPL501F_GetHWPenID(DEVICE_TYPE_ID.PPL501F_DEVICE, sbPenID, 32, penID)
+            PPL501F_GetHWPenID(DEVICE_TYPE_ID.PPL501F_DEVICE, sbPenID, 32, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            PPL401F_GetHWPenID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPenID, 32, penID)
+            PPL401F_GetHWPenID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPenID, 32, penIdLen)
         End If
         Me.textL398Status.Text = sbPenID.ToString()
     End Sub
@@ -652,40 +652,40 @@ Public Partial Class MainWindow
     End Sub
 
     Private Sub SetClipL398Btn_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
-        Dim nLeft As UInteger = 0
-        Dim nTop As UInteger = 0
+        Dim nHorMargin As UInteger = 0
+        Dim nVerMargin As UInteger = 0
 
         If textClipX.Text <> "" Then
             ' The TextChanged handlers leave only digits here, and an empty box means 0. A
             ' digit string above UInteger.MaxValue makes Convert.ToUInt32 throw
             ' OverflowException.
-            nLeft = Convert.ToUInt32(textClipX.Text)
+            nHorMargin = Convert.ToUInt32(textClipX.Text)
         End If
         If textClipY.Text <> "" Then
-            nTop = Convert.ToUInt32(textClipY.Text)
+            nVerMargin = Convert.ToUInt32(textClipY.Text)
         End If
         ' Always 1, so every Set Clip call turns centred clipping on with the given left/top.
-        Dim bSaveImage As Integer = Convert.ToInt32(True)
+        Dim bClipBlank As Integer = Convert.ToInt32(True)
 
         Dim nRet As Integer = 0
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            nRet = PPL398_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPL398_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPNature_DEVICE) Then
-            nRet = PPNature_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPNature_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            nRet = PPL500_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPL500_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            nRet = PPL501F_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPL501F_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
-            nRet = PPW300_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPW300_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE) Then
-            nRet = PPL1000_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPL1000_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE) Then
-            nRet = PPLC700_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPLC700_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE) Then
-            nRet = PPE640_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPE640_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            nRet = PPL401F_SetSaveCenterImageClip(Me.m_deviceID, bSaveImage, nLeft, nTop)
+            nRet = PPL401F_SetSaveCenterImageClip(Me.m_deviceID, bClipBlank, nHorMargin, nVerMargin)
         End If
         textL398Status.Text = nRet.ToString()
     End Sub
@@ -1858,8 +1858,8 @@ Public Partial Class MainWindow
         ' The decoder reads the text box, not strBuf. Base64 that was edited or pasted into
         ' textBoxfile is what gets decoded, and strBuf only gates the call and is freed
         ' afterwards.
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPL398_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPL398_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         ' Image formats end here, after the file has been written.
         If (nFormat <> 6) Then
             PPL398_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -1918,8 +1918,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPNature_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPNature_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPNature_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -1974,8 +1974,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPL500_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPL500_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPL500_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2030,8 +2030,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPL501F_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPL501F_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPL501F_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2086,8 +2086,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPW300_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPW300_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPW300_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2143,8 +2143,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPL1000_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPL1000_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPL1000_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2200,8 +2200,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPLC700_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPLC700_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPLC700_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2256,8 +2256,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPE640_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPE640_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPE640_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2313,8 +2313,8 @@ Public Partial Class MainWindow
             End If
         End If
         Dim sbFilePath As System.Text.StringBuilder = New System.Text.StringBuilder(saveFileDialog.FileName)
-        Dim sbBas64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
-        PPL401F_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBas64String, sbFilePath)
+        Dim sbBase64String As System.Text.StringBuilder = New System.Text.StringBuilder(textBoxfile.Text)
+        PPL401F_Base64Decode(m_deviceID, Convert.ToUInt32(nFormat), sbBase64String, sbFilePath)
         If (nFormat <> 6) Then
             PPL401F_PacketsBase64EncodeFree(m_deviceID, strBuf)
             strBuf = IntPtr.Zero
@@ -2358,16 +2358,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2414,16 +2414,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2464,16 +2464,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2514,16 +2514,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2564,16 +2564,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2614,16 +2614,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2664,16 +2664,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2713,16 +2713,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2762,16 +2762,16 @@ Public Partial Class MainWindow
                     textL398Status.Text = "Device Connection : Failed"
                 End If
             Case 2
-                Dim pSignatureData As tagPPAXIS
-                PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device X Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 3
-                Dim pSignatureData As tagPPAXIS
-                PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, pSignatureData)
+                Dim axisRange As tagPPAXIS
+                PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
-                sbInfo.AppendFormat("Device Y Range : {0} - {1}", pSignatureData.axMin, pSignatureData.axMax)
+                sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
             Case 4
                 Dim Pressure As IntPtr
@@ -2918,34 +2918,34 @@ Public Partial Class MainWindow
     ''' L1000 it also shows the saved image as the DrawRegion background.
     ''' </summary>
     Private Sub SaveDrawingImage()
-        Dim uSeleImage As UInteger = Me.combL398Image.SelectedIndex
-        Dim strSufixName As String = ".bmp"
-        Select Case uSeleImage
+        Dim uImageFormat As UInteger = Me.combL398Image.SelectedIndex
+        Dim strSuffix As String = ".bmp"
+        Select Case uImageFormat
             Case 0
-                strSufixName = ".bmp"
+                strSuffix = ".bmp"
             Case 1
-                strSufixName = ".jpg"
+                strSuffix = ".jpg"
             Case 2
-                strSufixName = ".png"
+                strSuffix = ".png"
             Case 3
-                strSufixName = ".gif"
+                strSuffix = ".gif"
             Case 4
-                strSufixName = ".tiff"
+                strSuffix = ".tiff"
             Case 5
-                strSufixName = ".pdf"
+                strSuffix = ".pdf"
             Case 6
-                strSufixName = ".svg"
+                strSuffix = ".svg"
         End Select
         ' Turns the combo index into the SDK image format code, skipping 6. Together with the
         ' +1 below: BMP 0->1, JPG 1->2, PNG 2->3, GIF 3->4, TIFF 4->5, PDF 5->7, SVG 6->8.
         ' Adding an item to combL398Image means updating this mapping and the suffix list
         ' above.
-        If (5 <= uSeleImage) Then
-            uSeleImage = uSeleImage + 1
+        If (5 <= uImageFormat) Then
+            uImageFormat = uImageFormat + 1
         End If
         ' Saved in Documents under a per-second timestamp, so two saves in the same second
         ' share a path.
-        Dim strFileName As String = DateTime.Now.ToString("yyyyMMddHHmmss") + strSufixName
+        Dim strFileName As String = DateTime.Now.ToString("yyyyMMddHHmmss") + strSuffix
         Dim strFullPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
         ' Personal is the user's Documents folder.
         strFullPath = strFullPath + "\" + strFileName
@@ -2955,34 +2955,34 @@ Public Partial Class MainWindow
         Dim nDPI As Integer = comboBox_dpi.SelectedIndex
         Dim strDPI As String = comboBox_dpi.SelectedItem.ToString()
         Dim nRet As Integer = 0
-        uSeleImage = uSeleImage + 1
+        uImageFormat = uImageFormat + 1
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            nRet = PPL398_SaveDrawingImage(DEVICE_TYPE_ID.PPL398_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPL398_SaveDrawingImage(DEVICE_TYPE_ID.PPL398_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPNature_DEVICE) Then
-            nRet = PPNature_SaveDrawingImage(DEVICE_TYPE_ID.PPNature_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPNature_SaveDrawingImage(DEVICE_TYPE_ID.PPNature_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            nRet = PPL500_SaveDrawingImage(DEVICE_TYPE_ID.PPL500_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPL500_SaveDrawingImage(DEVICE_TYPE_ID.PPL500_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            nRet = PPL501F_SaveDrawingImage(DEVICE_TYPE_ID.PPL501F_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPL501F_SaveDrawingImage(DEVICE_TYPE_ID.PPL501F_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
-            nRet = PPW300_SaveDrawingImage(DEVICE_TYPE_ID.PPW300_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPW300_SaveDrawingImage(DEVICE_TYPE_ID.PPW300_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE) Then
             Dim filePath As String = strFullPath
             ' WPF's BitmapImage cannot decode PDF or SVG. For those two formats a JPG (format
             ' 2) is first written next to the requested file, and the preview below loads that
             ' JPG. For every other format, filePath is the requested file itself.
-            If (uSeleImage = 7) Then
+            If (uImageFormat = 7) Then
                 filePath = filePath.Replace(".pdf", ".jpg")
                 Dim sbFullPath As System.Text.StringBuilder = New System.Text.StringBuilder(filePath)
                 nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbFullPath, nDPI)
-            ElseIf (uSeleImage = 8) Then
+            ElseIf (uImageFormat = 8) Then
                 filePath = filePath.Replace(".svg", ".jpg")
                 Dim sbFullPath As System.Text.StringBuilder = New System.Text.StringBuilder(filePath)
                 nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbFullPath, nDPI)
             End If
             ' Always writes the requested format to sbImagePath, after any JPG companion has
             ' been written.
-            nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, uImageFormat, sbImagePath, nDPI)
             If Not File.Exists(filePath) Then
                 textL398Status.Text = strFullPath + ", result = " + nRet.ToString()
                 Return
@@ -2994,11 +2994,11 @@ Public Partial Class MainWindow
             imageBrush.Stretch = Stretch.Uniform
             Me.DrawRegion.Background = imageBrush
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE) Then
-            nRet = PPLC700_SaveDrawingImage(DEVICE_TYPE_ID.PPLC700_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPLC700_SaveDrawingImage(DEVICE_TYPE_ID.PPLC700_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE) Then
-            nRet = PPE640_SaveDrawingImage(DEVICE_TYPE_ID.PPE640_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPE640_SaveDrawingImage(DEVICE_TYPE_ID.PPE640_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            nRet = PPL401F_SaveDrawingImage(DEVICE_TYPE_ID.PPL401F_DEVICE, uSeleImage, sbImagePath, nDPI)
+            nRet = PPL401F_SaveDrawingImage(DEVICE_TYPE_ID.PPL401F_DEVICE, uImageFormat, sbImagePath, nDPI)
         End If
         Thread.Sleep(100)
         ' The path in the status line is the requested file, even when a JPG companion was
@@ -3011,9 +3011,9 @@ Public Partial Class MainWindow
     ''' device.
     ''' </summary>
     Private Sub SetPenColor()
-        Dim podColor As UInteger = 0
-        Dim poggColor As UInteger = 0
-        Dim pobbColor As UInteger = 0
+        Dim uRed As UInteger = 0
+        Dim uGreen As UInteger = 0
+        Dim uBlue As UInteger = 0
         ' The Enable*Btn methods call Items.Clear on combL398Color, which raises
         ' SelectionChanged with nothing selected. This guard returns before any SDK call in
         ' that case.
@@ -3025,42 +3025,42 @@ Public Partial Class MainWindow
         ' (Black first in EnableL398Btn, Black at index 3 elsewhere) both work. Any text not
         ' matched below, including "Black", gives 0,0,0.
         If (strItem.CompareTo("Red") = 0) Then
-            podColor = 255
+            uRed = 255
         ElseIf (strItem.CompareTo("Green") = 0) Then
-            poggColor = 255
+            uGreen = 255
         ElseIf (strItem.CompareTo("Blue") = 0) Then
-            pobbColor = 255
+            uBlue = 255
         ElseIf (strItem.CompareTo("Yellow") = 0) Then
-            podColor = 255
-            poggColor = 255
+            uRed = 255
+            uGreen = 255
         ElseIf (strItem.CompareTo("White") = 0) Then
-            podColor = 255
-            poggColor = 255
-            pobbColor = 255
+            uRed = 255
+            uGreen = 255
+            uBlue = 255
         Else
-            podColor = 0
-            poggColor = 0
-            pobbColor = 0
+            uRed = 0
+            uGreen = 0
+            uBlue = 0
         End If
         Dim nRet As Integer = 0
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            nRet = PPL398_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPL398_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPNature_DEVICE) Then
-            nRet = PPNature_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPNature_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            nRet = PPL500_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPL500_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            nRet = PPL501F_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPL501F_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
-            nRet = PPW300_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPW300_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE) Then
-            nRet = PPL1000_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPL1000_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE) Then
-            nRet = PPLC700_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPLC700_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE) Then
-            nRet = PPE640_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPE640_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            nRet = PPL401F_SetPenColor(m_deviceID, podColor, poggColor, pobbColor)
+            nRet = PPL401F_SetPenColor(m_deviceID, uRed, uGreen, uBlue)
         End If
         textL398Status.Text = nRet.ToString()
     End Sub
