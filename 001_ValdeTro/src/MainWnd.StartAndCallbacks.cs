@@ -209,8 +209,8 @@ namespace ValdeTro
         /// </summary>
         private void CreateCallbacks()
         {
-            if (fun == null)
-                fun = new ImportDll.CallBackMyFun1(TelraRixStatusNotify);
+            if (_StatusCallback == null)
+                _StatusCallback = new ImportDll.SignatureStatusCallback(TelraRixStatusNotify);
             if (_RealDataCallback == null)
                 _RealDataCallback = new ImportDll.NOTIFYREALTIMESIGNDATA(RealTimeDataCallback);
         }
@@ -226,7 +226,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPL398_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPL398_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPL398_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableL398Btn(true);
@@ -257,7 +257,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPL500_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableL398Btn(true);
@@ -283,7 +283,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableL501FBtn(true);
@@ -298,7 +298,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPW300_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableBtn(true);
@@ -346,7 +346,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback);
             // The first 20 fingerprint feature points are captured.
             ImportDll.PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, 20);
         }
@@ -360,7 +360,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPLC700_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableBtn(true);
@@ -375,7 +375,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPE640_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableBtn(true);
@@ -401,7 +401,7 @@ namespace ValdeTro
                 return;
             }
             CreateCallbacks();
-            ImportDll.PPL401F_SignatureStatusCallback(m_deviceID, fun);
+            ImportDll.PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback);
             ImportDll.PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback);
 
             EnableL401FBtn(true);
@@ -419,7 +419,7 @@ namespace ValdeTro
             // The pad calls from its own thread; the work is done on the UI thread.
             if (InvokeRequired)
             {
-                BeginInvoke(new ImportDll.CallBackMyFun1(TelraRixStatusNotify), nVal);
+                BeginInvoke(new ImportDll.SignatureStatusCallback(TelraRixStatusNotify), nVal);
                 return;
             }
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)

@@ -97,7 +97,7 @@ namespace ValdeTro
         /// the native side may call it. Otherwise the garbage collector can collect it and a later
         /// callback fails.
         /// </summary>
-        private ImportDll.CallBackMyFun1 fun = null;
+        private ImportDll.SignatureStatusCallback _StatusCallback = null;
         /// <summary>
         /// The same lifetime rule applies to this real-time data callback. Replacing or nulling the
         /// field while the device can still call it drops the only reference.

@@ -342,7 +342,7 @@ namespace VelreRix
         /// <param name="wParam"></param>
         /// <param name="lParam"></param>
         [UnmanagedFunctionPointer(CallingConvention.Cdecl)]
-        public delegate void CallBackMyFun1(int lParam);
+        public delegate void SignatureStatusCallback(int lParam);
 
         /// <summary>
         /// Native signature for the live-ink callbacks passed to the RealTimeSignatureDataCallback
@@ -811,10 +811,10 @@ namespace VelreRix
         /// 代理签名设备的SignatureStatusCallback
         /// </summary>
         /// <param name="deviceID"></param>
-        /// <param name="myFun"></param>
+        /// <param name="pfnStatusCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL398_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPL398_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPL398_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的Clear
@@ -1176,10 +1176,10 @@ namespace VelreRix
         /// 代理签名设备的SignatureStatusCallback
         /// </summary>
         /// <param name="deviceID"></param>
-        /// <param name="myFun"></param>
+        /// <param name="pfnStatusCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL500_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPL500_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPL500_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的Clear
@@ -1602,10 +1602,10 @@ namespace VelreRix
         /// 设置代理签名设备(无硬件设备时)的状态回调
         /// </summary>
         /// <param name="deviceID"></param>
-        /// <param name="myFun"></param>
+        /// <param name="pfnStatusCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL501F_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPL501F_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPL501F_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的GetHWPenID
@@ -2002,10 +2002,10 @@ namespace VelreRix
         /// 代理签名设备的SignatureStatusCallback
         /// </summary>
         /// <param name="deviceID"></param>
-        /// <param name="myFun"></param>
+        /// <param name="pfnStatusCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPW300_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPW300_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPW300_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的RealTimeSignatureDataCallback
@@ -2310,10 +2310,10 @@ namespace VelreRix
         /// 代理签名设备的SignatureStatusCallback
         /// </summary>
         /// <param name="deviceID"></param>
-        /// <param name="myFun"></param>
+        /// <param name="pfnStatusCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL1000_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPL1000_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPL1000_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的InitialDevice
@@ -2503,7 +2503,7 @@ namespace VelreRix
         /// 注册签名状态回调函数,用于指定应答的回调信息(无硬件设备时:激活代理设备,并由软驱完成签名),设置代理签名设备(无硬件设备时)的状态回调
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPLC700_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPLC700_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPLC700_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 通知代理设备,指定回调函数来实时返回点数据,动态指定回调函数以实现实时返回点数据服务
@@ -2698,7 +2698,7 @@ namespace VelreRix
         /// 注册签名状态回调函数,用于指定应答的回调信息(无硬件设备时:激活代理设备,并由软驱完成签名),设置代理签名设备(无硬件设备时)的状态回调
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPE640_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPE640_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPE640_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 通知代理设备,指定回调函数来实时返回点数据,动态指定回调函数以实现实时返回点数据服务
@@ -2840,7 +2840,7 @@ namespace VelreRix
         /// 代理签名设备的SignatureStatusCallback
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL401F_SignatureStatusCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern int PPL401F_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, CallBackMyFun1 myFun);
+        public static extern int PPL401F_SignatureStatusCallback(DEVICE_TYPE_ID deviceID, SignatureStatusCallback pfnStatusCallback);
 
         /// <summary>
         /// 代理签名设备的GetHWPenID

@@ -23,7 +23,7 @@ namespace VelreRix
         private const int L1000_SCREEN_WIDTH = 1280;
         private const int L1000_SCREEN_HEIGHT = 800;
         private bool m_bShow = false;
-        private ImportDll.CallBackMyFun1 fun;  //刷新状态函数
+        private ImportDll.SignatureStatusCallback _StatusCallback;  //刷新状态函数
         private ImportDll.NOTIFYREALTIMESIGNDATA _RealDataCallback;
         private L1000SignWnd g_L1000SignWnd = null;
         private Brush m_brushOriginalDrawRegionBackground;
@@ -615,8 +615,8 @@ namespace VelreRix
             // the window does. The native side keeps only a function pointer, and the garbage
             // collector cannot see that reference. Each init reuses the same instance when it
             // already exists.
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
             // This is the same lifetime rule as the status delegate. The real-time delegate must
             // outlive every registration made with it.
@@ -626,7 +626,7 @@ namespace VelreRix
             // The callbacks are registered against m_deviceID, which must already equal the model
             // being initialised. The combo selection guarantees this because the dispatch in
             // L398InitBtn_Click is keyed on the same field.
-            ImportDll.PPL398_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPL398_SignatureStatusCallback(m_deviceID, this._StatusCallback);
             ImportDll.PPL398_RealTimeSignatureDataCallback(m_deviceID, this._RealDataCallback);
             this.EnableL398Btn(true);
         }
@@ -642,10 +642,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
             
-            ImportDll.PPL500_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPL500_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;
@@ -684,10 +684,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);                
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
-            ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;
@@ -708,10 +708,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
-            ImportDll.PPW300_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPW300_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;
@@ -775,9 +775,9 @@ namespace VelreRix
                  return;
             }
 
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
-            ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, this.fun);
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
+            ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, this._StatusCallback);
             // This capture threshold is sent only on the L1000 path.
             int nThresholdValue = 20;
             ImportDll.PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, nThresholdValue);
@@ -791,10 +791,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
-            ImportDll.PPLC700_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPLC700_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;
@@ -812,10 +812,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
-            ImportDll.PPE640_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPE640_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;
@@ -850,10 +850,10 @@ namespace VelreRix
                 System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            if (this.fun == null)
-                this.fun = TelraRixStatusNotify;
+            if (this._StatusCallback == null)
+                this._StatusCallback = TelraRixStatusNotify;
 
-            ImportDll.PPL401F_SignatureStatusCallback(m_deviceID, this.fun);
+            ImportDll.PPL401F_SignatureStatusCallback(m_deviceID, this._StatusCallback);
 
             if (this._RealDataCallback == null)
                 this._RealDataCallback = RealTimeDataCallback;

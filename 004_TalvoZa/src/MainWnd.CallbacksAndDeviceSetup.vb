@@ -614,8 +614,8 @@ Partial Public Class MainWnd
         ' The delegate is kept in a field so it stays reachable while the native library may still
         ' call it. A delegate held only in a local could be garbage collected under the native
         ' side. It is created once and reused on every later initialisation.
-        If fun Is Nothing Then
-            fun = New ImportDll.CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New ImportDll.SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
 
         ' This callback delegate is kept alive for the same reason, and it is shared by every
@@ -624,7 +624,7 @@ Partial Public Class MainWnd
             _RealDataCallback = New ImportDll.NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
 
-        x = ImportDll.PPL500_SignatureStatusCallback(m_deviceID, fun)
+        x = ImportDll.PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
         x = ImportDll.PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         Me.m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE
         ' The timer runs every 50 ms.
@@ -670,15 +670,15 @@ Partial Public Class MainWnd
             Return
         End If
 
-        If fun Is Nothing Then
-            fun = New ImportDll.CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New ImportDll.SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
 
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New ImportDll.NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
 
-        Dim x As Int32 = ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, fun)
+        Dim x As Int32 = ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
         x = ImportDll.PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         Me.m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE
         Me.Timer1.Interval = 50

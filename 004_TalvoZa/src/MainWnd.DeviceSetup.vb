@@ -194,14 +194,14 @@ Partial Public Class MainWnd
         End If
         ' The delegates are created once and reused by every model's init. Later inits register
         ' the same instances.
-        If fun Is Nothing Then
-            fun = New CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
         Dim nret As Integer
-        nret = PPW300_SignatureStatusCallback(m_deviceID, fun)
+        nret = PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nret = PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE
 
@@ -220,14 +220,14 @@ Partial Public Class MainWnd
             MessageBox.Show(" No Device！", "TalvoZa", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        If fun Is Nothing Then
-            fun = New CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
         Dim nret As Integer
-        nret = PPLC700_SignatureStatusCallback(m_deviceID, fun)
+        nret = PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nret = PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE
 
@@ -246,14 +246,14 @@ Partial Public Class MainWnd
             MessageBox.Show(" No Device！", "TalvoZa", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        If fun Is Nothing Then
-            fun = New CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
         Dim nret As Integer
-        nret = PPE640_SignatureStatusCallback(m_deviceID, fun)
+        nret = PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nret = PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE
 
@@ -299,13 +299,13 @@ Partial Public Class MainWnd
             Return
         End If
 
-        If fun Is Nothing Then
-            fun = New CallBackMyFun1(AddressOf TelraRixStatusNotify)
+        If _StatusCallback Is Nothing Then
+            _StatusCallback = New SignatureStatusCallback(AddressOf TelraRixStatusNotify)
         End If
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
-        iRet = PPL401F_SignatureStatusCallback(m_deviceID, fun)
+        iRet = PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
         iRet = PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE
 

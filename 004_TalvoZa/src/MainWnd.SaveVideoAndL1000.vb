@@ -257,11 +257,11 @@ Partial Public Class MainWnd
         Else
             ' The delegate is kept in a field so it stays reachable for as long as the form
             ' lives while native code holds the callback.
-            If fun Is Nothing Then
-                fun = AddressOf TelraRixStatusNotify  '为状态改变回调函数设置一个函数实例。用于接收签名状态更新。
+            If _StatusCallback Is Nothing Then
+                _StatusCallback = AddressOf TelraRixStatusNotify  '为状态改变回调函数设置一个函数实例。用于接收签名状态更新。
             End If
 
-            Dim ret As Integer = ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, fun)
+            Dim ret As Integer = ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
             Dim threshold As Integer = 20             '先录入前 20 个指纹特征点，录入行为。
             ret = ImportDll.PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, threshold)

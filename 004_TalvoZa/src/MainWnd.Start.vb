@@ -184,8 +184,8 @@ Partial Public Class MainWnd
 		' Both delegates are created once and kept in fields, so starting the pad again reuses
 		' the same instances and they stay referenced for the form's lifetime while the device
 		' can still call them.
-		If Me.fun Is Nothing Then
-			Me.fun = AddressOf TelraRixStatusNotify
+		If Me._StatusCallback Is Nothing Then
+			Me._StatusCallback = AddressOf TelraRixStatusNotify
 		End If
 		If Me._RealDataCallback Is Nothing Then
 			Me._RealDataCallback = AddressOf RealTimeDataCallback
@@ -193,7 +193,7 @@ Partial Public Class MainWnd
 
 
 		' Register Sign Status Notification Function
-		Dim nRet As Integer = ImportDll.PPL398_SignatureStatusCallback(Me.m_deviceID, Me.fun)
+		Dim nRet As Integer = ImportDll.PPL398_SignatureStatusCallback(Me.m_deviceID, Me._StatusCallback)
 
 		' Register Real Time Sign Data Retrieve Notification Function
 		nRet = ImportDll.PPL398_RealTimeSignatureDataCallback(Me.m_deviceID, _RealDataCallback)

@@ -18,7 +18,7 @@ Partial Public Class MainWnd
     ''' </summary>
     Private m_clrOriginalDrawAreaBackColor As System.Drawing.Color
 
-    Dim fun As ImportDll.CallBackMyFun1
+    Dim _StatusCallback As ImportDll.SignatureStatusCallback
 
     Private _RealDataCallback As ImportDll.NOTIFYREALTIMESIGNDATA
 

@@ -62,11 +62,11 @@ Public Class ImportDll
     ''' code.
     ''' </summary>
     <UnmanagedFunctionPointer(CallingConvention.Cdecl)>
-    Public Delegate Sub CallBackMyFun1(ByVal lParam As Integer)
+    Public Delegate Sub SignatureStatusCallback(ByVal lParam As Integer)
 
     ''' <summary>
     ''' UIntPtr is pointer-sized, so wParam and lParam are 4 bytes in a 32-bit process and 8 in a
-    ''' 64-bit one. CallBackMyFun1's Integer stays 4 bytes either way.
+    ''' 64-bit one. SignatureStatusCallback's Integer stays 4 bytes either way.
     ''' </summary>
     <UnmanagedFunctionPointer(CallingConvention.Cdecl)>
     Public Delegate Sub NOTIFYREALTIMESIGNDATA(ByVal wParam As UIntPtr, ByVal lParam As UIntPtr)
@@ -320,11 +320,11 @@ Public Class ImportDll
     End Function
 
     ''' <summary>
-    ''' This registers a CallBackMyFun1 with the DLL. The same delegate instance must stay
+    ''' This registers a SignatureStatusCallback with the DLL. The same delegate instance must stay
     ''' referenced while this registration is in place.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL398_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPL398_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
 
@@ -500,7 +500,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL500_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPL500_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
 
@@ -697,7 +697,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL501F_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPL501F_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
     ''' <summary>
@@ -886,7 +886,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPW300_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPW300_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
     ''' <summary>
@@ -1046,7 +1046,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL1000_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPL1000_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
 #End Region
@@ -1163,7 +1163,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPLC700_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPLC700_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
     ''' <summary>
@@ -1286,7 +1286,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPE640_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPE640_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
     ''' <summary>
@@ -1422,7 +1422,7 @@ Public Class ImportDll
     ''' The delegate passed here must stay referenced while the DLL may call it.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Unicode, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL401F_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal myFun As ImportDll.CallBackMyFun1) As Integer
+    Public Shared Function PPL401F_SignatureStatusCallback(ByVal deviceID As DEVICE_TYPE_ID, ByVal pfnStatusCallback As ImportDll.SignatureStatusCallback) As Integer
     End Function
 
     ''' <summary>

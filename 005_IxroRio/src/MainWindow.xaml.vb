@@ -28,9 +28,9 @@ Public Partial Class MainWindow
     ''' garbage collected. Every init method reuses the same instance and only creates it when
     ''' it is Nothing.
     ''' </summary>
-    Dim fun As CallBackMyFun1 = Nothing
+    Dim _StatusCallback As SignatureStatusCallback = Nothing
     ''' <summary>
-    ''' Held for the same reason as fun: the real-time callback must stay reachable for as long
+    ''' Held for the same reason as _StatusCallback: the real-time callback must stay reachable for as long
     ''' as any device has it registered.
     ''' </summary>
     Dim _RealDataCallback As NOTIFYREALTIMESIGNDATA = Nothing
@@ -797,13 +797,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPL398_SignatureStatusCallback(m_deviceID, fun)
+        Dim nRet As Integer = PPL398_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nRet = PPL398_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -1381,13 +1381,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPL500_SignatureStatusCallback(m_deviceID, fun)
+        Dim nRet As Integer = PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nRet = PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -1422,13 +1422,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        nRet = PPL501F_SignatureStatusCallback(m_deviceID, fun)
+        nRet = PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nRet = PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         ' Set again after the callbacks are registered.
         m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE
@@ -1451,13 +1451,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPW300_SignatureStatusCallback(m_deviceID, fun)
+        Dim nRet As Integer = PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nRet = PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE
 
@@ -1514,10 +1514,10 @@ Public Partial Class MainWindow
             textL398Status.Text = "No Finger Print Feature !"
 
         Else
-            If (fun Is Nothing) Then
-                fun = AddressOf TelraRixStatusNotify
+            If (_StatusCallback Is Nothing) Then
+                _StatusCallback = AddressOf TelraRixStatusNotify
             End If
-            nRet = PPL1000_SignatureStatusCallback(m_deviceID, fun)
+            nRet = PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
             ' The capture threshold is only set when the fingerprint path was accepted above.
             Dim nThreshold As Integer = 20
             nRet = PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, nThreshold)
@@ -1534,13 +1534,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPLC700_SignatureStatusCallback(m_deviceID, fun)
+        Dim nRet As Integer = PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
         nRet = PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE
@@ -1562,13 +1562,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPE640_SignatureStatusCallback(m_deviceID, fun)
+        Dim nRet As Integer = PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
         nRet = PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE
@@ -1603,13 +1603,13 @@ Public Partial Class MainWindow
             Return
         End If
 
-        If (fun Is Nothing) Then
-            fun = AddressOf TelraRixStatusNotify
+        If (_StatusCallback Is Nothing) Then
+            _StatusCallback = AddressOf TelraRixStatusNotify
         End If
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        nRet = PPL401F_SignatureStatusCallback(m_deviceID, fun)
+        nRet = PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
         nRet = PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE
 
