@@ -121,10 +121,10 @@ Partial Public Class MainWnd
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE Then
 			Me.UninitialL500Device()
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE Then
-			Dim nRet As Integer = ImportDll.PPL501F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
+			ImportDll.PPL501F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
 			Me.EnableL501FBtn(False)
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE Then
-			Dim nRet As Integer = ImportDll.PPW300_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
+			ImportDll.PPW300_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
 			Me.EnableBtn(False)
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE Then
 			' The L1000 signing window is closed and released before the device is
@@ -134,7 +134,7 @@ Partial Public Class MainWnd
 				Me.m_L1000SignWndForm = Nothing
 			End If
 
-			Dim nRet As Integer = ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
+			ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
 			Me.EnableL1000Btn(False)
 
 			' The panel is repainted and then given back the color saved at load, clearing
@@ -142,13 +142,13 @@ Partial Public Class MainWnd
 			Me.panelDrawArea.Refresh()
 			Me.panelDrawArea.BackColor = Me.m_clrOriginalDrawAreaBackColor
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE Then
-			Dim nRet As Integer = ImportDll.PPLC700_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
+			ImportDll.PPLC700_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
 			Me.EnableBtn(False)
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE Then
-			Dim nRet As Integer = ImportDll.PPE640_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
+			ImportDll.PPE640_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
 			Me.EnableBtn(False)
 		ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE Then
-			Dim nRet As Integer = ImportDll.PPL401F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
+			ImportDll.PPL401F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
 			Me.EnableL401FBtn(False)
 		End If
 		Me.m_bEnableSaveVideo = False

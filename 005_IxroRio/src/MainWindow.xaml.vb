@@ -403,11 +403,9 @@ Public Partial Class MainWindow
         End If
         Me.textL398Status.Text = nSize.ToString()
         combL398GetPoint.Items.Clear()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
         ' Fills the point combo with 0..nSize-1, so SelectedIndex equals the point index. When
         ' nSize is 0 the loop does not run and the combo stays empty.
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Me.combL398GetPoint.Items.Add(Convert.ToSingle(i))
         Next
         Me.combL398GetPoint.SelectedIndex = 0
@@ -1872,13 +1870,10 @@ Public Partial Class MainWindow
         ' box ends up empty.
         Dim nSize As Integer = PPL398_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPL398_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPL398_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPL398_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPL398_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
         textBoxfile.Text = sbPacket.ToString()
@@ -1928,13 +1923,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPNature_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPNature_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPNature_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPNature_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPNature_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
         textBoxfile.Text = sbPacket.ToString()
@@ -1984,13 +1976,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPL500_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPL500_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPL500_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPL500_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPL500_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
         textBoxfile.Text = sbPacket.ToString()
@@ -2040,13 +2029,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPL501F_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPL501F_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPL501F_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPL501F_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPL501F_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
         textBoxfile.Text = sbPacket.ToString()
@@ -2096,13 +2082,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPW300_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPW300_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPW300_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPW300_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPW300_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
 
@@ -2153,13 +2136,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPL1000_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPL1000_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPL1000_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPL1000_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPL1000_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
 
@@ -2210,13 +2190,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPLC700_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPLC700_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPLC700_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPLC700_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPLC700_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
 
@@ -2266,13 +2243,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPE640_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPE640_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPE640_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPE640_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPE640_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
 
@@ -2323,13 +2297,10 @@ Public Partial Class MainWindow
 
         Dim nSize As Integer = PPL401F_GetTotalDecodePacketsNumber(m_deviceID)
         Dim sbPacket As System.Text.StringBuilder = New System.Text.StringBuilder()
-        Dim i As Integer
-        Dim nSize2 As Integer = nSize - 1
-        For i = 0 To nSize2
+        For i As Integer = 0 To nSize - 1
             Dim nX As Integer = PPL401F_GetDecodePacketsData(m_deviceID, i, 1)
             Dim nY As Integer = PPL401F_GetDecodePacketsData(m_deviceID, i, 2)
-            Dim bEnd As Integer = Nothing
-            bEnd = PPL401F_GetDecodePacketsData(m_deviceID, i, 3)
+            Dim bEnd As Integer = PPL401F_GetDecodePacketsData(m_deviceID, i, 3)
             sbPacket.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, nX, nY, bEnd, vbCrLf)
         Next
 
