@@ -74,7 +74,7 @@ namespace SelfHostComponent
         {
             DebugWriter.DebugOff();
             #region Prepare interop between WPF and Winform
-            DebugWriter.WriteLog("App File Path = " + Assembly.GetExecutingAssembly().Location.ToString());
+            DebugWriter.WriteLog("App File Path = " + Assembly.GetExecutingAssembly().Location);
             DebugWriter.WriteLog("Window_Loaded...");
             IntPtr hWpfWindowHandle = new WindowInteropHelper(this).Handle;
             SignObjManager.SetWindowHandle(hWpfWindowHandle);
@@ -463,7 +463,7 @@ namespace SelfHostComponent
                 RegistryKey rk = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\Run", true);
                 if (bChecked)
                 {
-                    string exePath = System.Reflection.Assembly.GetExecutingAssembly().Location.ToString();
+                    string exePath = System.Reflection.Assembly.GetExecutingAssembly().Location;
                     string autoRunCommand = string.Empty;
                     if (exePath.Contains("_NA"))
                     {

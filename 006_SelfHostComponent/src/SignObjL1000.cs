@@ -423,10 +423,7 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            bool initialised = false;
-            DEVICE_TYPE_ID deviceid = (DEVICE_TYPE_ID)id;
-            initialised = PPL1000_InitialDevice(deviceid, hWnd, 0, 0, width, height);
-            return initialised;
+            return PPL1000_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
         }
 
         public override bool IsValid()
@@ -457,7 +454,7 @@ namespace SelfHostComponent
 
         public override int GetSize()
         {
-            return (int)PPL1000_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPL1000_DEVICE);
+            return PPL1000_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPL1000_DEVICE);
         }
 
         public override string GetPointer()
@@ -649,9 +646,9 @@ namespace SelfHostComponent
             if (width < 0 || height < 0)
                 return;
 
-            bool bClipBlank = Convert.ToBoolean(1);
+            bool bClipBlank = true;
             if (width == 0 && height == 0)
-                bClipBlank = Convert.ToBoolean(0);
+                bClipBlank = false;
             PPL1000_SetSaveCenterImageClip(DEVICE_TYPE_ID.PPL1000_DEVICE, Convert.ToInt32(bClipBlank), (uint)width, (uint)height);
         }
 

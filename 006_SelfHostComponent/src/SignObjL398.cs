@@ -112,9 +112,7 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            bool apiReturn;
-            apiReturn = PPL398_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
-            return apiReturn;
+            return PPL398_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
         }
 
         //判斷是否為L398

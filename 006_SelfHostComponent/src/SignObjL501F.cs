@@ -93,8 +93,7 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            Boolean status = PPL501F_InitialDevice((DEVICE_TYPE_ID)(id), hWnd, 0, 0, width, height);
-            return status;
+            return PPL501F_InitialDevice((DEVICE_TYPE_ID)(id), hWnd, 0, 0, width, height);
         }
 
         public override bool IsValid()

@@ -201,8 +201,7 @@ namespace SelfHostComponent
 
         public override int GetSize()
         {
-            int nTotalPackets = PPNature_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPNature_DEVICE);
-            return nTotalPackets;
+            return PPNature_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPNature_DEVICE);
         }
 
         /// <summary>
@@ -381,7 +380,7 @@ namespace SelfHostComponent
                 tagPPAXIS pOutput;
                 PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, type, out pOutput);
                 StringBuilder strDevice = new StringBuilder();
-                strDevice.AppendFormat("{0},{1}", (int)pOutput.axMin, (int)pOutput.axMax);
+                strDevice.AppendFormat("{0},{1}", pOutput.axMin, pOutput.axMax);
 
                 return strDevice.ToString();
             }

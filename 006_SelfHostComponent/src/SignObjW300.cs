@@ -117,16 +117,13 @@ namespace SelfHostComponent
 
         public override bool InitialDevice(int id, IntPtr hWnd, int width, int height)
         {
-            bool ret = false;
-            ret = PPW300_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
-
-            return ret;
+            return PPW300_InitialDevice((DEVICE_TYPE_ID)id, hWnd, 0, 0, width, height);
         }
 
         public override bool IsValid()
         {
             IntPtr ptr;
-            int i = PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, 1, out ptr);
+            PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, 1, out ptr);
 
             if (ptr.ToInt32() == 0)
             {
@@ -156,9 +153,7 @@ namespace SelfHostComponent
 
         public override int GetSize()
         {
-            int size = PPW300_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPW300_DEVICE);
-
-            return size;
+            return PPW300_GetTotalPacketsNumber(DEVICE_TYPE_ID.PPW300_DEVICE);
         }
 
         public override string GetPointer()
@@ -289,7 +284,7 @@ namespace SelfHostComponent
             if (type == 1)//IsConnected
             {
                 IntPtr ptr;
-                int i = PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
+                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
 
                 if (ptr.ToInt32() == 0)
                 {
@@ -321,7 +316,7 @@ namespace SelfHostComponent
             else if (type == 4)//GetPressure
             {
                 IntPtr ptr;
-                int i = PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
+                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
                 StringBuilder sb = new StringBuilder();
                 sb.AppendFormat("{0},{1}", 0, ptr.ToInt32());
                 result = sb.ToString();
@@ -329,19 +324,19 @@ namespace SelfHostComponent
             else if (type == 5)//GetDeviceName
             {
                 StringBuilder sb = new StringBuilder(256);
-                int i = PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
+                PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
                 result = sb.ToString();
             }
             else if (type == 6)//GetPhysicalWidth
             {
                 StringBuilder sb = new StringBuilder(256);
-                int i = PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
+                PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
                 result = sb.ToString();
             }
             else if (type == 7)//GetVendorInfo
             {
                 IntPtr ptr;
-                int i = PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
+                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
                 StringBuilder sb = new StringBuilder();
                 int num = ptr.ToInt32();
                 int high = num >> 16 & 0xffff;
@@ -353,7 +348,7 @@ namespace SelfHostComponent
             {
                 IntPtr nValue;
                 int nIndex = -1;
-                int ret = PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out nValue);
+                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out nValue);
                 PPW300_Clear(DEVICE_TYPE_ID.PPW300_DEVICE);
                 result = nValue.ToString();
             }
