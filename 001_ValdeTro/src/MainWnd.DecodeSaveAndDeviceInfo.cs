@@ -21,7 +21,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -105,7 +105,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -172,7 +172,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -240,7 +240,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -426,12 +426,11 @@ namespace ValdeTro
             
             StringBuilder sb = new StringBuilder(myDocumentsPath + @"\" + strImageName);
 
-            // rDpi is the combo index, not the DPI text; dpi holds the text and is not used.
+            // dpiindex is the combo index, not the DPI text; dpi holds the text and is not used.
             // SelectedIndex of -1 would throw on the Items lookup.
             int dpiindex = comboBox_dpi.SelectedIndex;
             string dpi = comboBox_dpi.Items[dpiindex].ToString();
 
-            int rDpi = dpiindex;
             int saveResult = 0;
 
             // Second shift from the zero based combo index to the one based format codes. Example:
@@ -439,23 +438,23 @@ namespace ValdeTro
             imageType += 1;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                saveResult = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                saveResult = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                saveResult = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                saveResult = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                saveResult = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
@@ -467,18 +466,18 @@ namespace ValdeTro
                 {
                     strSaveFileJPG = strSaveFileJPG.Replace(".pdf", ".jpg");
                     StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
-                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, jpgPath, rDpi);
+                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, jpgPath, dpiindex);
                 }
                 else if(imageType == 8)
                 {
                     strSaveFileJPG = strSaveFileJPG.Replace(".svg", ".jpg");
                     StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
-                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, (uint)2, jpgPath, rDpi);
+                    saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, jpgPath, dpiindex);
                 }
 
                 // This call writes the format the user picked and overwrites saveResult, so the
                 // status shows this result, not the result of the JPG preview write.
-                saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, imageType, sb, dpiindex);
 
                 // Image.FromFile keeps the file locked until Dispose. When the library wrote no file
                 // at that path, only the status is shown.
@@ -507,15 +506,15 @@ namespace ValdeTro
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                saveResult = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                saveResult = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, imageType, sb, dpiindex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                saveResult = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, imageType, sb, rDpi);
+                saveResult = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, imageType, sb, dpiindex);
             }
 
 

@@ -953,7 +953,7 @@ namespace ValdeTro
             Int32 fpsIndex = FPSCB.SelectedIndex;
             // The first entry means 1 fps, and each following entry adds one. No selection gives
             // fps 0.
-            int fps = (int)(fpsIndex + 1);
+            int fps = fpsIndex + 1;
 
             Int32 iReturn = 0;
             // The library expects 1-based format numbers: mp4 becomes 1 and wmv becomes 2. The

@@ -83,7 +83,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -149,7 +149,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -215,7 +215,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -281,7 +281,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();
@@ -347,7 +347,7 @@ namespace ValdeTro
             if (strBuf == IntPtr.Zero)
                 return;
 
-            if (textBoxfile.Text.ToString() == "")
+            if (textBoxfile.Text == "")
                 return;
 
             SaveFileDialog saveDlg = new SaveFileDialog();

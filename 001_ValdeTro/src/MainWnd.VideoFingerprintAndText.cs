@@ -127,7 +127,7 @@ namespace ValdeTro
                     if (textList.ActualLength > 0) //at least there is one text to send
                     {
                         ImportDll.PPL401F_Clear(m_deviceID);
-                        ImportDll.PPL401F_SendTextToDevice(m_deviceID, ref textList, 255, (int)0, (int)0);
+                        ImportDll.PPL401F_SendTextToDevice(m_deviceID, ref textList, 255, 0, 0);
                         // The sent list is kept so the dialog opens with it preselected next time.
                         m_displayTextListOnDevice = textList;
                     }

@@ -1772,7 +1772,7 @@ namespace VelreRix
                 ImportDll.PPL401F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, penId, 32, ref idLen);
             }
 
-            this.textL398Status.Text = ((StringBuilder)penId).ToString();
+            this.textL398Status.Text = penId.ToString();
         }
 
         private void VersionL398Btn_Click(object sender, RoutedEventArgs e)
@@ -1795,7 +1795,7 @@ namespace VelreRix
                 ImportDll.PPL401F_GetHWVersionID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, csVersion);
             }
 
-            this.textL398Status.Text = ((StringBuilder)csVersion).ToString();
+            this.textL398Status.Text = csVersion.ToString();
         }
 
         private void ShowVerL398Btn_Click(object sender, RoutedEventArgs e)
@@ -2076,7 +2076,6 @@ namespace VelreRix
             int sel = comboBox_dpi.SelectedIndex;
             ComboBoxItem cb = (ComboBoxItem)comboBox_dpi.SelectedItem;
             String strdpi = cb.Content.ToString();
-            int cur_dpi = sel;
 
             int ret = 0; //返回结果
 
@@ -2085,25 +2084,25 @@ namespace VelreRix
             format = format + 1; //传参时的值为原值＋1
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPL398_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, format, fileName, sel);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPNature_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, format, fileName, sel);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPL500_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, format, fileName, sel);
 
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPL501F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, format, fileName, sel);
 
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPW300_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, format, fileName, sel);
 
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
@@ -2115,7 +2114,7 @@ namespace VelreRix
                 {
                     sFileTemp = sFileTemp.Replace(".pdf", ".jpg");
                     StringBuilder tempNameBuilder = new StringBuilder(sFileTemp);
-                    ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, cur_dpi);
+                    ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, sel);
                     
                 }else if (format == 8)
                 {
@@ -2123,11 +2122,11 @@ namespace VelreRix
                     // raster file to load.
                     sFileTemp = sFileTemp.Replace(".svg", ".jpg");
                     StringBuilder tempNameBuilder = new StringBuilder(sFileTemp);
-                    ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, cur_dpi);
+                    ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, sel);
                 }
                 // This writes the file in the format the user chose. The return value replaces any
                 // result from the JPG side copy, so only this call's result is shown.
-                ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, fileName, sel);
                 if (!File.Exists(sFileTemp))
                 {
                     this.textL398Status.Text = sSaveFileName + ", result : " + ret;
@@ -2143,13 +2142,13 @@ namespace VelreRix
                 this.DrawRegion.Background = imgBrush;
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPLC700_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, format, fileName, sel);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPE640_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, format, fileName, sel);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, format, fileName, cur_dpi);
+                ret = ImportDll.PPL401F_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, format, fileName, sel);
             }
             
             // This gives the SDK a short pause before the status line reports the path.
@@ -2332,8 +2331,7 @@ namespace VelreRix
             strBuf = ImportDll.PPNature_PacketsBase64Encode(m_deviceID, format);
             // This copies the native Base64 text into the output box. strBuf stays allocated so
             // that a later Decode can release it.
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         /// <summary>
@@ -2350,8 +2348,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPL398_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         /// <summary>
@@ -2368,8 +2365,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPL500_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         /// <summary>
@@ -2386,8 +2382,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPL501F_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         /// <summary>
@@ -2404,8 +2399,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPW300_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         private void EncodeL1000Data()
@@ -2419,8 +2413,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPL1000_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         private void EncodeLC700Data()
@@ -2434,8 +2427,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPLC700_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         private void EncodeE640Data()
@@ -2449,8 +2441,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPE640_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
 
         private void EncodeL401FData()
@@ -2464,8 +2455,7 @@ namespace VelreRix
             }
 
             strBuf = ImportDll.PPL401F_PacketsBase64Encode(m_deviceID, format);
-            string csString = Marshal.PtrToStringAnsi(strBuf);
-            this.textBoxfile.Text = csString;
+            this.textBoxfile.Text = Marshal.PtrToStringAnsi(strBuf);
         }
         /// <summary>
         /// 数据转换
@@ -2520,7 +2510,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2609,7 +2599,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2685,7 +2675,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2761,7 +2751,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2837,7 +2827,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2910,7 +2900,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -2983,7 +2973,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -3056,7 +3046,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
@@ -3129,7 +3119,7 @@ namespace VelreRix
                 return;
             }
 
-            if (this.textBoxfile.Text.ToString() == "")
+            if (this.textBoxfile.Text == "")
             {
                 return;
             }
