@@ -429,7 +429,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr lpOutput;
-            PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, 1, out lpOutput);
+            PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, HW_GET_STATUS, out lpOutput);
             if (lpOutput.ToInt32() == 0)
             {
                 return true;
@@ -574,7 +574,7 @@ namespace SelfHostComponent
 
         public override string GetDeviceInfo(int type)
         {
-            if (type == 1)
+            if (type == HW_GET_STATUS)
             {
                 IntPtr retPointer;
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, type, out retPointer);
@@ -584,7 +584,7 @@ namespace SelfHostComponent
                 }
                 return "false";
             }
-            if (type == 2)
+            if (type == HW_GET_AXIS_X)
             {
                 tagPPAXIS ret;
                 PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, type, out ret);
@@ -592,7 +592,7 @@ namespace SelfHostComponent
                 str.AppendFormat("{0},{1}", ret.axMin, ret.axMax);
                 return str.ToString();
             }
-            else if (type == 3)
+            else if (type == HW_GET_AXIS_Y)
             {
                 tagPPAXIS ret;
                 PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, type, out ret);
@@ -600,7 +600,7 @@ namespace SelfHostComponent
                 str.AppendFormat("{0},{1}", ret.axMin, ret.axMax);
                 return str.ToString();
             }
-            else if (type == 4)
+            else if (type == HW_GET_PRESSURE)
             {
                 IntPtr ret;
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, type, out ret);
@@ -608,19 +608,19 @@ namespace SelfHostComponent
                 str.AppendFormat("{0},{1}", 0, ret.ToInt32());
                 return str.ToString();
             }
-            else if (type == 5)
+            else if (type == HW_GET_VENDOR)
             {
                 StringBuilder str = new StringBuilder(256);
                 PPL1000_getDeviceInfoString(DEVICE_TYPE_ID.PPL1000_DEVICE, type, str);
                 return str.ToString();
             }
-            else if (type == 6)
+            else if (type == HW_GET_PRODUCT)
             {
                 StringBuilder str = new StringBuilder(256);
                 PPL1000_getDeviceInfoString(DEVICE_TYPE_ID.PPL1000_DEVICE, type, str);
                 return str.ToString();
             }
-            else if (type == 7)
+            else if (type == HW_GET_DRV_VER)
             {
                 IntPtr ret;
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, type, out ret);
@@ -713,11 +713,11 @@ namespace SelfHostComponent
 
         public override string PadID()
         {
-            StringBuilder sbuffer = new StringBuilder(11);
+            StringBuilder sbuffer = new StringBuilder(PPL1000_SIGN_API_PAD_ID_LENGTH + 1);
             PPL1000_GetHWPadID(DEVICE_TYPE_ID.PPL1000_DEVICE, sbuffer);
 
             string padID = sbuffer.ToString();
-            return padID.Length > 10 ? padID.Substring(0, 10) : padID;
+            return padID.Length > PPL1000_SIGN_API_PAD_ID_LENGTH ? padID.Substring(0, PPL1000_SIGN_API_PAD_ID_LENGTH) : padID;
         }
 
         public override int GetDeviceConfirmOrCancelKeyStatus()

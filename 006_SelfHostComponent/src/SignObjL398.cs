@@ -119,7 +119,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr pMem;
-            PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, 1, out pMem);
+            PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, HW_GET_STATUS, out pMem);
 
             if (pMem.ToInt32() == 0)
                 return true;
@@ -308,7 +308,7 @@ namespace SelfHostComponent
 
         public override string GetDeviceInfo(int type)
         {
-            if (type == 1)
+            if (type == HW_GET_STATUS)
             {
                 IntPtr pMem;
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);
@@ -319,7 +319,7 @@ namespace SelfHostComponent
                     return "false";
             }
 
-            else if (type == 2)
+            else if (type == HW_GET_AXIS_X)
             {
                 tagPPAXIS pMem;
                 PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);
@@ -328,7 +328,7 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 3)
+            else if (type == HW_GET_AXIS_Y)
             {
                 tagPPAXIS pMem;
                 PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);
@@ -337,7 +337,7 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 4)
+            else if (type == HW_GET_PRESSURE)
             {
                 IntPtr pMem;
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);
@@ -346,21 +346,21 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 5)
+            else if (type == HW_GET_VENDOR)
             {
                 StringBuilder pMem = new StringBuilder(256);
                 PPL398_getDeviceInfoString(DEVICE_TYPE_ID.PPL398_DEVICE, type, pMem);
                 return pMem.ToString();
             }
 
-            else if (type == 6)
+            else if (type == HW_GET_PRODUCT)
             {
                 StringBuilder pMem = new StringBuilder(256);
                 PPL398_getDeviceInfoString(DEVICE_TYPE_ID.PPL398_DEVICE, type, pMem);
                 return pMem.ToString();
             }
 
-            else if (type == 7)
+            else if (type == HW_GET_DRV_VER)
             {
                 IntPtr pMem;
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, type, out pMem);

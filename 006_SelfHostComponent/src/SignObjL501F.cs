@@ -99,7 +99,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr lpOutput = new IntPtr();
-            PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, 1, out lpOutput);
+            PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, HW_GET_STATUS, out lpOutput);
 
             if (lpOutput.ToInt32() == 0)
             {
@@ -291,7 +291,7 @@ namespace SelfHostComponent
 
         public override string GetDeviceInfo(int type)
         {
-            if (type == 1)
+            if (type == HW_GET_STATUS)
             {
                 IntPtr lpOutput = new IntPtr();
                 PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, type, out lpOutput);
@@ -304,7 +304,7 @@ namespace SelfHostComponent
                     return "false";
             }
             else
-                if (type == 2)
+                if (type == HW_GET_AXIS_X)
                 {
                     tagPPAXIS lpOutput = new tagPPAXIS();
                     PPL501F_getDeviceInfoPPAXIS((DEVICE_TYPE_ID)0, type, out lpOutput);
@@ -313,7 +313,7 @@ namespace SelfHostComponent
                     return sb.ToString();
                 }
                 else
-                    if (type == 3)
+                    if (type == HW_GET_AXIS_Y)
                     {
                         tagPPAXIS lpOutput = new tagPPAXIS();
                         PPL501F_getDeviceInfoPPAXIS((DEVICE_TYPE_ID)0, type, out lpOutput);
@@ -323,7 +323,7 @@ namespace SelfHostComponent
                         return sb.ToString();
                     }
                     else
-                        if (type == 4)
+                        if (type == HW_GET_PRESSURE)
                         {
                             IntPtr lpOutput = new IntPtr();
                             PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, type, out lpOutput);
@@ -333,21 +333,21 @@ namespace SelfHostComponent
                             return sb.ToString();
                         }
                         else
-                            if (type == 5)
+                            if (type == HW_GET_VENDOR)
                             {
                                 StringBuilder lpOutput = new StringBuilder(256);
                                 PPL501F_getDeviceInfoString((DEVICE_TYPE_ID)0, type, lpOutput);
                                 return lpOutput.ToString();
                             }
                             else
-                                if (type == 6)
+                                if (type == HW_GET_PRODUCT)
                                 {
                                     StringBuilder lpOutput = new StringBuilder(256);
                                     PPL501F_getDeviceInfoString((DEVICE_TYPE_ID)0, type, lpOutput);
                                     return lpOutput.ToString();
                                 }
                                 else
-                                    if (type == 7)
+                                    if (type == HW_GET_DRV_VER)
                                     {
                                         IntPtr lpOutput = new IntPtr();
                                         PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, type, out lpOutput);
@@ -445,22 +445,22 @@ namespace SelfHostComponent
         {
             StringBuilder version = new StringBuilder(256);
             PPL501F_GetHWVersionID((DEVICE_TYPE_ID)(0), version);
-            return version.ToString().Substring(0, Math.Min(8, version.Length));
+            return version.ToString().Substring(0, Math.Min(PPL501F_SIGN_API_VERSION_LENGTH, version.Length));
         }
 
         public override string PenID()
         {
             uint penIDLen = 0;
-            StringBuilder buffer = new StringBuilder(10);
-            PPL501F_GetHWPenID((DEVICE_TYPE_ID)(0), buffer, 10, ref penIDLen);
+            StringBuilder buffer = new StringBuilder(PPL501F_SIGN_API_ID_BUFFER_LENGTH);
+            PPL501F_GetHWPenID((DEVICE_TYPE_ID)(0), buffer, PPL501F_SIGN_API_ID_BUFFER_LENGTH, ref penIDLen);
             return buffer.ToString();
         }
 
         public override string PadID()
         {
-            StringBuilder buffer = new StringBuilder(11);
+            StringBuilder buffer = new StringBuilder(PPL501F_SIGN_API_PAD_ID_LENGTH + 1);
             PPL501F_GetHWPadID((DEVICE_TYPE_ID)(0), buffer);
-            return buffer.ToString().Substring(0, Math.Min(10, buffer.Length));
+            return buffer.ToString().Substring(0, Math.Min(PPL501F_SIGN_API_PAD_ID_LENGTH, buffer.Length));
         }
 
         public override int GetDeviceConfirmOrCancelKeyStatus()

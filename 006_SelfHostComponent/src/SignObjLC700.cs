@@ -110,7 +110,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr pMem;
-            PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, 1, out pMem);
+            PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, HW_GET_STATUS, out pMem);
 
             if(pMem.ToInt32() == 0)
                 return true;
@@ -251,7 +251,7 @@ namespace SelfHostComponent
 
         public override string GetDeviceInfo(int type)
         {
-            if (type == 1)
+            if (type == HW_GET_STATUS)
             {
                 IntPtr pMem;
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
@@ -262,7 +262,7 @@ namespace SelfHostComponent
                     return "false";
             }
 
-            else if (type == 2)
+            else if (type == HW_GET_AXIS_X)
             {
                 tagPPAXIS pMem;
                 PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
@@ -271,7 +271,7 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 3)
+            else if (type == HW_GET_AXIS_Y)
             {
                 tagPPAXIS pMem;
                 PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
@@ -280,7 +280,7 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 4)
+            else if (type == HW_GET_PRESSURE)
             {
                 IntPtr pMem;
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
@@ -289,21 +289,21 @@ namespace SelfHostComponent
                 return pMemStrBuilder.ToString();
             }
 
-            else if (type == 5)
+            else if (type == HW_GET_VENDOR)
             {
                 StringBuilder pMem = new StringBuilder(256);
                 PPLC700_getDeviceInfoString(DEVICE_TYPE_ID.PPLC700_DEVICE, type, pMem);
                 return pMem.ToString();
             }
 
-            else if (type == 6)
+            else if (type == HW_GET_PRODUCT)
             {
                 StringBuilder pMem = new StringBuilder(256);
                 PPLC700_getDeviceInfoString(DEVICE_TYPE_ID.PPLC700_DEVICE, type, pMem);
                 return pMem.ToString();
             }
 
-            else if (type == 7)
+            else if (type == HW_GET_DRV_VER)
             {
                 IntPtr pMem;
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, type, out pMem);
@@ -396,10 +396,10 @@ namespace SelfHostComponent
 
         public override string PadID()
         {
-            StringBuilder buf = new StringBuilder(11);
+            StringBuilder buf = new StringBuilder(PPLC700_SIGN_API_PAD_ID_LENGTH + 1);
             PPLC700_GetHWPadID(DEVICE_TYPE_ID.PPLC700_DEVICE, buf);
             //Padid後面有為\x00
-            return buf.ToString(0, Math.Min(10, buf.Length));
+            return buf.ToString(0, Math.Min(PPLC700_SIGN_API_PAD_ID_LENGTH, buf.Length));
         }
 
         public override int GetDeviceConfirmOrCancelKeyStatus()

@@ -178,7 +178,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr pOutput;
-            PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, 1, out pOutput);  // 查詢電子簽名板是否有接常
+            PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, HW_GET_STATUS, out pOutput);  // 查詢電子簽名板是否有接常
             if (pOutput.ToInt32() == 0)
                 return true;
             return false;
@@ -352,7 +352,7 @@ namespace SelfHostComponent
 
         public override String GetDeviceInfo(int type)
         {
-            if (type == 1)
+            if (type == HW_GET_STATUS)
             {
                 //查詢電子簽名板是否有接常
                 IntPtr pOutput;
@@ -362,7 +362,7 @@ namespace SelfHostComponent
                 else
                     return "false";
             }
-            else if (type == 2)
+            else if (type == HW_GET_AXIS_X)
             {
                 //查詢電子簽名板工作區域
                 tagPPAXIS pOutput;
@@ -374,7 +374,7 @@ namespace SelfHostComponent
 
                 return strDevice.ToString();
             }
-            else if (type == 3)
+            else if (type == HW_GET_AXIS_Y)
             {
                 //查詢電子簽名板壓力軸感應區域
                 tagPPAXIS pOutput;
@@ -384,7 +384,7 @@ namespace SelfHostComponent
 
                 return strDevice.ToString();
             }
-            else if (type == 4)
+            else if (type == HW_GET_PRESSURE)
             {
                 //查詢電子簽名板解析度
                 IntPtr pOutput;
@@ -394,7 +394,7 @@ namespace SelfHostComponent
 
                 return strDevice.ToString();
             }
-            else if (type == 5)
+            else if (type == HW_GET_VENDOR)
             {
                 //查詢電子簽名板製造商
                 StringBuilder lpOutput = new StringBuilder(256);
@@ -402,14 +402,14 @@ namespace SelfHostComponent
 
                 return lpOutput.ToString();
             }
-            else if (type == 6)
+            else if (type == HW_GET_PRODUCT)
             {
                 StringBuilder lpOutput = new StringBuilder(256);
                 PPNature_getDeviceInfoString(DEVICE_TYPE_ID.PPNature_DEVICE, type, lpOutput);
 
                 return lpOutput.ToString();
             }
-            else if (type == 7)
+            else if (type == HW_GET_DRV_VER)
             {
                 //查詢電子簽名板韌體版本
                 IntPtr pOutput;

@@ -123,7 +123,7 @@ namespace SelfHostComponent
         public override bool IsValid()
         {
             IntPtr ptr;
-            PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, 1, out ptr);
+            PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, HW_GET_STATUS, out ptr);
 
             if (ptr.ToInt32() == 0)
             {
@@ -281,7 +281,7 @@ namespace SelfHostComponent
         {
             string result = null;
 
-            if (type == 1)//IsConnected
+            if (type == HW_GET_STATUS)//IsConnected
             {
                 IntPtr ptr;
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
@@ -295,7 +295,7 @@ namespace SelfHostComponent
                     result = "false";
                 }
             }
-            else if (type == 2)//GetAxisX
+            else if (type == HW_GET_AXIS_X)//GetAxisX
             {
                 tagPPAXIS axis;
                 PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, type, out axis);
@@ -304,7 +304,7 @@ namespace SelfHostComponent
                 sb.AppendFormat("{0},{1}", axis.axMin, axis.axMax);
                 result = sb.ToString();
             }
-            else if (type == 3)//GetAxisY
+            else if (type == HW_GET_AXIS_Y)//GetAxisY
             {
                 tagPPAXIS axis;
                 PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, type, out axis);
@@ -313,7 +313,7 @@ namespace SelfHostComponent
                 sb.AppendFormat("{0},{1}", axis.axMin, axis.axMax);
                 result = sb.ToString();
             }
-            else if (type == 4)//GetPressure
+            else if (type == HW_GET_PRESSURE)//GetPressure
             {
                 IntPtr ptr;
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
@@ -321,19 +321,19 @@ namespace SelfHostComponent
                 sb.AppendFormat("{0},{1}", 0, ptr.ToInt32());
                 result = sb.ToString();
             }
-            else if (type == 5)//GetDeviceName
+            else if (type == HW_GET_VENDOR)//GetDeviceName
             {
                 StringBuilder sb = new StringBuilder(256);
                 PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
                 result = sb.ToString();
             }
-            else if (type == 6)//GetPhysicalWidth
+            else if (type == HW_GET_PRODUCT)//GetPhysicalWidth
             {
                 StringBuilder sb = new StringBuilder(256);
                 PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, type, sb);
                 result = sb.ToString();
             }
-            else if (type == 7)//GetVendorInfo
+            else if (type == HW_GET_DRV_VER)//GetVendorInfo
             {
                 IntPtr ptr;
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, type, out ptr);
