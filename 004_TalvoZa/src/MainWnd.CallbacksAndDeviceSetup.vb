@@ -18,23 +18,23 @@ Partial Public Class MainWnd
     Private Sub TelraRixStatusNotify(ByVal nVal As Integer)
         If m_deviceID = ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE Then
             Select Case (nVal)
-                Case 0
+                Case ImportDll.W300_HOTKEY.W300_CLEAN_KEY_CLICK
                     Me.textL398Status.Text = "Sign Canceled ! Clearing data, please wait..."
                     ' This repaints the cancel message before the clear call runs.
                     Application.DoEvents()
                     ImportDll.PPW300_Clear(m_deviceID)
                     Me.textL398Status.Text = "You may start signing again !"
                     Exit Select
-                Case 4
+                Case ImportDll.W300_HOTKEY.W300_EXTRA_KEY_CLICK
                     Me.textL398Status.Text = "Extra Key Clicked !"
                     Exit Select
-                Case 1
+                Case ImportDll.W300_HOTKEY.W300_LEFT_KEY_CLICK
                     Me.textL398Status.Text = "Left Key Clicked !"
                     Exit Select
-                Case 2
+                Case ImportDll.W300_HOTKEY.W300_MIDDLE_KEY_CLICK
                     Me.textL398Status.Text = "Middle Key Clicked !"
                     Exit Select
-                Case 3
+                Case ImportDll.W300_HOTKEY.W300_RIGHT_KEY_CLICK
                     Me.textL398Status.Text = "Right Key Clicked !"
                     Exit Select
                 ' Unknown W300 codes are ignored. m_strRealTimeData is still reset below.

@@ -611,7 +611,7 @@ Partial Public Class MainWnd
 	Private Sub GetL398DeviceInfo()
 		Dim nInfoId As Integer = Me.combL398DevInfo.SelectedIndex + 1
 		Select Case (nInfoId)
-			Case 1
+			Case ImportDll.HW_GET_STATUS
 				Dim infoValue As IntPtr
 				' For code 1, a returned value of 0 means the pad is connected. Any other value is
 				' reported as failed.
@@ -621,37 +621,37 @@ Partial Public Class MainWnd
 				Else
 					Me.textL398Status.Text = "Device Connection : Failed"
 				End If
-			Case 2
+			Case ImportDll.HW_GET_AXIS_X
 				Dim vppAXIS As ImportDll.tagPPAXIS
 				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, vppAXIS)
 				Dim sb As New StringBuilder
 				sb.AppendFormat("Device X Range : {0} - {1}", vppAXIS.axMin, vppAXIS.axMax)
 				Me.textL398Status.Text = sb.ToString
-			Case 3
+			Case ImportDll.HW_GET_AXIS_Y
 				Dim vppAXIS As ImportDll.tagPPAXIS
 				' Codes 2 and 3 fill the same axis structure, for X and Y respectively.
 				ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, vppAXIS)
 				Dim sb As New StringBuilder
 				sb.AppendFormat("Device Y Range : {0} - {1}", vppAXIS.axMin, vppAXIS.axMax)
 				Me.textL398Status.Text = sb.ToString
-			Case 4
+			Case ImportDll.HW_GET_PRESSURE
 				Dim infoValue As IntPtr
 				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
 				Dim sb As New StringBuilder
 				' The pressure range always starts at 0. The SDK returns only the upper bound.
 				sb.AppendFormat("Device Pressure Range : {0} - {1}", 0, infoValue.ToInt32)
 				Me.textL398Status.Text = sb.ToString
-			Case 5
+			Case ImportDll.HW_GET_VENDOR
 				' The MAX_PATH capacity is the room the SDK gets to write the vendor or name
 				' string.
 				Dim stringbuf As New StringBuilder(MAX_PATH)
 				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, stringbuf)
 				Me.textL398Status.Text = "Device Vendor: " & stringbuf.ToString
-			Case 6
+			Case ImportDll.HW_GET_PRODUCT
 				Dim stringbuf As New StringBuilder(MAX_PATH)
 				ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, stringbuf)
 				Me.textL398Status.Text = "Device Name: " & stringbuf.ToString
-			Case 7
+			Case ImportDll.HW_GET_DRV_VER
 				Dim infoValue As IntPtr
 				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
 				Dim sb As New StringBuilder

@@ -16,7 +16,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ' The model constant is passed here rather than m_deviceID, so this query always
                 ' goes to the Nature model whatever m_deviceID holds.
@@ -28,19 +28,19 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -48,17 +48,17 @@ Partial Public Class MainWnd
                 ' 0.
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 ' The builder's capacity, MAX_PATH, sets the size of the buffer handed to the
                 ' native call for the string.
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPNature_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPNature_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -83,7 +83,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -91,33 +91,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -137,7 +137,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -145,33 +145,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -191,7 +191,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -199,33 +199,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPW300_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPW300_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -245,7 +245,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -253,33 +253,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -299,7 +299,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -307,33 +307,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -353,7 +353,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -361,33 +361,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
@@ -407,7 +407,7 @@ Partial Public Class MainWnd
         nInfoId = combL398DevInfo.SelectedIndex + 1
 
         Select Case nInfoId
-            Case 1
+            Case ImportDll.HW_GET_STATUS
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, pInfoValue)
                 If pInfoValue.ToInt32() = 0 Then
@@ -415,33 +415,33 @@ Partial Public Class MainWnd
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case ImportDll.HW_GET_AXIS_X
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device X Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 3
+            Case ImportDll.HW_GET_AXIS_Y
                 Dim axInfo As New ImportDll.tagPPAXIS
                 ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, axInfo)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Y Range : {0} - {1}", axInfo.axMin, axInfo.axMax)
                 textL398Status.Text = infoStr.ToString()
-            Case 4
+            Case ImportDll.HW_GET_PRESSURE
                 Dim pInfoValue As System.IntPtr
                 ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, pInfoValue)
                 Dim infoStr As New System.Text.StringBuilder
                 infoStr.AppendFormat("Device Pressure Range : {0} - {1}", 0, pInfoValue.ToInt32())
                 textL398Status.Text = infoStr.ToString()
-            Case 5
+            Case ImportDll.HW_GET_VENDOR
                 Dim venStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, venStr)
                 textL398Status.Text = "Device Vendor: " + venStr.ToString()
-            Case 6
+            Case ImportDll.HW_GET_PRODUCT
                 Dim devNameStr As New System.Text.StringBuilder(MAX_PATH)
                 ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, devNameStr)
                 textL398Status.Text = "Device Name: " + devNameStr.ToString()
-            Case 7
+            Case ImportDll.HW_GET_DRV_VER
                 Dim pValue As System.IntPtr
                 ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder

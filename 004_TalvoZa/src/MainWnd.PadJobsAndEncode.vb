@@ -233,28 +233,28 @@ Partial Public Class MainWnd
 
         ' At most 10 characters are shown. A shorter ID is shown whole, and no matching device
         ' leaves the status empty.
-        textL398Status.Text = sbuf.ToString(0, Math.Min(10, sbuf.Length))
+        textL398Status.Text = sbuf.ToString(0, Math.Min(PPL398_SIGN_API_PAD_ID_LENGTH, sbuf.Length))
 
     End Sub
 
     Private Sub PenIDL398Btn_Click(sender As Object, e As EventArgs) Handles PenIDL398Btn.Click
 
         Dim penIdLen As UInteger = 0UI
-        ' The capacity 32 must match the 32UI size passed to GetHWPenID below. penIdLen receives the
-        ' length the device reports.
-        Dim sbuf As StringBuilder = New StringBuilder(32)
+        ' The capacity must match the size passed to GetHWPenID below, so both use
+        ' PPL398_SIGN_API_ID_BUFFER_LENGTH (32). penIdLen receives the length the device reports.
+        Dim sbuf As StringBuilder = New StringBuilder(PPL398_SIGN_API_ID_BUFFER_LENGTH)
 
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
-            PPL398_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
+            PPL398_GetHWPenID(m_deviceID, sbuf, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            PPL500_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
+            PPL500_GetHWPenID(m_deviceID, sbuf, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            PPL501F_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
+            PPL501F_GetHWPenID(m_deviceID, sbuf, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            PPL401F_GetHWPenID(m_deviceID, sbuf, 32UI, penIdLen)
+            PPL401F_GetHWPenID(m_deviceID, sbuf, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
 
         End If
 

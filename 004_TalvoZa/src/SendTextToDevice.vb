@@ -68,8 +68,8 @@ Public Class SendTextToDevice
                 ' btnConfirm_Click. The item order in EnsureAlignComboItems must match AlignType's
                 ' 0, 1, 2.
                 Dim alignValue As Integer = CInt(m_currentDisplayStrList.Items(i).Align)
-                If alignValue < 0 OrElse alignValue > 2 Then
-                    alignValue = 0
+                If alignValue < ImportDll.AlignType.ALIGN_LEFT OrElse alignValue > ImportDll.AlignType.ALIGN_RIGHT Then
+                    alignValue = ImportDll.AlignType.ALIGN_LEFT
                 End If
                 cb.SelectedIndex = alignValue
             End If

@@ -237,21 +237,21 @@ Public Partial Class MainWindow
             PPL401F_GetHWPadID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPadID)
         End If
         ' At most 10 characters are shown, and a shorter pad ID is shown whole.
-        Me.textL398Status.Text = sbPadID.ToString(0, Math.Min(10, sbPadID.Length))
+        Me.textL398Status.Text = sbPadID.ToString(0, Math.Min(PPL398_SIGN_API_PAD_ID_LENGTH, sbPadID.Length))
     End Sub
 
     Private Sub PenIDL398Btn_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
         Dim penIdLen As UInteger = 0
-        Dim sbPenID As System.Text.StringBuilder = New System.Text.StringBuilder(32)
+        Dim sbPenID As System.Text.StringBuilder = New System.Text.StringBuilder(PPL398_SIGN_API_ID_BUFFER_LENGTH)
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
             ' 32 is the capacity given to sbPenID and must match the StringBuilder size above.
-            PPL398_GetHWPenID(DEVICE_TYPE_ID.PPL398_DEVICE, sbPenID, 32, penIdLen)
+            PPL398_GetHWPenID(DEVICE_TYPE_ID.PPL398_DEVICE, sbPenID, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
-            PPL500_GetHWPenID(DEVICE_TYPE_ID.PPL500_DEVICE, sbPenID, 32, penIdLen)
+            PPL500_GetHWPenID(DEVICE_TYPE_ID.PPL500_DEVICE, sbPenID, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
-            PPL501F_GetHWPenID(DEVICE_TYPE_ID.PPL501F_DEVICE, sbPenID, 32, penIdLen)
+            PPL501F_GetHWPenID(DEVICE_TYPE_ID.PPL501F_DEVICE, sbPenID, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
-            PPL401F_GetHWPenID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPenID, 32, penIdLen)
+            PPL401F_GetHWPenID(DEVICE_TYPE_ID.PPL401F_DEVICE, sbPenID, PPL398_SIGN_API_ID_BUFFER_LENGTH, penIdLen)
         End If
         Me.textL398Status.Text = sbPenID.ToString()
     End Sub
@@ -830,18 +830,18 @@ Public Partial Class MainWindow
     Private Sub TelraRixStatusNotify(ByVal nVal As Integer)
         If (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
             Select Case nVal
-                Case 0
+                Case W300_HOTKEY.W300_CLEAN_KEY_CLICK
                     Me.textL398Status.Text = "Sign Canceled ! Clearing data, please wait..."
                     System.Windows.Forms.Application.DoEvents()
                     PPW300_Clear(m_deviceID)
                     Me.textL398Status.Text = "You may start signing again !"
-                Case 4
+                Case W300_HOTKEY.W300_EXTRA_KEY_CLICK
                     Me.textL398Status.Text = "Extra Key Clicked !"
-                Case 1
+                Case W300_HOTKEY.W300_LEFT_KEY_CLICK
                     Me.textL398Status.Text = "Left Key Clicked !"
-                Case 2
+                Case W300_HOTKEY.W300_MIDDLE_KEY_CLICK
                     Me.textL398Status.Text = "Middle Key Clicked !"
-                Case 3
+                Case W300_HOTKEY.W300_RIGHT_KEY_CLICK
                     Me.textL398Status.Text = "Right Key Clicked !"
             End Select
             m_strRealTimeData = ""
@@ -2318,7 +2318,7 @@ Public Partial Class MainWindow
         ' pressure, vendor, name, version.
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, pStatus)
                 ' A connection value of 0 means connected. Any other value is reported as
@@ -2328,19 +2328,19 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPL398_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
@@ -2348,16 +2348,16 @@ Public Partial Class MainWindow
                 ' returns.
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 ' MAX_PATH (260) is the buffer capacity offered to the SDK for the string.
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL398_getDeviceInfoString(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL398_getDeviceInfoString(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2376,7 +2376,7 @@ Public Partial Class MainWindow
     Private Sub GetNatureDeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2384,33 +2384,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPNature_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPNature_getDeviceInfoString(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPNature_getDeviceInfoString(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2426,7 +2426,7 @@ Public Partial Class MainWindow
     Private Sub GetL500DeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2434,33 +2434,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPL500_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL500_getDeviceInfoString(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL500_getDeviceInfoString(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2476,7 +2476,7 @@ Public Partial Class MainWindow
     Private Sub GetL501FDeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPL501F_getDeviceInfo(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2484,33 +2484,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPL501F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPL501F_getDeviceInfo(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL501F_getDeviceInfoString(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL501F_getDeviceInfoString(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPL501F_getDeviceInfo(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2526,7 +2526,7 @@ Public Partial Class MainWindow
     Private Sub GetW300DeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2534,33 +2534,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPW300_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2576,7 +2576,7 @@ Public Partial Class MainWindow
     Private Sub GetL1000DeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2584,33 +2584,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPL1000_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL1000_getDeviceInfoString(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL1000_getDeviceInfoString(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2626,7 +2626,7 @@ Public Partial Class MainWindow
     Private Sub GetLC700DeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2634,33 +2634,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPLC700_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPLC700_getDeviceInfoString(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPLC700_getDeviceInfoString(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2675,7 +2675,7 @@ Public Partial Class MainWindow
     Private Sub GetE640DeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPE640_getDeviceInfo(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2683,33 +2683,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPE640_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPE640_getDeviceInfo(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPE640_getDeviceInfoString(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPE640_getDeviceInfoString(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPE640_getDeviceInfo(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
@@ -2724,7 +2724,7 @@ Public Partial Class MainWindow
     Private Sub GetL401FDeviceInfo()
         Dim nInfo As Integer = Me.combL398DevInfo.SelectedIndex + 1
         Select Case nInfo
-            Case 1
+            Case HW_GET_STATUS
                 Dim pStatus As IntPtr
                 PPL401F_getDeviceInfo(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, pStatus)
                 If (pStatus.ToInt32() = 0) Then
@@ -2732,33 +2732,33 @@ Public Partial Class MainWindow
                 Else
                     textL398Status.Text = "Device Connection : Failed"
                 End If
-            Case 2
+            Case HW_GET_AXIS_X
                 Dim axisRange As tagPPAXIS
                 PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device X Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 3
+            Case HW_GET_AXIS_Y
                 Dim axisRange As tagPPAXIS
                 PPL401F_getDeviceInfoPPAXIS(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, axisRange)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Y Range : {0} - {1}", axisRange.axMin, axisRange.axMax)
                 textL398Status.Text = sbInfo.ToString()
-            Case 4
+            Case HW_GET_PRESSURE
                 Dim Pressure As IntPtr
                 PPL401F_getDeviceInfo(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, Pressure)
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("Device Pressure Range : {0} - {1}", 0, Pressure.ToInt32())
                 textL398Status.Text = sbInfo.ToString()
-            Case 5
+            Case HW_GET_VENDOR
                 Dim sbDeviceVendor As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL401F_getDeviceInfoString(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, sbDeviceVendor)
                 textL398Status.Text = "Device Vendor: " + sbDeviceVendor.ToString()
-            Case 6
+            Case HW_GET_PRODUCT
                 Dim sbDeviceName As System.Text.StringBuilder = New System.Text.StringBuilder(MAX_PATH)
                 PPL401F_getDeviceInfoString(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
-            Case 7
+            Case HW_GET_DRV_VER
                 Dim p As IntPtr
                 PPL401F_getDeviceInfo(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, p)
                 Dim Version As Integer = p.ToInt32()
