@@ -652,7 +652,7 @@ namespace ValdeTro
             int iTemp;
             switch (item)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out hwnd);
                         // A zero result is reported as a successful connection; any nonzero value
@@ -667,7 +667,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out ppaxis);
                         str = new StringBuilder();
@@ -675,7 +675,7 @@ namespace ValdeTro
                         textL398Status.Text = str.ToString();
                         break;
                     }
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out ppaxisY);
                         strY = new StringBuilder();
@@ -683,7 +683,7 @@ namespace ValdeTro
                         textL398Status.Text = strY.ToString();
                         break;
                     }
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out pressure);
                         str1 = new StringBuilder();
@@ -693,7 +693,7 @@ namespace ValdeTro
                         textL398Status.Text = str1.ToString();
                         break;
                     }
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         // The buffer is sized MAX_PATH so the library has room to write the string
                         // into it.
@@ -702,14 +702,14 @@ namespace ValdeTro
                         textL398Status.Text = "Device Vendor: " + strCompany.ToString();
                         break;
                     }
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         strDevice = new StringBuilder(MAX_PATH);
                         ImportDll.PPNature_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, strDevice);
                         textL398Status.Text = "Device Name: " + strDevice.ToString();
                         break;
                     }
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out HexVersion);
                         str2 = new StringBuilder();
@@ -742,7 +742,7 @@ namespace ValdeTro
             int iTemp;
             switch (item)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out hwnd);
                         if (hwnd.ToInt32() == 0)
@@ -755,7 +755,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out ppaxis);
                         str = new StringBuilder();
@@ -763,7 +763,7 @@ namespace ValdeTro
                         textL398Status.Text = str.ToString();
                         break;
                     }
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out ppaxisY);
                         strY = new StringBuilder();
@@ -771,7 +771,7 @@ namespace ValdeTro
                         textL398Status.Text = strY.ToString();
                         break;
                     }
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out pressure);
                         str1 = new StringBuilder();
@@ -779,21 +779,21 @@ namespace ValdeTro
                         textL398Status.Text = str1.ToString();
                         break;
                     }
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         strCompany = new StringBuilder(MAX_PATH);
                         ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, strCompany);
                         textL398Status.Text = "Device Vendor: " + strCompany.ToString();
                         break;
                     }
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         strDevice = new StringBuilder(MAX_PATH);
                         ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, strDevice);
                         textL398Status.Text = "Device Name: " + strDevice.ToString();
                         break;
                     }
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out HexVersion);
                         str2 = new StringBuilder();
@@ -826,7 +826,7 @@ namespace ValdeTro
             int iTemp;
             switch (item)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out hwnd);
                         if (hwnd.ToInt32() == 0)
@@ -839,7 +839,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out ppaxis);
                         str = new StringBuilder();
@@ -847,7 +847,7 @@ namespace ValdeTro
                         textL398Status.Text = str.ToString();
                         break;
                     }
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out ppaxisY);
                         strY = new StringBuilder();
@@ -855,7 +855,7 @@ namespace ValdeTro
                         textL398Status.Text = strY.ToString();
                         break;
                     }
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out pressure);
                         str1 = new StringBuilder();
@@ -863,21 +863,21 @@ namespace ValdeTro
                         textL398Status.Text = str1.ToString();
                         break;
                     }
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         strCompany = new StringBuilder(MAX_PATH);
                         ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, strCompany);
                         textL398Status.Text = "Device Vendor: " + strCompany.ToString();
                         break;
                     }
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         strDevice = new StringBuilder(MAX_PATH);
                         ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, strDevice);
                         textL398Status.Text = "Device Name: " + strDevice.ToString();
                         break;
                     }
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out HexVersion);
                         str2 = new StringBuilder();
@@ -908,7 +908,7 @@ namespace ValdeTro
             int iTemp;
             switch (item)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out hwnd);
                         if (hwnd.ToInt32() == 0)
@@ -921,7 +921,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out ppaxis);
                         str = new StringBuilder();
@@ -929,7 +929,7 @@ namespace ValdeTro
                         textL398Status.Text = str.ToString();
                         break;
                     }
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out ppaxisY);
                         strY = new StringBuilder();
@@ -937,7 +937,7 @@ namespace ValdeTro
                         textL398Status.Text = strY.ToString();
                         break;
                     }
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out pressure);
                         str1 = new StringBuilder();
@@ -945,21 +945,21 @@ namespace ValdeTro
                         textL398Status.Text = str1.ToString();
                         break;
                     }
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         strCompany = new StringBuilder(MAX_PATH);
                         ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, strCompany);
                         textL398Status.Text = "Device Vendor : " + strCompany.ToString();
                         break;
                     }
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         strDevice = new StringBuilder(MAX_PATH);
                         ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, strDevice);
                         textL398Status.Text = "Device Name : " + strDevice.ToString();
                         break;
                     }
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out HexVersion);
                         str2 = new StringBuilder();

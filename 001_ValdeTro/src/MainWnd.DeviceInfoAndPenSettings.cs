@@ -21,7 +21,7 @@ namespace ValdeTro
 
             switch (nIndex)
             {
-                case 1:			// Device Connection
+                case ImportDll.HW_GET_STATUS:			// Device Connection
                     {
                         IntPtr ptr;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out ptr);
@@ -38,7 +38,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:			// Device Range(X)
+                case ImportDll.HW_GET_AXIS_X:			// Device Range(X)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out axis);
@@ -49,7 +49,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 3:			// Device Range(Y)
+                case ImportDll.HW_GET_AXIS_Y:			// Device Range(Y)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out axis);
@@ -60,7 +60,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 4:			// Device Pressure Max
+                case ImportDll.HW_GET_PRESSURE:			// Device Pressure Max
                     {
                         IntPtr outInfo;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out outInfo);
@@ -73,7 +73,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 5:			// Device Vendor
+                case ImportDll.HW_GET_VENDOR:			// Device Vendor
                     {
                         // The string call writes into this buffer, so its capacity is set to
                         // MAX_PATH before the call.
@@ -82,14 +82,14 @@ namespace ValdeTro
                         textL398Status.Text = "Device Vendor : " + outInfo.ToString();
                         break;
                     }
-                case 6:			// Device Name
+                case ImportDll.HW_GET_PRODUCT:			// Device Name
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPW300_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Name : " + outInfo.ToString();
                         break;
                     }
-                case 7:			// Device Version
+                case ImportDll.HW_GET_DRV_VER:			// Device Version
                     {
                         IntPtr outInfo;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nIndex, out outInfo);
@@ -116,7 +116,7 @@ namespace ValdeTro
 
             switch (nIndex)
             {
-                case 1:			// Device Connection
+                case ImportDll.HW_GET_STATUS:			// Device Connection
                     {
                         IntPtr ptr;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, out ptr);
@@ -131,7 +131,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:			// Device Range(X)
+                case ImportDll.HW_GET_AXIS_X:			// Device Range(X)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, out axis);
@@ -142,7 +142,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 3:			// Device Range(Y)
+                case ImportDll.HW_GET_AXIS_Y:			// Device Range(Y)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, out axis);
@@ -153,7 +153,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 4:			// Device Pressure Max
+                case ImportDll.HW_GET_PRESSURE:			// Device Pressure Max
                     {
                         IntPtr outInfo;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, out outInfo);
@@ -164,21 +164,21 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 5:			// Device Vendor
+                case ImportDll.HW_GET_VENDOR:			// Device Vendor
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Vendor : " + outInfo.ToString();
                         break;
                     }
-                case 6:			// Device Name
+                case ImportDll.HW_GET_PRODUCT:			// Device Name
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Name : " + outInfo.ToString();
                         break;
                     }
-                case 7:			// Device Version
+                case ImportDll.HW_GET_DRV_VER:			// Device Version
                     {
                         IntPtr outInfo;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nIndex, out outInfo);
@@ -203,7 +203,7 @@ namespace ValdeTro
 
             switch (nIndex)
             {
-                case 1:			// Device Connection
+                case ImportDll.HW_GET_STATUS:			// Device Connection
                     {
                         IntPtr ptr;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, out ptr);
@@ -218,7 +218,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:			// Device Range(X)
+                case ImportDll.HW_GET_AXIS_X:			// Device Range(X)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, out axis);
@@ -229,7 +229,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 3:			// Device Range(Y)
+                case ImportDll.HW_GET_AXIS_Y:			// Device Range(Y)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, out axis);
@@ -240,7 +240,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 4:			// Device Pressure Max
+                case ImportDll.HW_GET_PRESSURE:			// Device Pressure Max
                     {
                         IntPtr outInfo;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, out outInfo);
@@ -251,21 +251,21 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 5:			// Device Vendor
+                case ImportDll.HW_GET_VENDOR:			// Device Vendor
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Vendor : " + outInfo.ToString();
                         break;
                     }
-                case 6:			// Device Name
+                case ImportDll.HW_GET_PRODUCT:			// Device Name
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Name : " + outInfo.ToString();
                         break;
                     }
-                case 7:			// Device Version
+                case ImportDll.HW_GET_DRV_VER:			// Device Version
                     {
                         IntPtr outInfo;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nIndex, out outInfo);
@@ -290,7 +290,7 @@ namespace ValdeTro
 
             switch (nIndex)
             {
-                case 1:			// Device Connection
+                case ImportDll.HW_GET_STATUS:			// Device Connection
                     {
                         IntPtr ptr;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, out ptr);
@@ -305,7 +305,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:			// Device Range(X)
+                case ImportDll.HW_GET_AXIS_X:			// Device Range(X)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, out axis);
@@ -316,7 +316,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 3:			// Device Range(Y)
+                case ImportDll.HW_GET_AXIS_Y:			// Device Range(Y)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, out axis);
@@ -327,7 +327,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 4:			// Device Pressure Max
+                case ImportDll.HW_GET_PRESSURE:			// Device Pressure Max
                     {
                         IntPtr outInfo;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, out outInfo);
@@ -338,21 +338,21 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 5:			// Device Vendor
+                case ImportDll.HW_GET_VENDOR:			// Device Vendor
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Vendor : " + outInfo.ToString();
                         break;
                     }
-                case 6:			// Device Name
+                case ImportDll.HW_GET_PRODUCT:			// Device Name
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Name : " + outInfo.ToString();
                         break;
                     }
-                case 7:			// Device Version
+                case ImportDll.HW_GET_DRV_VER:			// Device Version
                     {
                         IntPtr outInfo;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nIndex, out outInfo);
@@ -375,7 +375,7 @@ namespace ValdeTro
 
             switch (nIndex)
             {
-                case 1:			// Device Connection
+                case ImportDll.HW_GET_STATUS:			// Device Connection
                     {
                         IntPtr ptr;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, out ptr);
@@ -390,7 +390,7 @@ namespace ValdeTro
                         }
                         break;
                     }
-                case 2:			// Device Range(X)
+                case ImportDll.HW_GET_AXIS_X:			// Device Range(X)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, out axis);
@@ -401,7 +401,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 3:			// Device Range(Y)
+                case ImportDll.HW_GET_AXIS_Y:			// Device Range(Y)
                     {
                         ImportDll.tagPPAXIS axis;
                         ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, out axis);
@@ -412,7 +412,7 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 4:			// Device Pressure Max
+                case ImportDll.HW_GET_PRESSURE:			// Device Pressure Max
                     {
                         IntPtr outInfo;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, out outInfo);
@@ -423,21 +423,21 @@ namespace ValdeTro
                         textL398Status.Text = outStr.ToString();
                         break;
                     }
-                case 5:			// Device Vendor
+                case ImportDll.HW_GET_VENDOR:			// Device Vendor
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Vendor : " + outInfo.ToString();
                         break;
                     }
-                case 6:			// Device Name
+                case ImportDll.HW_GET_PRODUCT:			// Device Name
                     {
                         StringBuilder outInfo = new StringBuilder(MAX_PATH);
                         ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, outInfo);
                         textL398Status.Text = "Device Name : " + outInfo.ToString();
                         break;
                     }
-                case 7:			// Device Version
+                case ImportDll.HW_GET_DRV_VER:			// Device Version
                     {
                         IntPtr outInfo;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nIndex, out outInfo);

@@ -733,28 +733,28 @@ namespace ValdeTro
             {
                 ImportDll.PPL401F_GetHWPadID(m_deviceID, sbPadID);
             }
-            textL398Status.Text = sbPadID.ToString(0, Math.Min(10, sbPadID.Length));
+            textL398Status.Text = sbPadID.ToString(0, Math.Min(ImportDll.PPL398_SIGN_API_PAD_ID_LENGTH, sbPadID.Length));
         }
 
         private void PenIDL398Btn_Click(object sender, EventArgs e)
         {
             uint idLen = 0;
-            StringBuilder sbPenID = new StringBuilder(32);
+            StringBuilder sbPenID = new StringBuilder(ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH);
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ImportDll.PPL398_GetHWPenID(m_deviceID, sbPenID, 32, ref idLen);
+                ImportDll.PPL398_GetHWPenID(m_deviceID, sbPenID, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ImportDll.PPL500_GetHWPenID(m_deviceID, sbPenID, 32, ref idLen);
+                ImportDll.PPL500_GetHWPenID(m_deviceID, sbPenID, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ImportDll.PPL501F_GetHWPenID(m_deviceID, sbPenID, 32, ref idLen);
+                ImportDll.PPL501F_GetHWPenID(m_deviceID, sbPenID, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ImportDll.PPL401F_GetHWPenID(m_deviceID, sbPenID, 32, ref idLen);
+                ImportDll.PPL401F_GetHWPenID(m_deviceID, sbPenID, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             textL398Status.Text = sbPenID.ToString();
         }

@@ -426,22 +426,22 @@ namespace ValdeTro
             {
                 switch (nVal)
                 {
-                    case 0:
+                    case (int)ImportDll.W300_HOTKEY.W300_CLEAN_KEY_CLICK:
                         textL398Status.Text = "Sign Canceled ! Clearing data, please wait...";
                         Application.DoEvents();
                         ImportDll.PPW300_Clear(m_deviceID);
                         textL398Status.Text = "You may start signing again !";
                         break;
-                    case 1:
+                    case (int)ImportDll.W300_HOTKEY.W300_LEFT_KEY_CLICK:
                         textL398Status.Text = "Left Key Clicked !";
                         break;
-                    case 2:
+                    case (int)ImportDll.W300_HOTKEY.W300_MIDDLE_KEY_CLICK:
                         textL398Status.Text = "Middle Key Clicked !";
                         break;
-                    case 3:
+                    case (int)ImportDll.W300_HOTKEY.W300_RIGHT_KEY_CLICK:
                         textL398Status.Text = "Right Key Clicked !";
                         break;
-                    case 4:
+                    case (int)ImportDll.W300_HOTKEY.W300_EXTRA_KEY_CLICK:
                         textL398Status.Text = "Extra Key Clicked !";
                         break;
                 }

@@ -982,7 +982,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch(index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out ret);
@@ -997,7 +997,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out axMin);
@@ -1006,7 +1006,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out ayMin);
@@ -1015,7 +1015,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out nMax);
@@ -1026,7 +1026,7 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         // The string buffer is given a capacity of MAX_PATH (260) characters for
                         // the SDK to fill.
@@ -1035,14 +1035,14 @@ namespace VelreRix
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPNature_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out ver);
@@ -1067,7 +1067,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out ret);
@@ -1081,7 +1081,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out axMin);
@@ -1090,7 +1090,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out ayMin);
@@ -1099,7 +1099,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out nMax);
@@ -1108,21 +1108,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPL398_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out ver);
@@ -1148,7 +1148,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out ret);
@@ -1162,7 +1162,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out axMin);
@@ -1171,7 +1171,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out ayMin);
@@ -1180,7 +1180,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out nMax);
@@ -1189,21 +1189,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPL500_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out ver);
@@ -1226,7 +1226,7 @@ namespace VelreRix
              int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out ret);
@@ -1240,7 +1240,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out axMin);
@@ -1249,7 +1249,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out ayMin);
@@ -1258,7 +1258,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out nMax);
@@ -1267,21 +1267,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPL501F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out ver);
@@ -1304,7 +1304,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out ret);
@@ -1318,7 +1318,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out axMin);
@@ -1327,7 +1327,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out ayMin);
@@ -1336,7 +1336,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out nMax);
@@ -1345,21 +1345,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPW300_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPW300_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out ver);
@@ -1382,7 +1382,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out ret);
@@ -1396,7 +1396,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out axMin);
@@ -1405,7 +1405,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out ayMin);
@@ -1414,7 +1414,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out nMax);
@@ -1423,21 +1423,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPL1000_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out ver);
@@ -1457,7 +1457,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out ret);
@@ -1471,7 +1471,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out axMin);
@@ -1480,7 +1480,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out ayMin);
@@ -1489,7 +1489,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out nMax);
@@ -1498,21 +1498,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPLC700_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out ver);
@@ -1532,7 +1532,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out ret);
@@ -1546,7 +1546,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out axMin);
@@ -1555,7 +1555,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out ayMin);
@@ -1564,7 +1564,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out nMax);
@@ -1573,21 +1573,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPE640_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out ver);
@@ -1607,7 +1607,7 @@ namespace VelreRix
             int index = combL398DevInfo.SelectedIndex + 1;
             switch (index)
             {
-                case 1:
+                case ImportDll.HW_GET_STATUS:
                     {
                         IntPtr ret;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out ret);
@@ -1621,7 +1621,7 @@ namespace VelreRix
                         }
                     }
                     break;
-                case 2:
+                case ImportDll.HW_GET_AXIS_X:
                     {
                         ImportDll.tagPPAXIS axMin;
                         ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out axMin);
@@ -1630,7 +1630,7 @@ namespace VelreRix
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
-                case 3:
+                case ImportDll.HW_GET_AXIS_Y:
                     {
                         ImportDll.tagPPAXIS ayMin;
                         ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out ayMin);
@@ -1639,7 +1639,7 @@ namespace VelreRix
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
-                case 4:
+                case ImportDll.HW_GET_PRESSURE:
                     {
                         IntPtr nMax;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out nMax);
@@ -1648,21 +1648,21 @@ namespace VelreRix
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
-                case 5:
+                case ImportDll.HW_GET_VENDOR:
                     {
                         StringBuilder vendor = new StringBuilder(MAX_PATH);
                         ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, vendor);
                         textL398Status.Text = "Device Vendor : " + vendor.ToString();
                     }
                     break;
-                case 6:
+                case ImportDll.HW_GET_PRODUCT:
                     {
                         StringBuilder name = new StringBuilder(MAX_PATH);
                         ImportDll.PPL401F_getDeviceInfoString(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, name);
                         textL398Status.Text = "Device Name : " + name.ToString();
                     }
                     break;
-                case 7:
+                case ImportDll.HW_GET_DRV_VER:
                     {
                         IntPtr ver;
                         ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out ver);
@@ -1746,7 +1746,7 @@ namespace VelreRix
 
             // At most 10 characters are shown. For the models without a branch above, the builder
             // stays empty and so does the status.
-            this.textL398Status.Text = csID.ToString(0, Math.Min(10, csID.Length));
+            this.textL398Status.Text = csID.ToString(0, Math.Min(ImportDll.PPL398_SIGN_API_PAD_ID_LENGTH, csID.Length));
         }
 
         private void PenIDL398Btn_Click(object sender, RoutedEventArgs e)
@@ -1754,22 +1754,22 @@ namespace VelreRix
             uint idLen = 0;
             // The pen ID text buffer holds 32 characters, and the same size is passed to the SDK.
             // The length returned through idLen is not displayed.
-            StringBuilder penId = new StringBuilder(32);
+            StringBuilder penId = new StringBuilder(ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH);
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ImportDll.PPL398_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, penId, 32, ref idLen);
+                ImportDll.PPL398_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, penId, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ImportDll.PPL500_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, penId, 32, ref idLen);
+                ImportDll.PPL500_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, penId, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ImportDll.PPL501F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, penId, 32, ref idLen);
+                ImportDll.PPL501F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, penId, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ImportDll.PPL401F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, penId, 32, ref idLen);
+                ImportDll.PPL401F_GetHWPenID(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, penId, ImportDll.PPL398_SIGN_API_ID_BUFFER_LENGTH, ref idLen);
             }
 
             this.textL398Status.Text = penId.ToString();
@@ -2176,23 +2176,23 @@ namespace VelreRix
             {
                 switch (nVal)
                 {
-                    case 0:  //此时需要清空数据
+                    case (int)ImportDll.W300_HOTKEY.W300_CLEAN_KEY_CLICK:  //此时需要清空数据
                         this.textL398Status.Text = "Sign Canceled ! Clearing data, please wait...";
                         // DoEvents lets the status text paint before the blocking clear call.
                         System.Windows.Forms.Application.DoEvents();
                         ImportDll.PPW300_Clear(m_deviceID);
                         this.textL398Status.Text = "You may start signing again !";
                         break;
-                    case 4:
+                    case (int)ImportDll.W300_HOTKEY.W300_EXTRA_KEY_CLICK:
                         this.textL398Status.Text = "Extra Key Clicked !";
                         break;
-                    case 1:
+                    case (int)ImportDll.W300_HOTKEY.W300_LEFT_KEY_CLICK:
                         this.textL398Status.Text = "Left Key Clicked !";
                         break;
-                    case 2:
+                    case (int)ImportDll.W300_HOTKEY.W300_MIDDLE_KEY_CLICK:
                         this.textL398Status.Text = "Middle Key Clicked !";
                         break;
-                    case 3:
+                    case (int)ImportDll.W300_HOTKEY.W300_RIGHT_KEY_CLICK:
                         this.textL398Status.Text = "Right Key Clicked !";
                         break;
                     default:
@@ -2576,9 +2576,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPL398_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             // The Base64 text in the box is replaced by the point list, so decoding it again is
@@ -2654,9 +2654,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPNature_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -2730,9 +2730,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPL500_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -2806,9 +2806,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -2882,9 +2882,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -2955,9 +2955,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -3028,9 +3028,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -3101,9 +3101,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
@@ -3174,9 +3174,9 @@ namespace VelreRix
             StringBuilder points = new StringBuilder();
             for (int i = 0; i < PacketsNum; i++)
             {
-                int x = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 1);
-                int y = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 2);
-                int e = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 3);
+                int x = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.X);
+                int y = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.Y);
+                int e = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, (int)ImportDll.DecodePacketsData.End);
                 points.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}\r\n", i, x, y, e);
             }
             this.textBoxfile.Text = points.ToString();
