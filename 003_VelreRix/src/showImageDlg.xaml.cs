@@ -46,13 +46,13 @@ namespace VelreRix
                 else
                 {
                     MessageBox.Show("Load Image Failed", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
-                    button1.IsEnabled = false;
+                    SaveBtn.IsEnabled = false;
 
                 }
             }
         }
 
-        private void button1_Click(object sender, RoutedEventArgs e)
+        private void SaveBtn_Click(object sender, RoutedEventArgs e)
         {
             string fileName = strfile + strfilename;
             string localFilePath = fileName;
@@ -78,16 +78,16 @@ namespace VelreRix
             //获得鼠标位置
             Point mouse = e.GetPosition(this);
             //以鼠标位置为中心点进行放缩
-            sfr.CenterX = mouse.X;
-            sfr.CenterY = mouse.Y;
+            imageScale.CenterX = mouse.X;
+            imageScale.CenterY = mouse.Y;
             // Shrinking stops once both scales are below 0.3; zooming in is still allowed.
-            if (sfr.ScaleX < 0.3 && sfr.ScaleY < 0.3 && e.Delta < 0)
+            if (imageScale.ScaleX < 0.3 && imageScale.ScaleY < 0.3 && e.Delta < 0)
             {
                 return;
             }
             // One wheel notch (Delta 120) changes the scale by 120 / 3500 ≈ 0.034.
-            sfr.ScaleX += e.Delta / 3500.0;//这个值需要根据需求设定
-            sfr.ScaleY += e.Delta / 3500.0;
+            imageScale.ScaleX += e.Delta / 3500.0;//这个值需要根据需求设定
+            imageScale.ScaleY += e.Delta / 3500.0;
         }
     }
 }
