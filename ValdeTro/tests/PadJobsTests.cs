@@ -9,7 +9,7 @@ using Xunit;
 namespace ValdeTro.Tests
 {
     /// <summary>
-    /// The jobs whose code 001 held from the start and that a started pad makes reachable: pen
+    /// The jobs whose code ValdeTro held from the start and that a started pad makes reachable: pen
     /// style and colour, clip, device info, the data stored on the pad, video, and the
     /// L401F fingerprint feature and text.
     /// </summary>
