@@ -87,32 +87,32 @@ Partial Public Class MainWnd
 
     ''' <summary>
     ''' Runs when the pad reports a pen sample. wParam carries the X position in its low 16 bits and
-    ''' the Y position in its high 16 bits. lParam carries a third value in its low 16 bits and the
+    ''' the Y position in its high 16 bits. lParam carries the pressure in its low 16 bits and the
     ''' pen state in its high 16 bits. Only the latest sample is kept, in m_strRealTimeData.
     ''' </summary>
     Private Sub RealTimeDataCallback(ByVal wParam As UIntPtr, ByVal lParam As UIntPtr)
-        Dim x As UInt32, status As Long
-        Dim y As Long, time As UInt32
+        Dim wValue As UInt32, penState As Long
+        Dim pressure As Long, lValue As UInt32
         Dim rx, ry As Long
 
-        x = wParam.ToUInt32()
-        time = lParam.ToUInt32()
+        wValue = wParam.ToUInt32()
+        lValue = lParam.ToUInt32()
 
-        rx = x And &HFFFF
+        rx = wValue And &HFFFF
         ' Dividing by 65536 moves the high half of wParam down, and the mask keeps 16 bits. With
         ' wParam = 0x80004000, rx = 16384 and ry = 32768.
-        ry = (x \ (&HFFFF + 1)) And &HFFFF
+        ry = (wValue \ (&HFFFF + 1)) And &HFFFF
         'convert to current panel size
         rx = (rx / &HFFFF * panelDrawArea.Width) And &HFFFF
         ry = (ry / &HFFFF * panelDrawArea.Height) And &HFFFF
-        y = time And &HFFFF
-        status = (time \ (&HFFFF + 1)) And &HFFFF
+        pressure = lValue And &HFFFF
+        penState = (lValue \ (&HFFFF + 1)) And &HFFFF
 
         ' Only a state of exactly 1 counts as pen-down. Every other value is reported as pen-up.
-        If status = 1 Then
-            m_strRealTimeData = "(" & rx & "," & ry & "," & y & ", pen-down)"
+        If penState = 1 Then
+            m_strRealTimeData = "(" & rx & "," & ry & "," & pressure & ", pen-down)"
         Else
-            m_strRealTimeData = "(" & rx & "," & ry & "," & y & ", pen-up)"
+            m_strRealTimeData = "(" & rx & "," & ry & "," & pressure & ", pen-up)"
         End If
     End Sub
 

@@ -522,18 +522,18 @@ namespace ValdeTro
                 BeginInvoke(new ImportDll.NOTIFYREALTIMESIGNDATA(RealTimeDataCallback), wParam, lParam);
                 return;
             }
-            UInt32 x = (UInt32)wParam.ToInt64();
-            UInt32 y = (UInt32)lParam.ToInt64();
-            int posX = (int)(LOWORD(x) / 65535.0 * panelDrawArea.Width);
-            int posY = (int)(HIWORD(x) / 65535.0 * panelDrawArea.Height);
-            int p = LOWORD(y);
-            if (HIWORD(y) != 0)
+            UInt32 wValue = (UInt32)wParam.ToInt64();
+            UInt32 lValue = (UInt32)lParam.ToInt64();
+            int posX = (int)(LOWORD(wValue) / 65535.0 * panelDrawArea.Width);
+            int posY = (int)(HIWORD(wValue) / 65535.0 * panelDrawArea.Height);
+            int pressure = LOWORD(lValue);
+            if (HIWORD(lValue) != 0)
             {
-                RealTimeDataTextblock.Text = "(" + posX + "," + posY + "," + p + ",pen-down)";
+                RealTimeDataTextblock.Text = "(" + posX + "," + posY + "," + pressure + ",pen-down)";
             }
             else
             {
-                RealTimeDataTextblock.Text = "(" + posX + "," + posY + "," + p + ",pen-up)";
+                RealTimeDataTextblock.Text = "(" + posX + "," + posY + "," + pressure + ",pen-up)";
             }
         }
         #endregion

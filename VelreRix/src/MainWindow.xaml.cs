@@ -2285,27 +2285,27 @@ namespace VelreRix
         /// </summary>
         private void RealTimeDataCallback(IntPtr wParam, IntPtr lParam)
         {
-            int x = wParam.ToInt32();
-            int y = lParam.ToInt32();
+            int wValue = wParam.ToInt32();
+            int lValue = lParam.ToInt32();
             // The callback packs both coordinates into wParam: the low word is X and the high word
             // is Y, each on a 0 to 65535 scale. Each value is scaled to the draw region in pixels.
             // For example, a low word of 32768 with a region width of 225 gives 32768 / 65535 *
             // 225 ≈ 112.5, which truncates to 112.
-            int posX = (int)(MainWindow.LOWORD((UInt32)x) / 65535.0 * (int)this.DrawRegion.Width);
+            int posX = (int)(MainWindow.LOWORD((UInt32)wValue) / 65535.0 * (int)this.DrawRegion.Width);
             // Y uses the high word of wParam and the region height. A high word of 65535 with a
             // height of 186 maps to 186, the bottom edge.
-            int posY = (int)(MainWindow.HIWORD((UInt32)x) / 65535.0 * (int)this.DrawRegion.Height);
+            int posY = (int)(MainWindow.HIWORD((UInt32)wValue) / 65535.0 * (int)this.DrawRegion.Height);
             // lParam carries pressure in its low word. The high word is a pen flag: any non-zero
             // value means the pen is down, and zero means it is up.
-            int p = LOWORD((UInt32)y);
-            bool pen_down = (HIWORD((UInt32)y) == 0 ? false : true);
+            int pressure = LOWORD((UInt32)lValue);
+            bool pen_down = (HIWORD((UInt32)lValue) == 0 ? false : true);
             if (pen_down)
             {
-                this.RealTimeDataBlock.Text = "(" + posX + "," + posY + "," + p + ",pen-down)";
+                this.RealTimeDataBlock.Text = "(" + posX + "," + posY + "," + pressure + ",pen-down)";
             }
             else
             {
-                this.RealTimeDataBlock.Text = "(" + posX + "," + posY + "," + p + ",pen-up)";
+                this.RealTimeDataBlock.Text = "(" + posX + "," + posY + "," + pressure + ",pen-up)";
             }
         }
         #endregion
