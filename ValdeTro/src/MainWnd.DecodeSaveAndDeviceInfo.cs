@@ -638,7 +638,7 @@ namespace ValdeTro
             // Items are one based: 1 connection, 2 X range, 3 Y range, 4 pressure maximum, 5
             // vendor, 6 name, 7 version. Anything else, including no selection, does nothing.
             int item = combL398DevInfo.SelectedIndex + 1;
-            IntPtr hwnd;
+            IntPtr status;
             ImportDll.tagPPAXIS ppaxis;
             StringBuilder str;
             ImportDll.tagPPAXIS ppaxisY;
@@ -654,10 +654,10 @@ namespace ValdeTro
             {
                 case ImportDll.HW_GET_STATUS:
                     {
-                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out hwnd);
+                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out status);
                         // A zero result is reported as a successful connection; any nonzero value
                         // counts as failed.
-                        if (hwnd.ToInt32() == 0)
+                        if (status.ToInt32() == 0)
                         {
                             textL398Status.Text = "Device Connection : Successful";
                         }
@@ -728,7 +728,7 @@ namespace ValdeTro
         private void GetL398DeviceInfo()
         {
             int item = combL398DevInfo.SelectedIndex + 1;
-            IntPtr hwnd;
+            IntPtr status;
             ImportDll.tagPPAXIS ppaxis;
             StringBuilder str;
             ImportDll.tagPPAXIS ppaxisY;
@@ -744,8 +744,8 @@ namespace ValdeTro
             {
                 case ImportDll.HW_GET_STATUS:
                     {
-                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out hwnd);
-                        if (hwnd.ToInt32() == 0)
+                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out status);
+                        if (status.ToInt32() == 0)
                         {
                             textL398Status.Text = "Device Connection : Successful";
                         }
@@ -812,7 +812,7 @@ namespace ValdeTro
         private void GetL500DeviceInfo()
         {
             int item = combL398DevInfo.SelectedIndex + 1;
-            IntPtr hwnd;
+            IntPtr status;
             ImportDll.tagPPAXIS ppaxis;
             StringBuilder str;
             ImportDll.tagPPAXIS ppaxisY;
@@ -828,8 +828,8 @@ namespace ValdeTro
             {
                 case ImportDll.HW_GET_STATUS:
                     {
-                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out hwnd);
-                        if (hwnd.ToInt32() == 0)
+                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out status);
+                        if (status.ToInt32() == 0)
                         {
                             textL398Status.Text = "Device Connection : Successful";
                         }
@@ -894,7 +894,7 @@ namespace ValdeTro
         private void GetL501FDeviceInfo()
         {
             int item = combL398DevInfo.SelectedIndex + 1;
-            IntPtr hwnd;
+            IntPtr status;
             ImportDll.tagPPAXIS ppaxis;
             StringBuilder str;
             ImportDll.tagPPAXIS ppaxisY;
@@ -910,8 +910,8 @@ namespace ValdeTro
             {
                 case ImportDll.HW_GET_STATUS:
                     {
-                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out hwnd);
-                        if (hwnd.ToInt32() == 0)
+                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out status);
+                        if (status.ToInt32() == 0)
                         {
                             textL398Status.Text = "Device Connection : Successful";
                         }

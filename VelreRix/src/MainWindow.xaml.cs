@@ -999,30 +999,30 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
                         // The SDK returns only the maximum pressure, so the lower bound is shown
                         // as 0.
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1083,28 +1083,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1164,28 +1164,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1242,28 +1242,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1320,28 +1320,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPW300_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1398,28 +1398,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPL1000_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1473,28 +1473,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPLC700_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1548,28 +1548,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPE640_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
@@ -1623,28 +1623,28 @@ namespace VelreRix
                     break;
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.tagPPAXIS axMin;
-                        ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out axMin);
+                        ImportDll.tagPPAXIS xAxis;
+                        ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out xAxis);
                         StringBuilder xRange = new StringBuilder();
-                        xRange.AppendFormat("Device X Range : {0} - {1}", axMin.axMin, axMin.axMax);
+                        xRange.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
                         textL398Status.Text = xRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.tagPPAXIS ayMin;
-                        ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out ayMin);
+                        ImportDll.tagPPAXIS yAxis;
+                        ImportDll.PPL401F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out yAxis);
                         StringBuilder yRange = new StringBuilder();
-                        yRange.AppendFormat("Device Y Range : {0} - {1}", ayMin.axMin, ayMin.axMax);
+                        yRange.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
                         textL398Status.Text = yRange.ToString();
                     }
                     break;
                 case ImportDll.HW_GET_PRESSURE:
                     {
-                        IntPtr nMax;
-                        ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out nMax);
+                        IntPtr maxPressure;
+                        ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, index, out maxPressure);
                         StringBuilder pressure = new StringBuilder();
-                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, nMax.ToInt32());
+                        pressure.AppendFormat("Device Pressure Range : {0} - {1}", 0, maxPressure.ToInt32());
                         textL398Status.Text = pressure.ToString();
                     }
                     break;
