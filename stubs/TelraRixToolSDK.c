@@ -2,9 +2,9 @@
  * TelraRixToolSDK.c: a plain stand-in for the signature pad SDK TelraRixToolSDK.dll, not the SDK.
  * The SDK is a device driver that cannot be had here; this file lets ValdeTro and TalvoZa
  * run on Mono. stubs/TelraRixToolSDK.targets compiles it into libTelraRixToolSDK.so beside them, and
- * into libTelraRixToolSDKProxyDll.so, SelfHostComponent's proxy DLL, beside SelfHostComponent's tests. It exports only the
- * functions those programs call (declared in VelreRix/src/ImportDll.cs and
- * IxroRio/src/ImportDll.vb; SelfHostComponent's L398 and L500 classes call a subset), with the declared
+ * into libTelraRixToolSDKProxyDll.so, SelfHostComponent's proxy DLL, beside SelfHostComponent's
+ * tests. It exports only the functions those programs call (declared in VelreRix/src/ImportDll.cs
+ * and IxroRio/src/ImportDll.vb; SelfHostComponent's L398 and L500 classes call a subset), with the declared
  * types. Per device id it keeps the state, the canvas, the pen settings and the pen packets. The
  * pen: when TELRARIX_PEN names a text file, it is
  * replayed about a second after a device is initialised, from a thread of its own; each line
@@ -633,7 +633,7 @@ static void about(const char *model)
     fprintf(stderr, "TelraRixToolSDK stand-in, %s: a plain replacement for the pad SDK; pen input from TELRARIX_PEN.\n", model);
 }
 
-/* ---- Exports: the functions ValdeTro and TalvoZa call, stamped per model prefix ---------------------- */
+/* ---- Exports: the functions ValdeTro and TalvoZa call, stamped per model prefix ------------ */
 
 #define ALL(X) X(PPNature) X(PPL398) X(PPL500) X(PPL501F) X(PPW300) X(PPL1000) X(PPLC700) X(PPE640) X(PPL401F)
 #define COMMON(P) \
