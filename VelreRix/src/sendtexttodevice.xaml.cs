@@ -118,18 +118,14 @@ namespace VelreRix
 
         private void btnConfirm_Click(object sender, RoutedEventArgs e)
         {
-            // All 14 rows are copied back; text in a row past the current list's ActualLength
-            // raises it to the full row count.
-            for(int i = 0; i < m_defaultDisplayStrList.ActualLength; i++)
+            // All 14 rows are copied back, so the list holds every row.
+            m_currentDisplayStrList.ActualLength = m_defaultDisplayStrList.ActualLength;
+            for(int i = 0; i < m_currentDisplayStrList.ActualLength; i++)
             {
                 // 文本框
                 var tb = this.FindName($"tb_text_{i + 1}") as TextBox;
                 if (tb != null)
                 {
-                    if (i >= m_currentDisplayStrList.ActualLength && !string.IsNullOrEmpty(tb.Text))
-                    {
-                        m_currentDisplayStrList.ActualLength = m_defaultDisplayStrList.ActualLength;
-                    }
                     m_currentDisplayStrList.Items[i].Str = tb.Text;
                 }
 
