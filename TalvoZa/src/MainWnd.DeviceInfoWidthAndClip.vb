@@ -557,17 +557,17 @@ Partial Public Class MainWnd
     ''' in m_deviceID, with bClipBlank always 1, and shows the raw return code.
     ''' </summary>
     Private Sub SetClipL398Btn_Click(sender As Object, e As EventArgs) Handles SetClipL398Btn.Click
-        ' An empty box leaves the value at 0. The TextChanged handlers keep only digits, but a
-        ' number above 4294967295 still makes Convert.ToUInt32 throw OverflowException.
+        ' An empty box leaves the value at 0. The TextChanged handlers keep only digits, and a
+        ' number above 4294967295 ends the click without a call.
         Dim nClipX As UInt32 = 0
         Dim nClipY As UInt32 = 0
 
         If textClipX.Text <> "" Then
-            nClipX = Convert.ToUInt32(textClipX.Text)
+            If Not UInt32.TryParse(textClipX.Text, nClipX) Then Return
         End If
 
         If textClipY.Text <> "" Then
-            nClipY = Convert.ToUInt32(textClipY.Text)
+            If Not UInt32.TryParse(textClipY.Text, nClipY) Then Return
         End If
 
         ' Convert.ToInt32(True) is 1, not the -1 that CInt(True) gives in Visual Basic, so the
@@ -607,16 +607,17 @@ Partial Public Class MainWnd
         ' The caret position is taken before Text is rewritten, because the rewrite moves the
         ' caret.
         Dim iSelect As Integer = textClipX.SelectionStart  '记录光标位置
+        Dim iLen As Integer = textClipX.Text.Length
         ' Strips every non-digit, including a minus sign or decimal point, so the box can only
         ' hold an empty string or an unsigned whole number.
         Dim r As New System.Text.RegularExpressions.Regex("[^0-9]+")
         ' If this assignment raises TextChanged again, that run finds only digits, so it goes no
         ' deeper.
         textClipX.Text = r.Replace(textClipX.Text, "")   '不合格的字符串以空字符串替换
-        If textClipX.SelectionStart = 0 Then
+        If iSelect = 0 Then
             textClipX.SelectionStart = 0
         Else
-            textClipX.SelectionStart = iSelect   '恢复光标位置
+            textClipX.SelectionStart = Math.Max(0, iSelect - (iLen - textClipX.Text.Length))   '恢复光标位置
         End If
     End Sub
 
@@ -625,12 +626,13 @@ Partial Public Class MainWnd
     ''' </summary>
     Private Sub textClipY_TextChanged(sender As Object, e As EventArgs) Handles textClipY.TextChanged
         Dim iSelect As Integer = textClipY.SelectionStart  '记录光标位置
+        Dim iLen As Integer = textClipY.Text.Length
         Dim r As New System.Text.RegularExpressions.Regex("[^0-9]+")
         textClipY.Text = r.Replace(textClipY.Text, "")   '不合格的字符串以空字符串替换
-        If textClipY.SelectionStart = 0 Then
+        If iSelect = 0 Then
             textClipY.SelectionStart = 0
         Else
-            textClipY.SelectionStart = iSelect   '恢复光标位置
+            textClipY.SelectionStart = Math.Max(0, iSelect - (iLen - textClipY.Text.Length))   '恢复光标位置
         End If
     End Sub
 

@@ -20,6 +20,15 @@ Public Class RuleTests
             pad.Ctl(Of TextBox)("textClipY").Text = "4.5"
             Assert.Equal("123", pad.Ctl(Of TextBox)("textClipX").Text)
             Assert.Equal("45", pad.Ctl(Of TextBox)("textClipY").Text)
+            ' A letter typed in the middle goes, and the caret stays where it was typed.
+            Dim clipX As TextBox = pad.Ctl(Of TextBox)("textClipX")
+            clipX.SelectionStart = 1
+            clipX.SelectedText = "a"
+            Assert.Equal("123", clipX.Text)
+            Assert.Equal(1, clipX.SelectionStart)
+            ' A size too large for 32 bits ends the click without a call.
+            clipX.Text = "4294967296"
+            pad.Click("SetClipL398Btn")
         End Using
     End Sub
 
