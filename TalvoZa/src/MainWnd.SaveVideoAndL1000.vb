@@ -226,6 +226,9 @@ Partial Public Class MainWnd
                 MessageBox.Show(" No Device！", "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
+        Else
+            MessageBox.Show(" No Device！", "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
         End If
 
         Dim fpWidth As Integer = 107

@@ -88,6 +88,19 @@ Public Class RuleTests
         End Using
     End Sub
 
+    ''' <summary>build-and-test.sh runs this alone, on a screen that isn't the L1000's size.</summary>
+    <Fact, Trait("Screen", "NoL1000")>
+    Public Sub L1000_WithNoScreenOfItsSize_ShowsNoDevice()
+        Dim shown As Boolean = False
+        Pad.WhenShown(Function(f) f.Text = "CalreLor", Sub(f)
+                                                          shown = True
+                                                          f.Close()
+                                                      End Sub)
+        Using pad As New Pad("L1000")
+            Assert.True(shown)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("L1000")>
     <InlineData("L401F")>
