@@ -739,18 +739,19 @@ namespace ValdeTro
             Int32 selStart;
 
             selStart = textClipX.SelectionStart;
+            int length = textClipX.Text.Length;
 
             // Replaces every match of nonDigitRegex with nothing. Setting Text from inside the handler raises
             // TextChanged again, but the second pass finds nothing left to replace.
             textClipX.Text = nonDigitRegex.Replace(textClipX.Text, "");
 
-            if (textClipX.SelectionStart == 0)
+            if (selStart == 0)
             {
                 textClipX.SelectionStart = 0;
             }
             else
             {
-                textClipX.SelectionStart = selStart;
+                textClipX.SelectionStart = Math.Max(0, selStart - (length - textClipX.Text.Length));
             }
 
 
@@ -761,17 +762,18 @@ namespace ValdeTro
             Int32 selStart;
 
             selStart = textClipY.SelectionStart;
+            int length = textClipY.Text.Length;
 
             // Removes what nonDigitRegex matches, the same way as in the X clip box.
             textClipY.Text = nonDigitRegex.Replace(textClipY.Text, "");
 
-            if (textClipY.SelectionStart == 0)
+            if (selStart == 0)
             {
                 textClipY.SelectionStart = 0;
             }
             else
             {
-                textClipY.SelectionStart = selStart;
+                textClipY.SelectionStart = Math.Max(0, selStart - (length - textClipY.Text.Length));
             }
 
         }
@@ -786,15 +788,15 @@ namespace ValdeTro
             uint ClipX = 0;
             uint ClipY = 0;
 
-            // An empty box leaves that size at 0. Text that is not a number throws
-            // FormatException, and a value above 4294967295 throws OverflowException.
+            // An empty box leaves that size at 0. Text that is not a number, or a value above
+            // 4294967295, ends the click without a call.
             if (strClipX != "")
             {
-                ClipX = Convert.ToUInt32(strClipX);
+                if (!UInt32.TryParse(strClipX, out ClipX)) return;
             }
             if (strClipY != "")
             {
-                ClipY = Convert.ToUInt32(strClipY);
+                if (!UInt32.TryParse(strClipY, out ClipY)) return;
             }
 
 			if(ClipX < 0 || ClipY < 0)

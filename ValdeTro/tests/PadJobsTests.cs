@@ -113,6 +113,16 @@ namespace ValdeTro.Tests
                 // The stroke spans 40..160 x 40..100; pen width 3 adds a pixel on each side.
                 using (Bitmap bmp = Save(d))
                     Assert.Equal(new Size(121 + 2 * 11, 61 + 2 * 6), bmp.Size);
+
+                // A letter typed in the middle goes, and the caret stays where it was typed.
+                TextBox clipX = d.Get<TextBox>("textClipX");
+                clipX.SelectionStart = 1;
+                clipX.SelectedText = "a";
+                Assert.Equal("10", clipX.Text);
+                Assert.Equal(1, clipX.SelectionStart);
+                // A size too large for 32 bits ends the click without a call.
+                clipX.Text = "4294967296";
+                d.Click("SetClipL398Btn");
             }
         }
 
