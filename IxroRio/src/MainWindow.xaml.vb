@@ -655,12 +655,11 @@ Public Partial Class MainWindow
 
         If textClipX.Text <> "" Then
             ' The TextChanged handlers leave only digits here, and an empty box means 0. A
-            ' digit string above UInteger.MaxValue makes Convert.ToUInt32 throw
-            ' OverflowException.
-            nHorMargin = Convert.ToUInt32(textClipX.Text)
+            ' digit string above UInteger.MaxValue ends the click without a call.
+            If Not UInt32.TryParse(textClipX.Text, nHorMargin) Then Return
         End If
         If textClipY.Text <> "" Then
-            nVerMargin = Convert.ToUInt32(textClipY.Text)
+            If Not UInt32.TryParse(textClipY.Text, nVerMargin) Then Return
         End If
         ' Always 1, so every Set Clip call turns centred clipping on with the given left/top.
         Dim bClipBlank As Integer = Convert.ToInt32(True)
@@ -749,27 +748,29 @@ Public Partial Class MainWindow
     End Sub
     Private Sub textClipX_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs)
         Dim nPos As Integer = textClipX.SelectionStart
+        Dim nLen As Integer = textClipX.Text.Length
         Dim reg As Regex = New Regex("[^0-9]+")
         ' Writing Text raises this handler again. The second pass finds only digits and
         ' changes nothing, which ends the recursion.
         textClipX.Text = reg.Replace(textClipX.Text, "")
-        If (textClipX.SelectionStart = 0) Then
+        If (nPos = 0) Then
             textClipX.SelectionStart = 0
         Else
-            textClipX.SelectionStart = nPos
+            textClipX.SelectionStart = Math.Max(0, nPos - (nLen - textClipX.Text.Length))
         End If
 
     End Sub
 
     Private Sub textClipY_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs)
         Dim nPos As Integer = textClipY.SelectionStart
+        Dim nLen As Integer = textClipY.Text.Length
         Dim reg As Regex = New Regex("[^0-9]+")
         ' Same digit filter and recursion as textClipX_TextChanged.
         textClipY.Text = reg.Replace(textClipY.Text, "")
-        If (textClipY.SelectionStart = 0) Then
+        If (nPos = 0) Then
             textClipY.SelectionStart = 0
         Else
-            textClipY.SelectionStart = nPos
+            textClipY.SelectionStart = Math.Max(0, nPos - (nLen - textClipY.Text.Length))
         End If
     End Sub
 
