@@ -1485,6 +1485,9 @@ Public Partial Class MainWindow
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning)
                 Return
             End If
+        Else
+            System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning)
+            Return
         End If
         Dim nWidth As Integer = 107
         Dim nHeight As Integer = 150
