@@ -59,7 +59,7 @@ namespace ValdeTro
             // to 5 for BMP, JPG, PNG, GIF and TIFF. Code 6 asks the decoder for pen points instead
             // of an image file, and the file name passed is then the dialog's default, which is
             // empty.
-            int retValue = ImportDll.PPL1000_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPL1000_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -137,7 +137,7 @@ namespace ValdeTro
 
             // Same code mapping as the L1000 path: the combo index plus one, where 6 means a point
             // list and 1 to 5 mean image formats.
-            int retValue = ImportDll.PPLC700_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPLC700_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -204,7 +204,7 @@ namespace ValdeTro
 
             // Same code mapping as the L1000 path: the combo index plus one, where 6 means a point
             // list and 1 to 5 mean image formats.
-            int retValue = ImportDll.PPE640_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPE640_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -272,7 +272,7 @@ namespace ValdeTro
 
             // Same code mapping as the L1000 path: the combo index plus one, where 6 means a point
             // list and 1 to 5 mean image formats.
-            int retValue = ImportDll.PPL401F_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPL401F_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -493,7 +493,7 @@ namespace ValdeTro
                 int width = panelDrawArea.Width;
                 // The image is scaled to the panel width, keeping its aspect ratio. Example: an
                 // 800x400 image in a 600x500 panel draws at 600x300.
-                int height = (int)((float)width * (float)imgSave.Height / (float)imgSave.Width);
+                int height = (int)((float)width * imgSave.Height / imgSave.Width);
                 // The spare height is split evenly, so the image is centred vertically. In the
                 // example above y = (500 - 300) >> 1 = 100. The result is negative if the scaled
                 // image is taller than the panel.
@@ -571,10 +571,6 @@ namespace ValdeTro
             strLocalPath = strLocalPath + @"\";
             strLocalPath += @"sample.txt";
             StringBuilder sb = new StringBuilder(strLocalPath);
-
-            bool bUTF8 = false;
-            // The converted value is thrown away, so this line has no effect.
-            Convert.ToInt32(bUTF8);
 
             // Upload is only wired for L398, L500 and L501F; other devices report return=0 without
             // calling the library.

@@ -879,8 +879,7 @@ namespace ValdeTro
         /// </summary>
         private void comboBox_Device_SelectedIndexChanged(object sender, EventArgs e)
         {
-            Int32 deviceIndex = this.comboBox_Device.SelectedIndex;
-            String strDevice = comboBox_Device.Items[deviceIndex].ToString();
+            String strDevice = comboBox_Device.Items[comboBox_Device.SelectedIndex].ToString();
 
             // The comparison ignores case, so the label text only has to match apart from letter
             // case.

@@ -113,7 +113,7 @@ namespace ValdeTro
             StringBuilder ppFileName = new StringBuilder(saveDlg.FileName);
             StringBuilder strData = new StringBuilder(textBoxfile.Text);
 
-            int retValue = ImportDll.PPL398_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPL398_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -179,7 +179,7 @@ namespace ValdeTro
             StringBuilder ppFileName = new StringBuilder(saveDlg.FileName);
             StringBuilder strData = new StringBuilder(textBoxfile.Text);
 
-            int retValue = ImportDll.PPNature_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPNature_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -245,7 +245,7 @@ namespace ValdeTro
             StringBuilder ppFileName = new StringBuilder(saveDlg.FileName);
             StringBuilder strData = new StringBuilder(textBoxfile.Text);
 
-            int retValue = ImportDll.PPL500_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPL500_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -311,7 +311,7 @@ namespace ValdeTro
             StringBuilder ppFileName = new StringBuilder(saveDlg.FileName);
             StringBuilder strData = new StringBuilder(textBoxfile.Text);
 
-            int retValue = ImportDll.PPL501F_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPL501F_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {
@@ -377,7 +377,7 @@ namespace ValdeTro
             StringBuilder ppFileName = new StringBuilder(saveDlg.FileName);
             StringBuilder strData = new StringBuilder(textBoxfile.Text);
 
-            int retValue = ImportDll.PPW300_Base64Decode(m_deviceID, imageType, strData, ppFileName);
+            ImportDll.PPW300_Base64Decode(m_deviceID, imageType, strData, ppFileName);
 
             if (imageType != 6)
             {

@@ -118,8 +118,7 @@ namespace ValdeTro
             {
                 sTextForm.StartPosition = FormStartPosition.CenterParent;
                 sTextForm.UpdateDisplayTextList(m_displayTextListOnDevice);
-                DialogResult diagRes = sTextForm.ShowDialog(this);
-                if (diagRes == DialogResult.OK)
+                if (sTextForm.ShowDialog(this) == DialogResult.OK)
                 {
                     ImportDll.DisplayStringList textList = sTextForm.GetDisplayTextList();
                     // Nothing is cleared or sent when the dialog returns an empty list, so the pad
