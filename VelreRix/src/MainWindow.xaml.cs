@@ -744,8 +744,6 @@ namespace VelreRix
             }
             int width = 107;
             int height = 150;
-            int nDrawWidth = (int)this.DrawRegion.Width;
-            int nDrawHeight = (int)this.DrawRegion.Height;
             // This centres a 107x150 fingerprint box inside the 1180x620 signing area: (1180 -
             // 107) >> 1 = 536 and (620 - 150) >> 1 = 235. The coordinates are relative to the
             // L1000 sign window, not the main window.
@@ -2074,8 +2072,6 @@ namespace VelreRix
             // The DPI combo's zero-based index is passed directly to the SDK as the resolution
             // selector, so the item order in the XAML matters.
             int sel = comboBox_dpi.SelectedIndex;
-            ComboBoxItem cb = (ComboBoxItem)comboBox_dpi.SelectedItem;
-            String strdpi = cb.Content.ToString();
 
             int ret = 0; //返回结果
 
@@ -3572,15 +3568,13 @@ namespace VelreRix
                     Clip_y = Convert.ToUInt32(tmp_char_y);
                 }
             }
-            catch (FormatException e1)
+            catch (FormatException)
             {
-                string err = e1.Message;
                 System.Windows.MessageBox.Show("Input Clip X, Y should be positive value !", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
-            catch(System.OverflowException e2)
+            catch (System.OverflowException)
             {
-                string err = e2.Message;
                 System.Windows.MessageBox.Show("Input Clip X, Y should be positive value !", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
@@ -3829,11 +3823,8 @@ namespace VelreRix
             string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + sTemp;
             StringBuilder fileName = new StringBuilder(sSaveFileName);
 
-            // The frame rate is read from the index. The item text is read but not used in the
-            // call.
+            // The frame rate is read from the index, not from the item text.
             int sel = comboBox_FPS.SelectedIndex;
-            ComboBoxItem cb = (ComboBoxItem)comboBox_FPS.SelectedItem;
-            String fpsText = cb.Content.ToString();
             // The FPS combo index is sent as 1 for 30 fps and 2 for 60 fps, not as the frame rate
             // itself.
             int cur_fps = sel + 1;

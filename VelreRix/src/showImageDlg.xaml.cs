@@ -24,8 +24,7 @@ namespace VelreRix
             InitializeComponent();
             if (System.IO.File.Exists(strfile + strfilename)) 
             {
-                string fileName = strfile +strfilename;
-                string localFilePath = fileName;                
+                string localFilePath = strfile + strfilename;
                 if (File.Exists(localFilePath))
                 {
                     // Image.FromFile keeps the file open until Dispose, so the pixels are copied
@@ -54,8 +53,7 @@ namespace VelreRix
 
         private void SaveBtn_Click(object sender, RoutedEventArgs e)
         {
-            string fileName = strfile + strfilename;
-            string localFilePath = fileName;
+            string localFilePath = strfile + strfilename;
             if (File.Exists(localFilePath))
             {
                 System.Windows.Forms.FolderBrowserDialog wfb = new System.Windows.Forms.FolderBrowserDialog();
