@@ -600,7 +600,6 @@ Partial Public Class MainWnd
 #Region "L500 functions"
 
     Private Sub InitialL500Device()
-        Dim x As Int32
         Me.panelDrawArea.Show()
         ' The pad draws into the panel's client area, starting at 0, 0.
         Dim bRet As Boolean = ImportDll.PPL500_InitialDevice(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, Me.panelDrawArea.Handle, 0, 0, Me.panelDrawArea.ClientSize.Width, Me.panelDrawArea.ClientSize.Height)
@@ -624,8 +623,8 @@ Partial Public Class MainWnd
             _RealDataCallback = New ImportDll.NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
 
-        x = ImportDll.PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        x = ImportDll.PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        ImportDll.PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        ImportDll.PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         Me.m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE
         ' The timer runs every 50 ms.
         Me.Timer1.Interval = 50
@@ -678,8 +677,8 @@ Partial Public Class MainWnd
             _RealDataCallback = New ImportDll.NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
 
-        Dim x As Int32 = ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        x = ImportDll.PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        ImportDll.PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        ImportDll.PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         Me.m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE
         Me.Timer1.Interval = 50
         Me.Timer1.Start()

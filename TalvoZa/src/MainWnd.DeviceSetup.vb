@@ -200,9 +200,8 @@ Partial Public Class MainWnd
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
-        Dim nret As Integer
-        nret = PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nret = PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE
 
         ' A 50 ms interval gives about 20 timer ticks per second while a pad is running.
@@ -226,9 +225,8 @@ Partial Public Class MainWnd
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
-        Dim nret As Integer
-        nret = PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nret = PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE
 
         Timer1.Interval = 50
@@ -252,9 +250,8 @@ Partial Public Class MainWnd
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
-        Dim nret As Integer
-        nret = PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nret = PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE
 
 
@@ -305,8 +302,8 @@ Partial Public Class MainWnd
         If _RealDataCallback Is Nothing Then
             _RealDataCallback = New NOTIFYREALTIMESIGNDATA(AddressOf RealTimeDataCallback)
         End If
-        iRet = PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        iRet = PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE
 
         Timer1.Interval = 50

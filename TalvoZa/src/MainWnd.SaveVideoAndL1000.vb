@@ -264,10 +264,10 @@ Partial Public Class MainWnd
                 _StatusCallback = AddressOf TelraRixStatusNotify  '为状态改变回调函数设置一个函数实例。用于接收签名状态更新。
             End If
 
-            Dim ret As Integer = ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
+            ImportDll.PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
             Dim threshold As Integer = 20             '先录入前 20 个指纹特征点，录入行为。
-            ret = ImportDll.PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, threshold)
+            ImportDll.PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, threshold)
 
         End If
     End Sub

@@ -193,10 +193,10 @@ Partial Public Class MainWnd
 
 
 		' Register Sign Status Notification Function
-		Dim nRet As Integer = ImportDll.PPL398_SignatureStatusCallback(Me.m_deviceID, Me._StatusCallback)
+		ImportDll.PPL398_SignatureStatusCallback(Me.m_deviceID, Me._StatusCallback)
 
 		' Register Real Time Sign Data Retrieve Notification Function
-		nRet = ImportDll.PPL398_RealTimeSignatureDataCallback(Me.m_deviceID, _RealDataCallback)
+		ImportDll.PPL398_RealTimeSignatureDataCallback(Me.m_deviceID, _RealDataCallback)
 		Me.m_deviceID = ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE
 		' A 50 ms interval polls the device about 20 times per second.
 		Me.Timer1.Interval = 50
