@@ -650,7 +650,7 @@ Partial Public Class MainWnd
             Return
         End If
 
-        Dim strtemp As String
+        Dim strError As String
         ' The fingerprint area has a fixed size of 135 x 150 pixels.
         width = 135 'the width of display region (unit: pixel) for returned fingerprint image by PPL501F_GetFPImage()
         height = 150 'the height of display region (unit: pixel) for returned fingerprint image by PPL501F_GetFPImage()
@@ -664,8 +664,8 @@ Partial Public Class MainWnd
         ' Any nonzero result aborts the setup. The device is already initialised at this point,
         ' but m_deviceID, the callbacks and the buttons are left unchanged.
         If retValue <> 0 Then
-            strtemp = "PPL501F_SetDisplayedFPImageAt(), error = " + retValue.ToString()
-            MessageBox.Show(strtemp, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            strError = "PPL501F_SetDisplayedFPImageAt(), error = " + retValue.ToString()
+            MessageBox.Show(strError, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
 

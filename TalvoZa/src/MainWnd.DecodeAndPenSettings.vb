@@ -71,8 +71,8 @@ Partial Public Class MainWnd
 			' Field 1 is X, 2 is Y and 3 is the End value, matching the labels printed below.
 			Dim x As Integer = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPL501F_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		' The buffer is released only after every point has been read.
@@ -128,8 +128,8 @@ Partial Public Class MainWnd
 		For i As Integer = 0 To pkg_size - 1 Step 1
 			Dim x As Integer = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPW300_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		ImportDll.PPW300_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -184,8 +184,8 @@ Partial Public Class MainWnd
 		For i As Integer = 0 To pkg_size - 1 Step 1
 			Dim x As Integer = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPL1000_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		ImportDll.PPL1000_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -240,8 +240,8 @@ Partial Public Class MainWnd
 		For i As Integer = 0 To pkg_size - 1 Step 1
 			Dim x As Integer = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPLC700_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		ImportDll.PPLC700_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -296,8 +296,8 @@ Partial Public Class MainWnd
 		For i As Integer = 0 To pkg_size - 1 Step 1
 			Dim x As Integer = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPE640_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		ImportDll.PPE640_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -352,8 +352,8 @@ Partial Public Class MainWnd
 		For i As Integer = 0 To pkg_size - 1 Step 1
 			Dim x As Integer = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 1)
 			Dim y As Integer = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 2)
-			Dim end1 As Integer = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 3)
-			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, end1, ControlChars.NewLine)
+			Dim strokeEnd As Integer = ImportDll.PPL401F_GetDecodePacketsData(m_deviceID, i, 3)
+			result.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", i, x, y, strokeEnd, ControlChars.NewLine)
 		Next
 		textBoxfile.Text = result.ToString
 		ImportDll.PPL401F_PacketsBase64EncodeFree(m_deviceID, strBuf)
@@ -655,11 +655,11 @@ Partial Public Class MainWnd
 				Dim infoValue As IntPtr
 				ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, nInfoId, infoValue)
 				Dim sb As New StringBuilder
-				Dim V As Integer = infoValue.ToInt32()
+				Dim driverVersion As Integer = infoValue.ToInt32()
 				' The low 16 bits go after the dot and the high 16 bits before it. For example,
 				' 0x00020005 gives high 2 and low 5 and shows as 2.5.
-				Dim vMinor As Integer = (V And &HFFFF)
-				Dim vMajor As Long = ((V / 65536) And &HFFFF)
+				Dim vMinor As Integer = (driverVersion And &HFFFF)
+				Dim vMajor As Long = ((driverVersion / 65536) And &HFFFF)
 				' The placeholders are swapped on purpose, so the high word prints first.
 				sb.AppendFormat("{1}.{0}", vMinor, vMajor)
 				Me.textL398Status.Text = sb.ToString

@@ -62,12 +62,12 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
+                Dim driverVersion As Int32 = pValue.ToInt32()
                 ' The low 16 bits give the minor number and the next 16 bits the major, shown as
                 ' major.minor. For example, 131077 (0x00020005) gives 131077 / 65536 = 2 and
                 ' 131077 And 65535 = 5, so the text reads "2.5". The / here is floating division,
                 ' so its result is rounded to a whole number before And is applied.
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
 
@@ -121,8 +121,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -175,8 +175,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -229,8 +229,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPW300_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -283,8 +283,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPL1000_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -337,8 +337,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPLC700_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -391,8 +391,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPE640_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub
@@ -445,8 +445,8 @@ Partial Public Class MainWnd
                 Dim pValue As System.IntPtr
                 ImportDll.PPL401F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, nInfoId, pValue)
                 Dim infoStr As New System.Text.StringBuilder
-                Dim pInfo As Int32 = pValue.ToInt32()
-                infoStr.AppendFormat("{1}.{0}", pInfo And 65535, (pInfo / 65536) And 65535)
+                Dim driverVersion As Int32 = pValue.ToInt32()
+                infoStr.AppendFormat("{1}.{0}", driverVersion And 65535, (driverVersion / 65536) And 65535)
                 textL398Status.Text = infoStr.ToString()
         End Select
     End Sub

@@ -18,55 +18,55 @@ Partial Public Class MainWnd
         End If
 
         ' No selection (-1) falls back to point 0 for the packet request.
-        Dim btn As Integer = combL398GetPoint.SelectedIndex
-        If btn < 0 Then
-            btn = 0
+        Dim pointIndex As Integer = combL398GetPoint.SelectedIndex
+        If pointIndex < 0 Then
+            pointIndex = 0
         End If
 
         Dim packets As New tagPACKETS()
-        packets.btn = btn
+        packets.btn = pointIndex
         Dim ret As Integer = 0
         Dim sbuf As StringBuilder
         Dim timeToInkPt As String
-        Dim ptrTimeArray As IntPtr = New IntPtr()
+        Dim ptrInkPointTime As IntPtr = New IntPtr()
 
         ' If m_deviceID matches no branch, ret stays 0 and the default packet values are shown as
         ' if they were read.
         If (m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE) Then
             ret = PPL398_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPL398_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPL398_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPNature_DEVICE) Then
             ret = PPNature_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPNature_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPNature_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE) Then
             ret = PPL500_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPL500_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPL500_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE) Then
             ret = PPL501F_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPL501F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPL501F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
             ret = PPW300_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPW300_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPW300_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE) Then
             ret = PPL1000_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPL1000_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPL1000_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE) Then
             ret = PPLC700_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPLC700_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPLC700_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE) Then
             ret = PPE640_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPE640_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPE640_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE) Then
             ret = PPL401F_getPackets(m_deviceID, packets)
-            ptrTimeArray = PPL401F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
+            ptrInkPointTime = PPL401F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex)
 
         End If
 
@@ -74,8 +74,8 @@ Partial Public Class MainWnd
         sbuf = New StringBuilder()
 
         ' Copies the native time string into managed memory. This must happen before the
-        ' FreeInkPointTime calls below, which release the memory ptrTimeArray points to.
-        timeToInkPt = Marshal.PtrToStringAnsi(ptrTimeArray)
+        ' FreeInkPointTime calls below, which release the memory ptrInkPointTime points to.
+        timeToInkPt = Marshal.PtrToStringAnsi(ptrInkPointTime)
 
         If ret = 0 Then
             ' bStrokeEnd is shown as 1 or 0 rather than True or False.
@@ -96,34 +96,34 @@ Partial Public Class MainWnd
         ' The time string is owned by the device library and must be returned through the same
         ' family's FreeInkPointTime. A zero pointer means no time was allocated, for example when
         ' no branch above matched.
-        If Not ptrTimeArray = IntPtr.Zero Then
+        If Not ptrInkPointTime = IntPtr.Zero Then
 
             If m_deviceID = DEVICE_TYPE_ID.PPNature_DEVICE Then
-                PPNature_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPNature_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPL398_DEVICE Then
-                PPL398_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPL398_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPL500_DEVICE Then
-                PPL500_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPL500_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE Then
-                PPL501F_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPL501F_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE Then
-                PPW300_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPW300_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE Then
-                PPL1000_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPL1000_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE Then
-                PPLC700_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPLC700_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE Then
-                PPE640_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPE640_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             ElseIf m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE Then
-                PPL401F_FreeInkPointTime(m_deviceID, ptrTimeArray)
+                PPL401F_FreeInkPointTime(m_deviceID, ptrInkPointTime)
 
             End If
         End If
@@ -658,7 +658,7 @@ Partial Public Class MainWnd
 
         Dim X As Integer = 0
         Dim Y As Integer = 0
-        Dim uiEndIdx As Integer = 0
+        Dim strokeEnd As Integer = 0
 
         ' Decoded packets are read back one at a time after Base64Decode. Field 1 is X, field 2 is
         ' Y and field 3 is the end marker, as the loop uses them. A count of 0 leaves the box
@@ -671,10 +671,10 @@ Partial Public Class MainWnd
 
             X = PPL398_GetDecodePacketsData(m_deviceID, Idx, 1)
             Y = PPL398_GetDecodePacketsData(m_deviceID, Idx, 2)
-            uiEndIdx = PPL398_GetDecodePacketsData(m_deviceID, Idx, 3)
+            strokeEnd = PPL398_GetDecodePacketsData(m_deviceID, Idx, 3)
 
 
-            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, uiEndIdx, vbCrLf)
+            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, strokeEnd, vbCrLf)
 
         Next
 
@@ -750,7 +750,7 @@ Partial Public Class MainWnd
 
         Dim X As Integer = 0
         Dim Y As Integer = 0
-        Dim uiEndIdx As Integer = 0
+        Dim strokeEnd As Integer = 0
 
         Dim nCount As Integer = PPNature_GetTotalDecodePacketsNumber(m_deviceID)
 
@@ -760,10 +760,10 @@ Partial Public Class MainWnd
 
             X = PPNature_GetDecodePacketsData(m_deviceID, Idx, 1)
             Y = PPNature_GetDecodePacketsData(m_deviceID, Idx, 2)
-            uiEndIdx = PPNature_GetDecodePacketsData(m_deviceID, Idx, 3)
+            strokeEnd = PPNature_GetDecodePacketsData(m_deviceID, Idx, 3)
 
 
-            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, uiEndIdx, vbCrLf)
+            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, strokeEnd, vbCrLf)
 
         Next
 
@@ -837,7 +837,7 @@ Partial Public Class MainWnd
 
         Dim X As Integer = 0
         Dim Y As Integer = 0
-        Dim uiEndIdx As Integer = 0
+        Dim strokeEnd As Integer = 0
 
         Dim nCount As Integer = PPL500_GetTotalDecodePacketsNumber(m_deviceID)
 
@@ -847,10 +847,10 @@ Partial Public Class MainWnd
 
             X = PPL500_GetDecodePacketsData(m_deviceID, Idx, 1)
             Y = PPL500_GetDecodePacketsData(m_deviceID, Idx, 2)
-            uiEndIdx = PPL500_GetDecodePacketsData(m_deviceID, Idx, 3)
+            strokeEnd = PPL500_GetDecodePacketsData(m_deviceID, Idx, 3)
 
 
-            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, uiEndIdx, vbCrLf)
+            sb.AppendFormat("index = {0}, X = {1}, Y = {2}, End = {3}{4}", Idx, X, Y, strokeEnd, vbCrLf)
 
         Next
 

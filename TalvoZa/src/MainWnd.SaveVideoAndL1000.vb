@@ -72,12 +72,12 @@ Partial Public Class MainWnd
             ' previewPath stays the saved file itself.
             If drawingImageIndex = 7 Then
                 previewPath = previewPath.Replace(".pdf", ".jpg")  '先用 JPEG 类型存储一张 PDF预览图片
-                Dim tmpfileStr As New StringBuilder(previewPath)
-                nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tmpfileStr, dpiIndex)
+                Dim previewFileStr As New StringBuilder(previewPath)
+                nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, previewFileStr, dpiIndex)
             ElseIf drawingImageIndex = 8 Then
                 previewPath = previewPath.Replace(".svg", ".jpg")  '先用 JPEG 类型存储一张 SVG 预览图片
-                Dim tmpfileStr As New StringBuilder(previewPath)
-                nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tmpfileStr, dpiIndex)
+                Dim previewFileStr As New StringBuilder(previewPath)
+                nRes = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, previewFileStr, dpiIndex)
             End If
             ' nRes here replaces the preview's result, so the status line reports only the
             ' main save.
@@ -91,15 +91,15 @@ Partial Public Class MainWnd
             ' straight after drawing.
             Dim previewImage As Image = System.Drawing.Image.FromFile(previewPath)
             Dim drawGraphics As Graphics = Graphics.FromHwnd(panelDrawArea.Handle)
-            Dim scalingFactor As Integer = panelDrawArea.Width
+            Dim previewWidth As Integer = panelDrawArea.Width
             ' The image is scaled to the panel width with its aspect ratio kept. For a 500 px
             ' wide panel and a 1180x620 image, newHeight = CInt(500*620/1180) = 263.
-            Dim newHeight As Integer = CInt(scalingFactor * previewImage.Height / previewImage.Width)
+            Dim newHeight As Integer = CInt(previewWidth * previewImage.Height / previewImage.Width)
             ' Centres the image vertically: with a panel height of 400 and newHeight 263, offsetY
             ' = 137 >> 1 = 68. The offset goes negative when the scaled image is taller than
             ' the panel.
             Dim offsetY As Integer = (panelDrawArea.Height - newHeight) >> 1
-            drawGraphics.DrawImage(previewImage, 0, offsetY, scalingFactor, newHeight)
+            drawGraphics.DrawImage(previewImage, 0, offsetY, previewWidth, newHeight)
             previewImage.Dispose()
             drawGraphics.Dispose()
         ElseIf m_deviceID = ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE Then
