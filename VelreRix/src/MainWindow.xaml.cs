@@ -17,8 +17,8 @@ namespace VelreRix
     /// </summary>
     public partial class MainWindow
     {
-        private static String strfile = System.Environment.GetEnvironmentVariable("TEMP");
-        private static String strfilename = "\\TelraRixTempImage.bmp";
+        private static String tempFolder = System.Environment.GetEnvironmentVariable("TEMP");
+        private static String tempImageName = "\\TelraRixTempImage.bmp";
         private const int MAX_PATH = 260;
         private const int L1000_SCREEN_WIDTH = 1280;
         private const int L1000_SCREEN_HEIGHT = 800;
@@ -1898,75 +1898,75 @@ namespace VelreRix
 
         private void GetPointL398Btn_Click(object sender, System.Windows.RoutedEventArgs e)
         {
-            int length;
+            int packetIndex;
             // The packet list is empty until Size has been pressed.
             if (combL398GetPoint.Items.Count <= 0)
             {
                 return;
             }
 
-            length = combL398GetPoint.SelectedIndex;
+            packetIndex = combL398GetPoint.SelectedIndex;
 
             // With nothing selected, SelectedIndex is -1, so this falls back to the first packet.
-            if (length < 0) length = 0;
+            if (packetIndex < 0) packetIndex = 0;
 
-            ImportDll.tagPACKETS pib;
-            pib = new ImportDll.tagPACKETS();
+            ImportDll.tagPACKETS packet;
+            packet = new ImportDll.tagPACKETS();
             // btn carries the requested packet index into getPackets, and the call fills in X, Y,
             // pressure and the stroke-end flag.
-            pib.btn = length;
+            packet.btn = packetIndex;
             int ret = 0;
             IntPtr csTime = IntPtr.Zero;
 
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret = ImportDll.PPL398_getPackets(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, ref pib);
+                ret = ImportDll.PPL398_getPackets(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, ref packet);
                 csTime = ImportDll.PPL398_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret = ImportDll.PPNature_getPackets(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, ref pib);
+                ret = ImportDll.PPNature_getPackets(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, ref packet);
                 csTime = ImportDll.PPNature_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret = ImportDll.PPL500_getPackets(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, ref pib);
+                ret = ImportDll.PPL500_getPackets(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, ref packet);
                 csTime = ImportDll.PPL500_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret = ImportDll.PPL501F_getPackets(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, ref pib);
+                ret = ImportDll.PPL501F_getPackets(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, ref packet);
                 csTime = ImportDll.PPL501F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret = ImportDll.PPW300_getPackets(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, ref pib);
+                ret = ImportDll.PPW300_getPackets(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, ref packet);
                 csTime = ImportDll.PPW300_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                ret = ImportDll.PPL1000_getPackets(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, ref pib);
+                ret = ImportDll.PPL1000_getPackets(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, ref packet);
                 csTime = ImportDll.PPL1000_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret = ImportDll.PPLC700_getPackets(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, ref pib);
+                ret = ImportDll.PPLC700_getPackets(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, ref packet);
                 csTime = ImportDll.PPLC700_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret = ImportDll.PPE640_getPackets(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, ref pib);
+                ret = ImportDll.PPE640_getPackets(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, ref packet);
                 csTime = ImportDll.PPE640_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret = ImportDll.PPL401F_getPackets(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, ref pib);
+                ret = ImportDll.PPL401F_getPackets(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, ref packet);
                 csTime = ImportDll.PPL401F_GetInkPointTime(m_deviceID, combL398GetPoint.SelectedIndex);
             }
 
             StringBuilder point = new StringBuilder();
             // The time string is copied into managed memory before the native buffer is released
-            // below. Freeing it first would leave csString reading freed memory.
-            string csString = Marshal.PtrToStringAnsi(csTime);
+            // below. Freeing it first would leave timeText reading freed memory.
+            string timeText = Marshal.PtrToStringAnsi(csTime);
             // A non-zero return is shown as a raw code, and the packet fields are not printed.
             if (ret == 0)
             {
-                point.AppendFormat("index={0},X={1},Y={2},pressure={3}, time = {4},End={5}", pib.btn, pib.X, pib.Y, pib.Press, csString, pib.bStrokeEnd ? 1 : 0);
+                point.AppendFormat("index={0},X={1},Y={2},pressure={3}, time = {4},End={5}", packet.btn, packet.X, packet.Y, packet.Press, timeText, packet.bStrokeEnd ? 1 : 0);
             }
             else
             {
@@ -2065,8 +2065,8 @@ namespace VelreRix
 
             // The file name is built from the current time to the second. Two saves within the
             // same second produce the same path.
-            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
-            string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + sTemp;
+            string timeStampedName = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
+            string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + timeStampedName;
             StringBuilder fileName = new StringBuilder(sSaveFileName);
 
             // The DPI combo's zero-based index is passed directly to the SDK as the resolution
@@ -2102,36 +2102,36 @@ namespace VelreRix
 
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                string sFileTemp = sSaveFileName;
+                string previewPath = sSaveFileName;
                 // On the L1000, code 7 is PDF. A JPG copy (code 2) is written beside it because
                 // the preview below loads the file through BitmapImage, and that class cannot
                 // decode PDF or SVG. The PDF itself is still written by the call after this block.
                 if (format == 7)//pdf
                 {
-                    sFileTemp = sFileTemp.Replace(".pdf", ".jpg");
-                    StringBuilder tempNameBuilder = new StringBuilder(sFileTemp);
+                    previewPath = previewPath.Replace(".pdf", ".jpg");
+                    StringBuilder tempNameBuilder = new StringBuilder(previewPath);
                     ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, sel);
                     
                 }else if (format == 8)
                 {
                     // Code 8 is SVG. It gets the same JPG side copy as PDF so the preview has a
                     // raster file to load.
-                    sFileTemp = sFileTemp.Replace(".svg", ".jpg");
-                    StringBuilder tempNameBuilder = new StringBuilder(sFileTemp);
+                    previewPath = previewPath.Replace(".svg", ".jpg");
+                    StringBuilder tempNameBuilder = new StringBuilder(previewPath);
                     ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, tempNameBuilder, sel);
                 }
                 // This writes the file in the format the user chose. The return value replaces any
                 // result from the JPG side copy, so only this call's result is shown.
                 ret = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, fileName, sel);
-                if (!File.Exists(sFileTemp))
+                if (!File.Exists(previewPath))
                 {
                     this.textL398Status.Text = sSaveFileName + ", result : " + ret;
                     return;
                 }
                 ImageBrush imgBrush = new ImageBrush();
-                // sFileTemp points to the JPG copy for PDF and SVG and to the saved file for every
+                // previewPath points to the JPG copy for PDF and SVG and to the saved file for every
                 // other format. The file must already exist on disk when the Uri is loaded.
-                imgBrush.ImageSource = new System.Windows.Media.Imaging.BitmapImage(new Uri(sFileTemp, UriKind.Absolute));
+                imgBrush.ImageSource = new System.Windows.Media.Imaging.BitmapImage(new Uri(previewPath, UriKind.Absolute));
                 imgBrush.Stretch = Stretch.Uniform;
                 // The saved signature is shown in the local draw region because on the L1000 the
                 // ink is drawn on the pad's own screen window, not here.
@@ -3277,49 +3277,49 @@ namespace VelreRix
                 g = 0;
                 b = 0;
             }
-            int ret2 = 0;
+            int ret = 0;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret2 = ImportDll.PPL398_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPL398_SetPenColor(m_deviceID, r, g, b);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret2 = ImportDll.PPNature_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPNature_SetPenColor(m_deviceID, r, g, b);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret2 = ImportDll.PPL500_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPL500_SetPenColor(m_deviceID, r, g, b);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret2 = ImportDll.PPL501F_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPL501F_SetPenColor(m_deviceID, r, g, b);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret2 = ImportDll.PPW300_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPW300_SetPenColor(m_deviceID, r, g, b);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                ret2 = ImportDll.PPL1000_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPL1000_SetPenColor(m_deviceID, r, g, b);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret2 = ImportDll.PPLC700_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPLC700_SetPenColor(m_deviceID, r, g, b);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret2 = ImportDll.PPE640_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPE640_SetPenColor(m_deviceID, r, g, b);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret2 = ImportDll.PPL401F_SetPenColor(m_deviceID, r, g, b);
+                ret = ImportDll.PPL401F_SetPenColor(m_deviceID, r, g, b);
             }
             
-            this.textL398Status.Text = ret2.ToString();
+            this.textL398Status.Text = ret.ToString();
         }
 
         private void SetNaturePenStyle()
         {
             // The style combo index is passed unchanged as the SDK pen style.
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPNature_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPNature_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3327,9 +3327,9 @@ namespace VelreRix
         /// </summary>
         private void SetL398PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPL398_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPL398_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3337,9 +3337,9 @@ namespace VelreRix
         /// </summary>
         private void SetL500PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPL500_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPL500_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3347,9 +3347,9 @@ namespace VelreRix
         /// </summary>
         private void SetL501FPenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPL501F_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPL501F_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3357,9 +3357,9 @@ namespace VelreRix
         /// </summary>
         private void SetW300PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPW300_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPW300_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3367,9 +3367,9 @@ namespace VelreRix
         /// </summary>
         private void SetL1000PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPL1000_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPL1000_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3377,9 +3377,9 @@ namespace VelreRix
         /// </summary>
         private void SetLC700PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPLC700_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPLC700_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3387,9 +3387,9 @@ namespace VelreRix
         /// </summary>
         private void SetE640PenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPE640_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPE640_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3397,9 +3397,9 @@ namespace VelreRix
         /// </summary>
         private void SetL401FPenStyle()
         {
-            uint point = Convert.ToUInt32(combL398Style.SelectedIndex);
-            int ret1 = ImportDll.PPL401F_SetPenStyle(m_deviceID, point);
-            this.textL398Status.Text = ret1.ToString();
+            uint penStyle = Convert.ToUInt32(combL398Style.SelectedIndex);
+            int ret = ImportDll.PPL401F_SetPenStyle(m_deviceID, penStyle);
+            this.textL398Status.Text = ret.ToString();
         }
 
         /// <summary>
@@ -3552,20 +3552,20 @@ namespace VelreRix
         /// <param name="e"></param>
         private void SetClipL398Btn_Click(object sender, System.Windows.RoutedEventArgs e)
         {
-            string tmp_char_x = this.textClipX.Text;
-            string tmp_char_y = this.textClipY.Text;
+            string clipXText = this.textClipX.Text;
+            string clipYText = this.textClipY.Text;
             uint Clip_x = 0, Clip_y = 0;
             try
             {
                 // An empty box leaves that clip dimension at 0. Negative or non-numeric text shows
                 // a warning and sends nothing.
-                if (tmp_char_x != "")
+                if (clipXText != "")
                 {
-                    Clip_x = Convert.ToUInt32(tmp_char_x);
+                    Clip_x = Convert.ToUInt32(clipXText);
                 }
-                if (tmp_char_y != "")
+                if (clipYText != "")
                 {
-                    Clip_y = Convert.ToUInt32(tmp_char_y);
+                    Clip_y = Convert.ToUInt32(clipYText);
                 }
             }
             catch (FormatException)
@@ -3619,7 +3619,7 @@ namespace VelreRix
 
             Thread.Sleep(50);
             // The fixed temporary bitmap in the TEMP folder is deleted after a clip change.
-            string sfile = strfile + strfilename;
+            string sfile = tempFolder + tempImageName;
             if (File.Exists(sfile))
                 File.Delete(sfile);
         }
@@ -3718,40 +3718,40 @@ namespace VelreRix
             // index 2 gives width 3.
             uint width = Convert.ToUInt32(combWidth.SelectedIndex);             //获取当前画笔的width
             width = width + 1;
-            int ret1 = 0;
+            int ret = 0;
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret1 = ImportDll.PPL398_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPL398_SetPenWidth(m_deviceID, width);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret1 = ImportDll.PPNature_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPNature_SetPenWidth(m_deviceID, width);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret1 = ImportDll.PPL500_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPL500_SetPenWidth(m_deviceID, width);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret1 = ImportDll.PPL501F_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPL501F_SetPenWidth(m_deviceID, width);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret1 = ImportDll.PPW300_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPW300_SetPenWidth(m_deviceID, width);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                ret1 = ImportDll.PPL1000_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPL1000_SetPenWidth(m_deviceID, width);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret1 = ImportDll.PPLC700_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPLC700_SetPenWidth(m_deviceID, width);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret1 = ImportDll.PPE640_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPE640_SetPenWidth(m_deviceID, width);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret1 = ImportDll.PPL401F_SetPenWidth(m_deviceID, width);
+                ret = ImportDll.PPL401F_SetPenWidth(m_deviceID, width);
             }
-            this.textL398Status.Text = ret1.ToString();
+            this.textL398Status.Text = ret.ToString();
         }
 
         private void okbtn_Click(object sender, RoutedEventArgs e)
@@ -3819,53 +3819,53 @@ namespace VelreRix
                 extension = ".wmv";
             }
 
-            string sTemp = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
-            string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + sTemp;
+            string timeStampedName = System.DateTime.Now.ToString("yyyyMMddHHmmss") + extension;
+            string sSaveFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "\\" + timeStampedName;
             StringBuilder fileName = new StringBuilder(sSaveFileName);
 
             // The frame rate is read from the index, not from the item text.
             int sel = comboBox_FPS.SelectedIndex;
             // The FPS combo index is sent as 1 for 30 fps and 2 for 60 fps, not as the frame rate
             // itself.
-            int cur_fps = sel + 1;
+            int fpsIndex = sel + 1;
 
             int ret = 0; //返回结果
 
             format = format + 1; //传参时的值为原值＋1
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
-                ret = ImportDll.PPL398_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPL398_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, format, fpsIndex, fileName);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE)
             {
-                ret = ImportDll.PPNature_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPNature_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, format, fpsIndex, fileName);
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE)
             {
-                ret = ImportDll.PPL500_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPL500_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, format, fpsIndex, fileName);
 
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             {
-                ret = ImportDll.PPL501F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPL501F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, format, fpsIndex, fileName);
 
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                ret = ImportDll.PPW300_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPW300_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, format, fpsIndex, fileName);
 
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                ret = ImportDll.PPL1000_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPL1000_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, format, fpsIndex, fileName);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE)
             {
-                ret = ImportDll.PPLC700_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPLC700_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, format, fpsIndex, fileName);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE)
             {
-                ret = ImportDll.PPE640_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPE640_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, format, fpsIndex, fileName);
             }else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE)
             {
-                ret = ImportDll.PPL401F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, format, cur_fps, fileName);
+                ret = ImportDll.PPL401F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, format, fpsIndex, fileName);
             }
 
             Thread.Sleep(100);
@@ -3974,12 +3974,12 @@ namespace VelreRix
             string base64String = string.Empty;
             // The fingerprint feature is always read through the PPL401F entry points. The button
             // is enabled only by EnableL401FBtn.
-            IntPtr STRptr = ImportDll.PPL401F_GetFPFeatureBase64Data(this.m_deviceID);
-            if (STRptr != IntPtr.Zero)
+            IntPtr pFeatureData = ImportDll.PPL401F_GetFPFeatureBase64Data(this.m_deviceID);
+            if (pFeatureData != IntPtr.Zero)
             {
                 // The string is copied before the SDK buffer is freed.
-                base64String = Marshal.PtrToStringAnsi(STRptr);
-                ImportDll.PPL401F_FreeFPFeatureBase64Data(this.m_deviceID, STRptr);
+                base64String = Marshal.PtrToStringAnsi(pFeatureData);
+                ImportDll.PPL401F_FreeFPFeatureBase64Data(this.m_deviceID, pFeatureData);
             }
             else
             {

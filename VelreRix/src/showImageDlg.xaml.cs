@@ -17,19 +17,19 @@ namespace VelreRix
         /// The image is read from and saved next to this fixed file under the TEMP folder; the
         /// constructor and Save both build the same path.
         /// </summary>
-        private static string strfile = System.Environment.GetEnvironmentVariable("TEMP");
-        private static string strfilename = "\\TelraRixTempImage.bmp";
+        private static string tempFolder = System.Environment.GetEnvironmentVariable("TEMP");
+        private static string tempImageName = "\\TelraRixTempImage.bmp";
         public showImageDlg()
         {
             InitializeComponent();
-            if (System.IO.File.Exists(strfile + strfilename)) 
+            if (System.IO.File.Exists(tempFolder + tempImageName)) 
             {
-                string localFilePath = strfile + strfilename;
+                string localFilePath = tempFolder + tempImageName;
                 if (File.Exists(localFilePath))
                 {
                     // Image.FromFile keeps the file open until Dispose, so the pixels are copied
                     // into a memory stream first and the file handle is released below.
-                    System.Drawing.Image img = System.Drawing.Image.FromFile(strfile + strfilename);
+                    System.Drawing.Image img = System.Drawing.Image.FromFile(tempFolder + tempImageName);
                     MemoryStream ms = new MemoryStream();
                     img.Save(ms, System.Drawing.Imaging.ImageFormat.Bmp);
                     // Rewind after saving, or BitmapImage would start reading at the end of the
@@ -53,7 +53,7 @@ namespace VelreRix
 
         private void SaveBtn_Click(object sender, RoutedEventArgs e)
         {
-            string localFilePath = strfile + strfilename;
+            string localFilePath = tempFolder + tempImageName;
             if (File.Exists(localFilePath))
             {
                 System.Windows.Forms.FolderBrowserDialog wfb = new System.Windows.Forms.FolderBrowserDialog();
@@ -61,11 +61,11 @@ namespace VelreRix
                 wfb.Description = "请选择保存pfx文件的目录";
                 if (wfb.ShowDialog() != System.Windows.Forms.DialogResult.OK)
                     return;
-                string dir = wfb.SelectedPath + "\\";
-                dir += "test.bmp";
+                string destPath = wfb.SelectedPath + "\\";
+                destPath += "test.bmp";
                 // Always written as test.bmp, overwriting any existing file of that name in the
                 // chosen folder.
-                File.Copy(localFilePath, dir, true);
+                File.Copy(localFilePath, destPath, true);
             }
             this.Close();
             
