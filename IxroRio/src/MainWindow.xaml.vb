@@ -802,8 +802,8 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPL398_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nRet = PPL398_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPL398_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPL398_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
         AddHandler m_dispatcherTimer.Tick, AddressOf dispatcherTimer_Tick
@@ -1386,8 +1386,8 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nRet = PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPL500_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPL500_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
         AddHandler m_dispatcherTimer.Tick, AddressOf dispatcherTimer_Tick
@@ -1427,8 +1427,8 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        nRet = PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nRet = PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPL501F_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPL501F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         ' Set again after the callbacks are registered.
         m_deviceID = DEVICE_TYPE_ID.PPL501F_DEVICE
 
@@ -1456,8 +1456,8 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nRet = PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPW300_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPW300_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -1519,10 +1519,10 @@ Public Partial Class MainWindow
             If (_StatusCallback Is Nothing) Then
                 _StatusCallback = AddressOf TelraRixStatusNotify
             End If
-            nRet = PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
+            PPL1000_SignatureStatusCallback(m_deviceID, _StatusCallback)
             ' The capture threshold is only set when the fingerprint path was accepted above.
             Dim nThreshold As Integer = 20
-            nRet = PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, nThreshold)
+            PPL1000_SetCaptureFPImageThresholdValue(m_deviceID, nThreshold)
         End If
     End Sub
 
@@ -1542,9 +1542,9 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPLC700_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
-        nRet = PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPLC700_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -1570,9 +1570,9 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        Dim nRet As Integer = PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPE640_SignatureStatusCallback(m_deviceID, _StatusCallback)
 
-        nRet = PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPE640_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPE640_DEVICE
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -1611,8 +1611,8 @@ Public Partial Class MainWindow
         If (_RealDataCallback Is Nothing) Then
             _RealDataCallback = AddressOf RealTimeDataCallback
         End If
-        nRet = PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
-        nRet = PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
+        PPL401F_SignatureStatusCallback(m_deviceID, _StatusCallback)
+        PPL401F_RealTimeSignatureDataCallback(m_deviceID, _RealDataCallback)
         m_deviceID = DEVICE_TYPE_ID.PPL401F_DEVICE
 
         m_dispatcherTimer = New System.Windows.Threading.DispatcherTimer()
@@ -3071,8 +3071,8 @@ Public Partial Class MainWindow
             If (displayTextList.ActualLength > 0) Then
                 ' The pad is cleared before the text is sent. The list is kept only when it
                 ' has entries, and the next dialog is seeded with it.
-                Dim nRes As Integer = PPL401F_Clear(m_deviceID)
-                nRes = PPL401F_SendTextToDevice(m_deviceID, displayTextList, 255, 0, 0)
+                PPL401F_Clear(m_deviceID)
+                PPL401F_SendTextToDevice(m_deviceID, displayTextList, 255, 0, 0)
                 Me.m_displayTextListOnDevice = displayTextList
             End If
         End If
