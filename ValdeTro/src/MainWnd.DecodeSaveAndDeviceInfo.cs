@@ -458,20 +458,20 @@ namespace ValdeTro
             }
             else if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             {
-                string strSaveFileJPG = myDocumentsPath + @"\" + strImageName;
+                string previewPath = myDocumentsPath + @"\" + strImageName;
                 // PDF and SVG cannot be loaded by Image.FromFile. A JPG copy (code 2) is written
                 // beside the file first so the preview below has something to load. For other
-                // formats strSaveFileJPG stays the real output path.
+                // formats previewPath stays the real output path.
                 if (imageType == 7)
                 {
-                    strSaveFileJPG = strSaveFileJPG.Replace(".pdf", ".jpg");
-                    StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
+                    previewPath = previewPath.Replace(".pdf", ".jpg");
+                    StringBuilder jpgPath = new StringBuilder(previewPath);
                     saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, jpgPath, dpiindex);
                 }
                 else if(imageType == 8)
                 {
-                    strSaveFileJPG = strSaveFileJPG.Replace(".svg", ".jpg");
-                    StringBuilder jpgPath = new StringBuilder(strSaveFileJPG);
+                    previewPath = previewPath.Replace(".svg", ".jpg");
+                    StringBuilder jpgPath = new StringBuilder(previewPath);
                     saveResult = ImportDll.PPL1000_SaveDrawingImage(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, 2, jpgPath, dpiindex);
                 }
 
@@ -481,12 +481,12 @@ namespace ValdeTro
 
                 // Image.FromFile keeps the file locked until Dispose. When the library wrote no file
                 // at that path, only the status is shown.
-                if (!System.IO.File.Exists(strSaveFileJPG))
+                if (!System.IO.File.Exists(previewPath))
                 {
                     textL398Status.Text = myDocumentsPath + @"\" + strImageName + ", result : " + saveResult;
                     return;
                 }
-                Image imgSave = Image.FromFile(@strSaveFileJPG);
+                Image imgSave = Image.FromFile(previewPath);
                 // Drawing with CreateGraphics is not kept; the panel's next repaint erases it.
                 Graphics panelGraphic = panelDrawArea.CreateGraphics();
 
@@ -635,17 +635,17 @@ namespace ValdeTro
             // vendor, 6 name, 7 version. Anything else, including no selection, does nothing.
             int item = combL398DevInfo.SelectedIndex + 1;
             IntPtr status;
-            ImportDll.tagPPAXIS ppaxis;
-            StringBuilder str;
-            ImportDll.tagPPAXIS ppaxisY;
-            StringBuilder strY;
+            ImportDll.tagPPAXIS xAxis;
+            StringBuilder xRangeText;
+            ImportDll.tagPPAXIS yAxis;
+            StringBuilder yRangeText;
             IntPtr pressure;
-            StringBuilder str1;
+            StringBuilder pressureText;
             StringBuilder strCompany;
             StringBuilder strDevice;
-            IntPtr HexVersion;
-            StringBuilder str2;
-            int iTemp;
+            IntPtr versionInfo;
+            StringBuilder versionText;
+            int packedVersion;
             switch (item)
             {
                 case ImportDll.HW_GET_STATUS:
@@ -665,28 +665,28 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out ppaxis);
-                        str = new StringBuilder();
-                        str.AppendFormat("Device X Range : {0} - {1}", ppaxis.axMin, ppaxis.axMax);
-                        textL398Status.Text = str.ToString();
+                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out xAxis);
+                        xRangeText = new StringBuilder();
+                        xRangeText.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
+                        textL398Status.Text = xRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out ppaxisY);
-                        strY = new StringBuilder();
-                        strY.AppendFormat("Device Y Range : {0} - {1}", ppaxisY.axMin, ppaxisY.axMax);
-                        textL398Status.Text = strY.ToString();
+                        ImportDll.PPNature_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out yAxis);
+                        yRangeText = new StringBuilder();
+                        yRangeText.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
+                        textL398Status.Text = yRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out pressure);
-                        str1 = new StringBuilder();
+                        pressureText = new StringBuilder();
                         // The library gives only the maximum pressure; the minimum shown is always
                         // 0.
-                        str1.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
-                        textL398Status.Text = str1.ToString();
+                        pressureText.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
+                        textL398Status.Text = pressureText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_VENDOR:
@@ -707,14 +707,14 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_DRV_VER:
                     {
-                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out HexVersion);
-                        str2 = new StringBuilder();
-                        iTemp = HexVersion.ToInt32();
+                        ImportDll.PPNature_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, item, out versionInfo);
+                        versionText = new StringBuilder();
+                        packedVersion = versionInfo.ToInt32();
                         // The high 16 bits are the major part and the low 16 the minor part, shown
                         // as major.minor. Here each part is cast to Byte, so only its low 8 bits
                         // show. Example: 0x00020003 shows as 2.3.
-                        str2.AppendFormat("{1}.{0}", (Byte)((iTemp & 0xffff)), (Byte)((iTemp >> 16) & 0xffff));
-                        textL398Status.Text = str2.ToString();
+                        versionText.AppendFormat("{1}.{0}", (Byte)((packedVersion & 0xffff)), (Byte)((packedVersion >> 16) & 0xffff));
+                        textL398Status.Text = versionText.ToString();
                         break;
                     }
             }
@@ -725,17 +725,17 @@ namespace ValdeTro
         {
             int item = combL398DevInfo.SelectedIndex + 1;
             IntPtr status;
-            ImportDll.tagPPAXIS ppaxis;
-            StringBuilder str;
-            ImportDll.tagPPAXIS ppaxisY;
-            StringBuilder strY;
+            ImportDll.tagPPAXIS xAxis;
+            StringBuilder xRangeText;
+            ImportDll.tagPPAXIS yAxis;
+            StringBuilder yRangeText;
             IntPtr pressure;
-            StringBuilder str1;
+            StringBuilder pressureText;
             StringBuilder strCompany;
             StringBuilder strDevice;
-            IntPtr HexVersion;
-            StringBuilder str2;
-            int iTemp;
+            IntPtr versionInfo;
+            StringBuilder versionText;
+            int packedVersion;
             switch (item)
             {
                 case ImportDll.HW_GET_STATUS:
@@ -753,26 +753,26 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out ppaxis);
-                        str = new StringBuilder();
-                        str.AppendFormat("Device X Range : {0} - {1}", ppaxis.axMin, ppaxis.axMax);
-                        textL398Status.Text = str.ToString();
+                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out xAxis);
+                        xRangeText = new StringBuilder();
+                        xRangeText.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
+                        textL398Status.Text = xRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out ppaxisY);
-                        strY = new StringBuilder();
-                        strY.AppendFormat("Device Y Range : {0} - {1}", ppaxisY.axMin, ppaxisY.axMax);
-                        textL398Status.Text = strY.ToString();
+                        ImportDll.PPL398_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out yAxis);
+                        yRangeText = new StringBuilder();
+                        yRangeText.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
+                        textL398Status.Text = yRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out pressure);
-                        str1 = new StringBuilder();
-                        str1.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
-                        textL398Status.Text = str1.ToString();
+                        pressureText = new StringBuilder();
+                        pressureText.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
+                        textL398Status.Text = pressureText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_VENDOR:
@@ -791,13 +791,13 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_DRV_VER:
                     {
-                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out HexVersion);
-                        str2 = new StringBuilder();
-                        iTemp = HexVersion.ToInt32();
+                        ImportDll.PPL398_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, item, out versionInfo);
+                        versionText = new StringBuilder();
+                        packedVersion = versionInfo.ToInt32();
                         // Same layout as above but without the Byte cast, so the full 16 bit parts
                         // are shown. Example: 0x0001010A shows as 1.266.
-                        str2.AppendFormat("{1}.{0}", (iTemp & 0xffff), ((iTemp >> 16) & 0xffff));
-                        textL398Status.Text = str2.ToString();
+                        versionText.AppendFormat("{1}.{0}", (packedVersion & 0xffff), ((packedVersion >> 16) & 0xffff));
+                        textL398Status.Text = versionText.ToString();
                         break;
                     }
             }
@@ -809,17 +809,17 @@ namespace ValdeTro
         {
             int item = combL398DevInfo.SelectedIndex + 1;
             IntPtr status;
-            ImportDll.tagPPAXIS ppaxis;
-            StringBuilder str;
-            ImportDll.tagPPAXIS ppaxisY;
-            StringBuilder strY;
+            ImportDll.tagPPAXIS xAxis;
+            StringBuilder xRangeText;
+            ImportDll.tagPPAXIS yAxis;
+            StringBuilder yRangeText;
             IntPtr pressure;
-            StringBuilder str1;
+            StringBuilder pressureText;
             StringBuilder strCompany;
             StringBuilder strDevice;
-            IntPtr HexVersion;
-            StringBuilder str2;
-            int iTemp;
+            IntPtr versionInfo;
+            StringBuilder versionText;
+            int packedVersion;
             switch (item)
             {
                 case ImportDll.HW_GET_STATUS:
@@ -837,26 +837,26 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out ppaxis);
-                        str = new StringBuilder();
-                        str.AppendFormat("Device X Range : {0} - {1}", ppaxis.axMin, ppaxis.axMax);
-                        textL398Status.Text = str.ToString();
+                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out xAxis);
+                        xRangeText = new StringBuilder();
+                        xRangeText.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
+                        textL398Status.Text = xRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out ppaxisY);
-                        strY = new StringBuilder();
-                        strY.AppendFormat("Device Y Range : {0} - {1}", ppaxisY.axMin, ppaxisY.axMax);
-                        textL398Status.Text = strY.ToString();
+                        ImportDll.PPL500_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out yAxis);
+                        yRangeText = new StringBuilder();
+                        yRangeText.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
+                        textL398Status.Text = yRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out pressure);
-                        str1 = new StringBuilder();
-                        str1.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
-                        textL398Status.Text = str1.ToString();
+                        pressureText = new StringBuilder();
+                        pressureText.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
+                        textL398Status.Text = pressureText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_VENDOR:
@@ -875,11 +875,11 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_DRV_VER:
                     {
-                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out HexVersion);
-                        str2 = new StringBuilder();
-                        iTemp = HexVersion.ToInt32();
-                        str2.AppendFormat("{1}.{0}", (iTemp & 0xffff), ((iTemp >> 16) & 0xffff));
-                        textL398Status.Text = str2.ToString();
+                        ImportDll.PPL500_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, item, out versionInfo);
+                        versionText = new StringBuilder();
+                        packedVersion = versionInfo.ToInt32();
+                        versionText.AppendFormat("{1}.{0}", (packedVersion & 0xffff), ((packedVersion >> 16) & 0xffff));
+                        textL398Status.Text = versionText.ToString();
                         break;
                     }
             }
@@ -891,17 +891,17 @@ namespace ValdeTro
         {
             int item = combL398DevInfo.SelectedIndex + 1;
             IntPtr status;
-            ImportDll.tagPPAXIS ppaxis;
-            StringBuilder str;
-            ImportDll.tagPPAXIS ppaxisY;
-            StringBuilder strY;
+            ImportDll.tagPPAXIS xAxis;
+            StringBuilder xRangeText;
+            ImportDll.tagPPAXIS yAxis;
+            StringBuilder yRangeText;
             IntPtr pressure;
-            StringBuilder str1;
+            StringBuilder pressureText;
             StringBuilder strCompany;
             StringBuilder strDevice;
-            IntPtr HexVersion;
-            StringBuilder str2;
-            int iTemp;
+            IntPtr versionInfo;
+            StringBuilder versionText;
+            int packedVersion;
             switch (item)
             {
                 case ImportDll.HW_GET_STATUS:
@@ -919,26 +919,26 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_AXIS_X:
                     {
-                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out ppaxis);
-                        str = new StringBuilder();
-                        str.AppendFormat("Device X Range : {0} - {1}", ppaxis.axMin, ppaxis.axMax);
-                        textL398Status.Text = str.ToString();
+                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out xAxis);
+                        xRangeText = new StringBuilder();
+                        xRangeText.AppendFormat("Device X Range : {0} - {1}", xAxis.axMin, xAxis.axMax);
+                        textL398Status.Text = xRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_AXIS_Y:
                     {
-                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out ppaxisY);
-                        strY = new StringBuilder();
-                        strY.AppendFormat("Device Y Range : {0} - {1}", ppaxisY.axMin, ppaxisY.axMax);
-                        textL398Status.Text = strY.ToString();
+                        ImportDll.PPL501F_getDeviceInfoPPAXIS(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out yAxis);
+                        yRangeText = new StringBuilder();
+                        yRangeText.AppendFormat("Device Y Range : {0} - {1}", yAxis.axMin, yAxis.axMax);
+                        textL398Status.Text = yRangeText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_PRESSURE:
                     {
                         ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out pressure);
-                        str1 = new StringBuilder();
-                        str1.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
-                        textL398Status.Text = str1.ToString();
+                        pressureText = new StringBuilder();
+                        pressureText.AppendFormat("Device Pressure Range : {0} - {1}", 0, pressure.ToInt32());
+                        textL398Status.Text = pressureText.ToString();
                         break;
                     }
                 case ImportDll.HW_GET_VENDOR:
@@ -957,11 +957,11 @@ namespace ValdeTro
                     }
                 case ImportDll.HW_GET_DRV_VER:
                     {
-                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out HexVersion);
-                        str2 = new StringBuilder();
-                        iTemp = HexVersion.ToInt32();
-                        str2.AppendFormat("{1}.{0}", (iTemp & 0xffff), ((iTemp >> 16) & 0xffff));
-                        textL398Status.Text = str2.ToString();
+                        ImportDll.PPL501F_getDeviceInfo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, item, out versionInfo);
+                        versionText = new StringBuilder();
+                        packedVersion = versionInfo.ToInt32();
+                        versionText.AppendFormat("{1}.{0}", (packedVersion & 0xffff), ((packedVersion >> 16) & 0xffff));
+                        textL398Status.Text = versionText.ToString();
                         break;
                     }
             }

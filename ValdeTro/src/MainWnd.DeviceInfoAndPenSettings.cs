@@ -951,10 +951,10 @@ namespace ValdeTro
             // buffer.
             StringBuilder outFileName = new StringBuilder(strPath);
 
-            Int32 fpsIndex = FPSCB.SelectedIndex;
-            // The first entry means 1 fps, and each following entry adds one. No selection gives
-            // fps 0.
-            int fps = fpsIndex + 1;
+            // The SDK takes the 1-based position of the chosen entry in the FPS list, not a frame
+            // rate: FPS(5) is 1, FPS(10) is 2, and so on up to FPS(150) at 10. No selection
+            // gives 0.
+            int fpsCode = FPSCB.SelectedIndex + 1;
 
             Int32 iReturn = 0;
             // The library expects 1-based format numbers: mp4 becomes 1 and wmv becomes 2. The
@@ -963,39 +963,39 @@ namespace ValdeTro
             videoformat++;
             if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE))
             {
-                iReturn = ImportDll.PPL398_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPL398_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE))
             {
-                iReturn = ImportDll.PPNature_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPNature_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPNature_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE))
             {
-                iReturn = ImportDll.PPL500_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPL500_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL500_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE))
             {
-                iReturn = ImportDll.PPL501F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPL501F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE))
             {
-                iReturn = ImportDll.PPW300_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPW300_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE))
             {
-                iReturn = ImportDll.PPL1000_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPL1000_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE))
             {
-                iReturn = ImportDll.PPLC700_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPLC700_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPLC700_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE))
             {
-                iReturn = ImportDll.PPE640_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPE640_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPE640_DEVICE, videoformat, fpsCode, outFileName);
             }
             else if (m_deviceID == (ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE))
             {
-                iReturn = ImportDll.PPL401F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, videoformat, fps, outFileName);
+                iReturn = ImportDll.PPL401F_SaveDrawingVideo(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, videoformat, fpsCode, outFileName);
             }
 
             Thread.Sleep(100);

@@ -686,8 +686,8 @@ namespace ValdeTro
         /// </summary>
         private void ShowVerL398Btn_Click(object sender, EventArgs e)
         {
-            m_bShow = !m_bShow;
-            int iShow = Convert.ToInt32(m_bShow);
+            m_bShowVersion = !m_bShowVersion;
+            int iShow = Convert.ToInt32(m_bShowVersion);
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPL398_DEVICE)
             {
                 ImportDll.PPL398_DisplayHWVersion(m_deviceID, iShow);
@@ -696,7 +696,7 @@ namespace ValdeTro
             {
                 ImportDll.PPL500_DisplayHWVersion(m_deviceID, iShow);
             }
-            textL398Status.Text = "Show Version " + m_bShow.ToString();
+            textL398Status.Text = "Show Version " + m_bShowVersion.ToString();
         }
 
         /// <summary>

@@ -414,17 +414,17 @@ namespace ValdeTro
         /// 1 to 4 are its keys. For the others 1 is sign OK (save, then clear), 2 is fingerprint
         /// captured and any other value is cancel (clear).
         /// </summary>
-        private void TelraRixStatusNotify(int nVal)
+        private void TelraRixStatusNotify(int status)
         {
             // The pad calls from its own thread; the work is done on the UI thread.
             if (InvokeRequired)
             {
-                BeginInvoke(new ImportDll.SignatureStatusCallback(TelraRixStatusNotify), nVal);
+                BeginInvoke(new ImportDll.SignatureStatusCallback(TelraRixStatusNotify), status);
                 return;
             }
             if (m_deviceID == ImportDll.DEVICE_TYPE_ID.PPW300_DEVICE)
             {
-                switch (nVal)
+                switch (status)
                 {
                     case (int)ImportDll.W300_HOTKEY.W300_CLEAN_KEY_CLICK:
                         textL398Status.Text = "Sign Canceled ! Clearing data, please wait...";
@@ -447,7 +447,7 @@ namespace ValdeTro
                 }
                 return;
             }
-            if (nVal == 2)
+            if (status == 2)
             {
                 // Nothing is cleared: the signature in progress stays on the pad.
                 textL398Status.Text = "FingerPrint Image captured completed.";
@@ -457,7 +457,7 @@ namespace ValdeTro
                 }
                 return;
             }
-            if (nVal == 1)
+            if (status == 1)
             {
                 // Saved before the clear below, so the image still holds the signature.
                 SaveDrawingImage();

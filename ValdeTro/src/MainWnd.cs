@@ -19,7 +19,7 @@ namespace ValdeTro
 
         private System.ComponentModel.IContainer components;
 
-        private bool m_bShow = false;
+        private bool m_bShowVersion = false;
 
         private System.Windows.Forms.ComboBox combWidth;
         private System.Windows.Forms.Label labelWidth;
