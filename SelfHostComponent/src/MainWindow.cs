@@ -79,10 +79,9 @@ namespace SelfHostComponent
             IntPtr hWpfWindowHandle = new WindowInteropHelper(this).Handle;
             SignObjManager.SetWindowHandle(hWpfWindowHandle);
 
-            IntPtr iRet = SetParent(hWpfWindowHandle, (IntPtr)HWND_MESSAGE);
+            SetParent(hWpfWindowHandle, (IntPtr)HWND_MESSAGE);
 
-            uint uiRWM_FORCIBLY_SHUTDOWN = RWM_FORCIBLY_SHUTDOWN;
-            DebugWriter.WriteLog("Window_Loaded(), uiRWM_FORCIBLY_SHUTDOWN  == " + uiRWM_FORCIBLY_SHUTDOWN.ToString("X"));
+            DebugWriter.WriteLog("Window_Loaded(), uiRWM_FORCIBLY_SHUTDOWN  == " + RWM_FORCIBLY_SHUTDOWN.ToString("X"));
             DebugWriter.WriteLog("Window_Loaded(), IsVisible=" + this.IsVisible);
 
             HwndSource hwndSource = HwndSource.FromHwnd(hWpfWindowHandle);
@@ -156,8 +155,7 @@ namespace SelfHostComponent
 
             Uri uri = new Uri("Images/PC-ViaTalk.ico", UriKind.Relative);
             StreamResourceInfo sri = System.Windows.Application.GetResourceStream(uri);
-            Stream stream = sri.Stream;
-            ni.Icon = new System.Drawing.Icon(stream);
+            ni.Icon = new System.Drawing.Icon(sri.Stream);
             ni.Visible = true;
             startServiceMenuItem.DefaultItem = true;
 

@@ -493,7 +493,7 @@ namespace SelfHostComponent
                 jsonString = JsonConvert.SerializeObject(inkList);
                 inkList.Clear();
             }
-            catch (Exception e)
+            catch (Exception)
             { }
 
             return jsonString;
@@ -552,7 +552,7 @@ namespace SelfHostComponent
                     jsonString = JsonConvert.SerializeObject(inkList);
                     inkList.Clear();
                 }
-                catch (Exception er)
+                catch (Exception)
                 {
                 }
 
@@ -700,7 +700,7 @@ namespace SelfHostComponent
                     PPL1000_PacketsBase64EncodeFree(DEVICE_TYPE_ID.PPL1000_DEVICE, iEncodeContent);
                 }
             }
-            catch (Exception e)
+            catch (Exception)
             {
                 JsonConvert.SerializeObject(eventList);
             }
@@ -781,7 +781,7 @@ namespace SelfHostComponent
                     PPL1000_FreeDrawingVideoBase64Data(DEVICE_TYPE_ID.PPL1000_DEVICE, iEncodeContent);
                 }
             }
-            catch (Exception e)
+            catch (Exception)
             {
                 JsonConvert.SerializeObject(eventList);
             }

@@ -160,7 +160,7 @@ namespace SelfHostComponent
                 list = JsonConvert.SerializeObject(inkList);
                 inkList.Clear();
             }
-            catch (Exception e)
+            catch (Exception)
             {
             }
             return list;
@@ -271,7 +271,7 @@ namespace SelfHostComponent
                     list = JsonConvert.SerializeObject(noInkList);
                     noInkList.Clear();
                 }
-                catch (Exception e)
+                catch (Exception)
                 {
                 }
                 return list;
@@ -431,9 +431,9 @@ namespace SelfHostComponent
                     PPL501F_PacketsBase64EncodeFree((DEVICE_TYPE_ID)(0), iEncodeContent);
                 }                
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                string list = JsonConvert.SerializeObject(eventList);
+                JsonConvert.SerializeObject(eventList);
             }
             DebugWriter.WriteLog("GetInks() : eventList count = " + eventList.Count);
             string content = JsonConvert.SerializeObject(eventList);
@@ -522,9 +522,9 @@ namespace SelfHostComponent
                     PPL501F_FreeDrawingVideoBase64Data((DEVICE_TYPE_ID)(0), iEncodeContent);
                 }
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                string list = JsonConvert.SerializeObject(eventList);
+                JsonConvert.SerializeObject(eventList);
             }
             DebugWriter.WriteLog("GetDrawingVideoBase64Data() : eventList count = " + eventList.Count);
             string content = JsonConvert.SerializeObject(eventList);
@@ -582,9 +582,9 @@ namespace SelfHostComponent
                     PPL501F_FreeFPImageBase64Data((DEVICE_TYPE_ID)(0), iFPEncodeContent);
                 }
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                string list = JsonConvert.SerializeObject(eventList);
+                JsonConvert.SerializeObject(eventList);
             }
             DebugWriter.WriteLog("GetInks() : eventList count = " + eventList.Count);
             string content = JsonConvert.SerializeObject(eventList);
