@@ -119,7 +119,7 @@ namespace ValdeTro
                     int alignIndex = (int)m_currentDisplayStrList.Items[i].Align;
                     // Each combo holds only three items. Any other Align value would make
                     // SelectedIndex throw, so it falls back to left.
-                    if (alignIndex < 0 || alignIndex > 2) alignIndex = 0;
+                    if (alignIndex < (int)AlignType.ALIGN_LEFT || alignIndex > (int)AlignType.ALIGN_RIGHT) alignIndex = (int)AlignType.ALIGN_LEFT;
                     combo.SelectedIndex = alignIndex;
                 }
             }
