@@ -20,29 +20,29 @@ namespace CalreLorDotNetCoreSharp
             this.WindowStyle = WindowStyle.None;
             this.ResizeMode = ResizeMode.NoResize;
 
-            Button myButton1 = new Button();
-            myButton1.Name = "cancelBtn";
-            myButton1.HorizontalAlignment = System.Windows.HorizontalAlignment.Left;
-            myButton1.VerticalAlignment = System.Windows.VerticalAlignment.Top;
+            Button cancelBtn = new Button();
+            cancelBtn.Name = "cancelBtn";
+            cancelBtn.HorizontalAlignment = System.Windows.HorizontalAlignment.Left;
+            cancelBtn.VerticalAlignment = System.Windows.VerticalAlignment.Top;
             // Cancel spans x 440–540 and OK spans x 740–840, both at y 730–780, below the status
             // line.
-            myButton1.Margin = new System.Windows.Thickness(440, 730, 0, 0);
-            myButton1.Width = 100;
-            myButton1.Height = 50;
-            myButton1.Content = "Cancel";
-            myButton1.Click += CancelBtn_Click;
-            this.grid.Children.Add(myButton1);
+            cancelBtn.Margin = new System.Windows.Thickness(440, 730, 0, 0);
+            cancelBtn.Width = 100;
+            cancelBtn.Height = 50;
+            cancelBtn.Content = "Cancel";
+            cancelBtn.Click += CancelBtn_Click;
+            this.grid.Children.Add(cancelBtn);
 
-            Button myButton2 = new Button();
-            myButton2.Name = "okBtn";
-            myButton2.HorizontalAlignment = System.Windows.HorizontalAlignment.Left;
-            myButton2.VerticalAlignment = System.Windows.VerticalAlignment.Top;
-            myButton2.Margin = new System.Windows.Thickness(740, 730, 0, 0);
-            myButton2.Width = 100;
-            myButton2.Height = 50;
-            myButton2.Content = "OK";
-            myButton2.Click += OKBtn_Click;
-            this.grid.Children.Add(myButton2);
+            Button okBtn = new Button();
+            okBtn.Name = "okBtn";
+            okBtn.HorizontalAlignment = System.Windows.HorizontalAlignment.Left;
+            okBtn.VerticalAlignment = System.Windows.VerticalAlignment.Top;
+            okBtn.Margin = new System.Windows.Thickness(740, 730, 0, 0);
+            okBtn.Width = 100;
+            okBtn.Height = 50;
+            okBtn.Content = "OK";
+            okBtn.Click += OKBtn_Click;
+            this.grid.Children.Add(okBtn);
 
             g_tbStatus = new System.Windows.Controls.TextBlock();
             g_tbStatus.Name = "L1000_tbStatus";
