@@ -281,11 +281,11 @@ Public Class ImportDll
     End Function
 
     ''' <summary>
-    ''' bufferLen tells the DLL the real size of padID and should equal its Capacity. idLen comes
+    ''' bufferLen tells the DLL the real size of buffer and should equal its Capacity. idLen comes
     ''' back ByRef with the length the DLL reports.
     ''' </summary>
     <DllImport("TelraRixToolSDK.dll", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True, CallingConvention:=CallingConvention.Cdecl)>
-    Public Shared Function PPL398_GetHWPenID(ByVal deviceID As DEVICE_TYPE_ID, ByVal padID As Text.StringBuilder, ByVal bufferLen As UInt32, ByRef idLen As UInt32) As Integer
+    Public Shared Function PPL398_GetHWPenID(ByVal deviceID As DEVICE_TYPE_ID, ByVal buffer As Text.StringBuilder, ByVal bufferLen As UInt32, ByRef idLen As UInt32) As Integer
     End Function
 
     ''' <summary>

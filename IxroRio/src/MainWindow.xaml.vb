@@ -467,11 +467,11 @@ Public Partial Class MainWindow
         strInkTime = Marshal.PtrToStringAnsi(nInkTimePtr)
         ' 0 means the point was read. Any other value is shown as a raw code.
         If (nRet = 0) Then
-            Dim nBit As Integer = 0
+            Dim nStrokeEnd As Integer = 0
             If (packet.bStrokeEnd) Then
-                nBit = 1
+                nStrokeEnd = 1
             End If
-            sbPoint.AppendFormat("index={0},X={1},Y={2},pressure={3}, time = {4}, End ={5}", packet.btn, packet.X, packet.Y, packet.Press, strInkTime, nBit)
+            sbPoint.AppendFormat("index={0},X={1},Y={2},pressure={3}, time = {4}, End ={5}", packet.btn, packet.X, packet.Y, packet.Press, strInkTime, nStrokeEnd)
         Else
             sbPoint.AppendFormat("code: {0} ", nRet)
         End If
@@ -902,10 +902,10 @@ Public Partial Class MainWindow
         nPosX = ((nPosX / 65535) * Me.DrawRegion.Width) And 65535
         nPosY = ((nPosY / 65535) * Me.DrawRegion.Height) And 65535
         Dim nPress As Long = lRealTimeValue And 65535
-        Dim nBUpDown As Long = (lRealTimeValue \ 65536) And 65535
+        Dim nPenState As Long = (lRealTimeValue \ 65536) And 65535
         ' A pen-state value of 1 is shown as pen-down. Every other value, including 0, is
         ' shown as pen-up.
-        If (nBUpDown = 1) Then
+        If (nPenState = 1) Then
             m_strRealTimeData = "(" & nPosX & "," & nPosY & "," & nPress & ", pen-down)"
         Else
             m_strRealTimeData = "(" & nPosX & "," & nPosY & "," & nPress & ", pen-up)"
@@ -1475,12 +1475,12 @@ Public Partial Class MainWindow
         Dim bInitial As Boolean = CreateSignWndOnL1000Screen()
         ' Signing area handed to the SDK inside the 1280 x 800 sign window. At offset 50,20 it
         ' spans to 1230,640.
-        Dim rect As Windows.Size = New Size(1180, 620)
+        Dim signAreaSize As Windows.Size = New Size(1180, 620)
 
         ' The SDK is initialised only when the sign window exists, because it draws into
         ' m_hL1000SignWnd.
         If (bInitial And m_L1000SignWnd IsNot Nothing) Then
-            bInitial = PPL1000_InitialDevice(DEVICE_TYPE_ID.PPL1000_DEVICE, m_hL1000SignWnd, 50, 20, CInt(rect.Width), CInt(rect.Height))
+            bInitial = PPL1000_InitialDevice(DEVICE_TYPE_ID.PPL1000_DEVICE, m_hL1000SignWnd, 50, 20, CInt(signAreaSize.Width), CInt(signAreaSize.Height))
             If (Not bInitial) Then
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning)
                 Return
@@ -1493,8 +1493,8 @@ Public Partial Class MainWindow
         Dim nHeight As Integer = 150
         ' Centres the 107 x 150 fingerprint image in the signing area: (1180 - 107) >> 1 = 536
         ' and (620 - 150) >> 1 = 235.
-        Dim nX As Integer = CInt(rect.Width - nWidth) >> 1
-        Dim nY As Integer = CInt(rect.Height - nHeight) >> 1
+        Dim nX As Integer = CInt(signAreaSize.Width - nWidth) >> 1
+        Dim nY As Integer = CInt(signAreaSize.Height - nHeight) >> 1
         Dim nRet As Integer = PPL1000_SetDisplayedFPImageAt(DEVICE_TYPE_ID.PPL1000_DEVICE, m_hL1000SignWnd, nX, nY, nWidth, nHeight)
         ' A return of -14 is not treated as an error here. Setup continues and the branch at
         ' the end handles that case.
@@ -1628,7 +1628,7 @@ Public Partial Class MainWindow
     ''' fields.
     ''' </summary>
     Private Function CreateSignWndOnL1000Screen() As Boolean
-        Dim nRes As Boolean = False
+        Dim bCreated As Boolean = False
         Dim screens() As System.Windows.Forms.Screen = System.Windows.Forms.Screen.AllScreens
         Dim screen As System.Windows.Forms.Screen
 
@@ -1649,12 +1649,12 @@ Public Partial Class MainWindow
                     ' window has a native handle.
                     Dim wih As WindowInteropHelper = New WindowInteropHelper(m_L1000SignWnd)
                     m_hL1000SignWnd = wih.Handle
-                    nRes = True
+                    bCreated = True
                     Exit For
                 End If
             End If
         Next
-        Return nRes
+        Return bCreated
     End Function
 
     ''' <summary>
@@ -2362,9 +2362,9 @@ Public Partial Class MainWindow
                 PPL398_getDeviceInfoString(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPL398_getDeviceInfo(DEVICE_TYPE_ID.PPL398_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 ' The version is packed with the major part in the high 16 bits and the minor
                 ' part in the low 16, and {1}.{0} prints the high part first. For example,
@@ -2415,9 +2415,9 @@ Public Partial Class MainWindow
                 PPNature_getDeviceInfoString(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPNature_getDeviceInfo(DEVICE_TYPE_ID.PPNature_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2465,9 +2465,9 @@ Public Partial Class MainWindow
                 PPL500_getDeviceInfoString(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPL500_getDeviceInfo(DEVICE_TYPE_ID.PPL500_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2515,9 +2515,9 @@ Public Partial Class MainWindow
                 PPL501F_getDeviceInfoString(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPL501F_getDeviceInfo(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPL501F_getDeviceInfo(DEVICE_TYPE_ID.PPL501F_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2565,9 +2565,9 @@ Public Partial Class MainWindow
                 PPW300_getDeviceInfoString(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPW300_getDeviceInfo(DEVICE_TYPE_ID.PPW300_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2615,9 +2615,9 @@ Public Partial Class MainWindow
                 PPL1000_getDeviceInfoString(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2665,9 +2665,9 @@ Public Partial Class MainWindow
                 PPLC700_getDeviceInfoString(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPLC700_getDeviceInfo(DEVICE_TYPE_ID.PPLC700_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2714,9 +2714,9 @@ Public Partial Class MainWindow
                 PPE640_getDeviceInfoString(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPE640_getDeviceInfo(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPE640_getDeviceInfo(DEVICE_TYPE_ID.PPE640_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2763,9 +2763,9 @@ Public Partial Class MainWindow
                 PPL401F_getDeviceInfoString(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, sbDeviceName)
                 textL398Status.Text = "Device Name: " + sbDeviceName.ToString()
             Case HW_GET_DRV_VER
-                Dim p As IntPtr
-                PPL401F_getDeviceInfo(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, p)
-                Dim Version As Integer = p.ToInt32()
+                Dim pVersion As IntPtr
+                PPL401F_getDeviceInfo(DEVICE_TYPE_ID.PPL401F_DEVICE, nInfo, pVersion)
+                Dim Version As Integer = pVersion.ToInt32()
                 Dim sbInfo As System.Text.StringBuilder = New System.Text.StringBuilder()
                 sbInfo.AppendFormat("{1}.{0}", Version And 65535, ((Version / 65536) And 65535))
                 textL398Status.Text = sbInfo.ToString()
@@ -2942,30 +2942,30 @@ Public Partial Class MainWindow
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPW300_DEVICE) Then
             nRet = PPW300_SaveDrawingImage(DEVICE_TYPE_ID.PPW300_DEVICE, uImageFormat, sbImagePath, nDPI)
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPL1000_DEVICE) Then
-            Dim filePath As String = strFullPath
+            Dim previewPath As String = strFullPath
             ' WPF's BitmapImage cannot decode PDF or SVG. For those two formats a JPG (format
             ' 2) is first written next to the requested file, and the preview below loads that
-            ' JPG. For every other format, filePath is the requested file itself.
+            ' JPG. For every other format, previewPath is the requested file itself.
             If (uImageFormat = 7) Then
-                filePath = filePath.Replace(".pdf", ".jpg")
-                Dim sbFullPath As System.Text.StringBuilder = New System.Text.StringBuilder(filePath)
-                nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbFullPath, nDPI)
+                previewPath = previewPath.Replace(".pdf", ".jpg")
+                Dim sbPreviewPath As System.Text.StringBuilder = New System.Text.StringBuilder(previewPath)
+                nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbPreviewPath, nDPI)
             ElseIf (uImageFormat = 8) Then
-                filePath = filePath.Replace(".svg", ".jpg")
-                Dim sbFullPath As System.Text.StringBuilder = New System.Text.StringBuilder(filePath)
-                nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbFullPath, nDPI)
+                previewPath = previewPath.Replace(".svg", ".jpg")
+                Dim sbPreviewPath As System.Text.StringBuilder = New System.Text.StringBuilder(previewPath)
+                nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, 2, sbPreviewPath, nDPI)
             End If
             ' Always writes the requested format to sbImagePath, after any JPG companion has
             ' been written.
             nRet = PPL1000_SaveDrawingImage(DEVICE_TYPE_ID.PPL1000_DEVICE, uImageFormat, sbImagePath, nDPI)
-            If Not File.Exists(filePath) Then
+            If Not File.Exists(previewPath) Then
                 textL398Status.Text = strFullPath + ", result = " + nRet.ToString()
                 Return
             End If
             Dim imageBrush As ImageBrush = New ImageBrush()
             ' The preview stays as the DrawRegion background until Clear or UnInitial puts
             ' back a plain brush. The path must be absolute because of UriKind.Absolute.
-            imageBrush.ImageSource = New Windows.Media.Imaging.BitmapImage(New Uri(filePath, UriKind.Absolute))
+            imageBrush.ImageSource = New Windows.Media.Imaging.BitmapImage(New Uri(previewPath, UriKind.Absolute))
             imageBrush.Stretch = Stretch.Uniform
             Me.DrawRegion.Background = imageBrush
         ElseIf (m_deviceID = DEVICE_TYPE_ID.PPLC700_DEVICE) Then
