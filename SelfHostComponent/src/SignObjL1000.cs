@@ -631,11 +631,11 @@ namespace SelfHostComponent
             }
             else if (type == 8)
             {
-                IntPtr openCanvas;
-                int cmd = -1;
-                PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, cmd, out openCanvas);
+                IntPtr lpOutput;
+                int index = -1;
+                PPL1000_getDeviceInfo(DEVICE_TYPE_ID.PPL1000_DEVICE, index, out lpOutput);
                 PPL1000_Clear(DEVICE_TYPE_ID.PPL1000_DEVICE);
-                return openCanvas.ToString();
+                return lpOutput.ToString();
             }
 
             return null;

@@ -134,7 +134,7 @@ namespace SelfHostComponent
         {
             List<Ink> inkList = new List<Ink>();
             int size = this.GetSize();
-            string list = "";
+            string jsonString = "";
 
             try
             {
@@ -157,13 +157,13 @@ namespace SelfHostComponent
                     }
                     PPL501F_FreeInkPointTime((DEVICE_TYPE_ID)0, inTime);
                 }
-                list = JsonConvert.SerializeObject(inkList);
+                jsonString = JsonConvert.SerializeObject(inkList);
                 inkList.Clear();
             }
             catch (Exception)
             {
             }
-            return list;
+            return jsonString;
         }
 
         public override void SetPenWidth(int width)
@@ -246,7 +246,7 @@ namespace SelfHostComponent
             PPL501F_Base64Decode((DEVICE_TYPE_ID)0, (uint)type, sb, filePath);
             if (type == 6)
             {
-                string list = "";
+                string jsonString = "";
                 List<NoPressureInk> noInkList = new List<NoPressureInk>();
                 int size = PPL501F_GetTotalDecodePacketsNumber((DEVICE_TYPE_ID)0);
                 try
@@ -268,13 +268,13 @@ namespace SelfHostComponent
                             noInkObj.bStrokeEnd = true;
                         noInkList.Add(noInkObj);
                     }
-                    list = JsonConvert.SerializeObject(noInkList);
+                    jsonString = JsonConvert.SerializeObject(noInkList);
                     noInkList.Clear();
                 }
                 catch (Exception)
                 {
                 }
-                return list;
+                return jsonString;
             }
             return null;
         }
@@ -360,11 +360,11 @@ namespace SelfHostComponent
                                     else
                                         if (type == 8)
                                         {
-                                            IntPtr pRegPix;
-                                            int nPixInfo = -1;
-                                            PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, nPixInfo, out pRegPix);
+                                            IntPtr lpOutput;
+                                            int index = -1;
+                                            PPL501F_getDeviceInfo((DEVICE_TYPE_ID)0, index, out lpOutput);
                                             PPL501F_Clear(DEVICE_TYPE_ID.PPL501F_DEVICE);
-                                            return pRegPix.ToString();
+                                            return lpOutput.ToString();
                                         }
             return null;
         }

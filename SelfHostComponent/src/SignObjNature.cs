@@ -222,7 +222,7 @@ namespace SelfHostComponent
                     Packets.btn = i;
                     int lpRc = PPNature_getPackets(DEVICE_TYPE_ID.PPNature_DEVICE, ref Packets);    //取得筆數的所有封包資料
 
-                    IntPtr pTemp = PPNature_GetInkPointTime(DEVICE_TYPE_ID.PPNature_DEVICE, i);
+                    IntPtr pTimeString = PPNature_GetInkPointTime(DEVICE_TYPE_ID.PPNature_DEVICE, i);
 
                     if (lpRc == 0)
                     {
@@ -232,10 +232,10 @@ namespace SelfHostComponent
                         objData.x = Packets.X;
                         objData.y = Packets.Y;
                         objData.bStrokeEnd = Packets.bStrokeEnd;
-                        objData.Time = Marshal.PtrToStringAnsi(pTemp);
+                        objData.Time = Marshal.PtrToStringAnsi(pTimeString);
                         InkList.Add(objData);
                     }
-                    PPNature_FreeInkPointTime(DEVICE_TYPE_ID.PPNature_DEVICE, pTemp);
+                    PPNature_FreeInkPointTime(DEVICE_TYPE_ID.PPNature_DEVICE, pTimeString);
 
                 }
                 sJSONInk = Newtonsoft.Json.JsonConvert.SerializeObject(InkList);
@@ -544,13 +544,13 @@ namespace SelfHostComponent
 
                 if (iEncodeContent != IntPtr.Zero)
                 {
-                    string temp = Marshal.PtrToStringAnsi(iEncodeContent);
+                    string videoBase64 = Marshal.PtrToStringAnsi(iEncodeContent);
                     TelraRixEvent ev = new TelraRixEvent();
                     ev.type = EventType.INK;
-                    ev.base64Image = temp;
-                    ev.base64ImageLength = temp.Length;
+                    ev.base64Image = videoBase64;
+                    ev.base64ImageLength = videoBase64.Length;
                     eventList.Add(ev);
-                    SelfHostComponent.Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : data size = " + temp.Length);
+                    SelfHostComponent.Class.DebugWriter.WriteLog("GetDrawingVideoBase64Data() : data size = " + videoBase64.Length);
                 }
                 else
                 {

@@ -137,9 +137,9 @@ namespace SelfHostComponent
 
         public override bool UninitialDevice()
         {
-            IntPtr i = PPW300_UnInitialDevice(DEVICE_TYPE_ID.PPW300_DEVICE);
+            IntPtr apiReturn = PPW300_UnInitialDevice(DEVICE_TYPE_ID.PPW300_DEVICE);
 
-            if (i != IntPtr.Zero)
+            if (apiReturn != IntPtr.Zero)
             {
                 return false;
             }
