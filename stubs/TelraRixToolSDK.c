@@ -608,7 +608,7 @@ static int32_t penwidth(int32_t d, uint32_t w) ON_DEV(d, if (w < 1 || w > 8) r =
 static int32_t setclip(int32_t d, int32_t on, uint32_t h, uint32_t v) ON_DEV(d, p->clip = on != 0; p->hmargin = h; p->vmargin = v)
 static int32_t enablevideo(int32_t d, int32_t on) ON_DEV(d, p->video = on != 0; p->vfrom = p->n)
 static int32_t statuscb(int32_t d, STATUSCB cb) ON_DEV(d, p->status = cb)
-static int64_t realtimecb(int32_t d, REALTIMECB cb) ON_DEV(d, p->realtime = cb)
+static int32_t realtimecb(int32_t d, REALTIMECB cb) ON_DEV(d, p->realtime = cb)
 static int32_t canvas(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h)
 ON_DEV(d, (void)x; (void)y; if (w < 1 || h < 1) r = ERR_PARAM; else { p->cw = w; p->ch = h; })
 static int32_t led(int32_t d, int on) ON_DEV(d, p->led = on)
@@ -667,7 +667,7 @@ INITIAL(PPL398) INITIAL(PPL500) INITIAL(PPL501F) INITIAL(PPW300) INITIAL(PPL1000
 intptr_t PPNature_InitialDevice(int32_t d, void *hwnd) { return start(d, hwnd, 0, 0) ? OK : ERR_NOREADY; }
 int32_t PPNature_SetCanvasSize(int32_t d, int32_t x, int32_t y, int32_t w, int32_t h) { return canvas(d, x, y, w, h); }
 
-#define REALTIME(P) int64_t P##_RealTimeSignatureDataCallback(int32_t d, REALTIMECB cb) { return realtimecb(d, cb); }
+#define REALTIME(P) int32_t P##_RealTimeSignatureDataCallback(int32_t d, REALTIMECB cb) { return realtimecb(d, cb); }
 REALTIME(PPL398) REALTIME(PPL500) REALTIME(PPL501F) REALTIME(PPW300) REALTIME(PPLC700) REALTIME(PPE640) REALTIME(PPL401F)
 
 #define PADID(P) int32_t P##_GetHWPadID(int32_t d, char *id) { return padid(d, id); }

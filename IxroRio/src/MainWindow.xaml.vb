@@ -924,6 +924,7 @@ Public Partial Class MainWindow
             L398InitBtn.IsEnabled = True
             L398UnInitBtn.IsEnabled = False
         End If
+        comboBox_device.IsEnabled = Not bEnable
         ClearL398Btn.IsEnabled = bEnable
         SaveImageL398Btn.IsEnabled = bEnable
         ColorL398lab.IsEnabled = bEnable
@@ -1034,6 +1035,7 @@ Public Partial Class MainWindow
             combL398ReadCert.IsEnabled = False
             combL398DelFile.IsEnabled = False
         End If
+        comboBox_device.IsEnabled = Not bEnable
         textL398Status.IsEnabled = bEnable
         SaveImageL398Btn.IsEnabled = bEnable
         GetSizeL398Btn.IsEnabled = bEnable
@@ -1122,6 +1124,7 @@ Public Partial Class MainWindow
             L398InitBtn.IsEnabled = True
             L398UnInitBtn.IsEnabled = False
         End If
+        comboBox_device.IsEnabled = Not bEnable
         ClearL398Btn.IsEnabled = bEnable
         SaveImageL398Btn.IsEnabled = bEnable
         ColorL398lab.IsEnabled = bEnable
@@ -1206,6 +1209,7 @@ Public Partial Class MainWindow
             L398InitBtn.IsEnabled = True
             L398UnInitBtn.IsEnabled = False
         End If
+        comboBox_device.IsEnabled = Not bEnable
         ClearL398Btn.IsEnabled = bEnable
         SaveImageL398Btn.IsEnabled = bEnable
         ColorL398lab.IsEnabled = bEnable
@@ -1293,6 +1297,7 @@ Public Partial Class MainWindow
             L398UnInitBtn.IsEnabled = False
 
         End If
+        comboBox_device.IsEnabled = Not bEnable
         textL398Status.IsEnabled = bEnable
         SaveImageL398Btn.IsEnabled = bEnable
         GetSizeL398Btn.IsEnabled = bEnable
@@ -1416,6 +1421,7 @@ Public Partial Class MainWindow
         ' The fingerprint image is drawn into the main window at the computed rectangle.
         Dim nRet As Integer = PPL501F_SetDisplayedFPImageAt(DEVICE_TYPE_ID.PPL501F_DEVICE, m_hMainWnd, nX, nY, nWidth, nHeight)
         If (nRet <> 0) Then
+            PPL501F_UnInitialDevice(DEVICE_TYPE_ID.PPL501F_DEVICE)
             Dim strInfo As String = "PPL501F_SetDisplayedFPImageAt(), error = " + nRet.ToString()
             System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
@@ -1482,6 +1488,8 @@ Public Partial Class MainWindow
         If (bInitial And m_L1000SignWnd IsNot Nothing) Then
             bInitial = PPL1000_InitialDevice(DEVICE_TYPE_ID.PPL1000_DEVICE, m_hL1000SignWnd, 50, 20, CInt(signAreaSize.Width), CInt(signAreaSize.Height))
             If (Not bInitial) Then
+                m_L1000SignWnd.Close()
+                m_L1000SignWnd = Nothing
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning)
                 Return
             End If
@@ -1499,6 +1507,9 @@ Public Partial Class MainWindow
         ' A return of -14 is not treated as an error here. Setup continues and the branch at
         ' the end handles that case.
         If (nRet <> 0 AndAlso nRet <> -14) Then
+            m_L1000SignWnd.Close()
+            m_L1000SignWnd = Nothing
+            PPL1000_UnInitialDevice(DEVICE_TYPE_ID.PPL1000_DEVICE)
             Dim strInfo As String = "PPL1000_SetDisplayedFPImageAt(), error = " + nRet.ToString()
             System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return
@@ -1600,6 +1611,7 @@ Public Partial Class MainWindow
         Dim nY As Integer = CInt(DrawRegion.Height - nHeight) >> 1
         Dim nRet As Integer = PPL401F_SetDisplayedFPImageAt(DEVICE_TYPE_ID.PPL401F_DEVICE, m_hMainWnd, nX, nY, nWidth, nHeight)
         If (nRet <> 0) Then
+            PPL401F_UnInitialDevice(DEVICE_TYPE_ID.PPL401F_DEVICE)
             Dim strInfo As String = "PPL401F_SetDisplayedFPImageAt(), error = " + nRet.ToString()
             System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Return

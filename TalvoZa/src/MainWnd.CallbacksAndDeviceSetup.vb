@@ -133,6 +133,7 @@ Partial Public Class MainWnd
             Me.L398InitBtn.Enabled = True
             Me.L398UnInitBtn.Enabled = False
         End If
+        Me.comboBox_Device.Enabled = Not bEnable
         Me.ClearL398Btn.Enabled = bEnable
         Me.SaveImageL398Btn.Enabled = bEnable
         Me.GetDevInfL398Btn.Enabled = bEnable
@@ -449,6 +450,7 @@ Partial Public Class MainWnd
             Me.L398InitBtn.Enabled = True
             Me.L398UnInitBtn.Enabled = False
         End If
+        Me.comboBox_Device.Enabled = Not bEnable
         Me.SaveImageL398Btn.Enabled = bEnable
         Me.GetSizeL398Btn.Enabled = bEnable
         Me.EncodeL398Btn.Enabled = bEnable
@@ -661,9 +663,10 @@ Partial Public Class MainWnd
         left = (Me.panelDrawArea.ClientSize.Width - width) >> 1
         top = (Me.panelDrawArea.ClientSize.Height - height) >> 1
         retValue = ImportDll.PPL501F_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, Me.panelDrawArea.Handle, left, top, width, height)
-        ' Any nonzero result aborts the setup. The device is already initialised at this point,
-        ' but m_deviceID, the callbacks and the buttons are left unchanged.
+        ' Any nonzero result un-initialises the device and aborts the setup. m_deviceID, the
+        ' callbacks and the buttons are left unchanged.
         If retValue <> 0 Then
+            ImportDll.PPL501F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE)
             strError = "PPL501F_SetDisplayedFPImageAt(), error = " + retValue.ToString()
             MessageBox.Show(strError, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return

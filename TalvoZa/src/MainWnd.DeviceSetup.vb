@@ -14,6 +14,7 @@ Partial Public Class MainWnd
             L398InitBtn.Enabled = True
             L398UnInitBtn.Enabled = False
         End If
+        comboBox_Device.Enabled = Not bEnable
 
         ClearL398Btn.Enabled = bEnable
         SaveImageL398Btn.Enabled = bEnable
@@ -288,9 +289,10 @@ Partial Public Class MainWnd
                                                            panelDrawArea.Handle, _
                                                            nX, nY, nFPWidth, nFPHeight)
 
-        ' A nonzero result stops here, after the device was initialised but before the callbacks,
-        ' the timer, m_deviceID and the control state are set.
+        ' A nonzero result un-initialises the device and stops here, before the callbacks, the
+        ' timer, m_deviceID and the control state are set.
         If iRet <> 0 Then
+            PPL401F_UnInitialDevice(DEVICE_TYPE_ID.PPL401F_DEVICE)
             Dim strError As String = "PPL401F_SetDisplayedFPImageAt(), error = " & iRet.ToString()
             MessageBox.Show(strError, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
@@ -329,6 +331,7 @@ Partial Public Class MainWnd
             L398InitBtn.Enabled = True
             L398UnInitBtn.Enabled = False
         End If
+        comboBox_Device.Enabled = Not bEnable
 
         ClearL398Btn.Enabled = bEnable
         SaveImageL398Btn.Enabled = bEnable
@@ -500,6 +503,7 @@ Partial Public Class MainWnd
             L398InitBtn.Enabled = True
             L398UnInitBtn.Enabled = False
         End If
+        comboBox_Device.Enabled = Not bEnable
 
         SaveImageL398Btn.Enabled = bEnable
         GetSizeL398Btn.Enabled = bEnable

@@ -223,6 +223,8 @@ Partial Public Class MainWnd
         If isOK = True And m_L1000SignWndForm IsNot Nothing Then
             isOK = ImportDll.PPL1000_InitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE, m_L1000SignWndForm.Handle, 50, 20, deviceSize.Width, deviceSize.Height)    '初始化 PP-L1000 签名设备
             If isOK = False Then
+                m_L1000SignWndForm.Close()
+                m_L1000SignWndForm = Nothing
                 MessageBox.Show(" No Device！", "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
@@ -243,6 +245,9 @@ Partial Public Class MainWnd
         ' Any result other than 0 or -14 stops setup, positive values included. -14 lets setup
         ' continue but skips the callback and threshold below.
         If fpResult <> 0 AndAlso fpResult <> -14 Then   ' < 0 是一种错误代码，如果对跟踪板设置图片到屏幕上，提示功能不支持 if < 0 then is a error
+            m_L1000SignWndForm.Close()
+            m_L1000SignWndForm = Nothing
+            ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE)
             Dim message As String = "PPL1000_SetDisplayedFPImageAt(), error = " & fpResult.ToString()
             MessageBox.Show(message, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return

@@ -18,11 +18,13 @@ Public Class JobTests
     Public Sub StartAndStop(ByVal model As String)
         Using pad As New Pad(model)
             Assert.False(pad.Ctl(Of Button)("L398InitBtn").Enabled)
+            Assert.False(pad.Ctl(Of ComboBox)("comboBox_Device").Enabled)
             Dim signWnd As Form = Application.OpenForms.OfType(Of L1000SignWndForm)().FirstOrDefault()
             Assert.Equal(model = "L1000", signWnd IsNot Nothing AndAlso signWnd.Visible)
 
             pad.Click("L398UnInitBtn")
             Assert.True(pad.Ctl(Of Button)("L398InitBtn").Enabled)
+            Assert.True(pad.Ctl(Of ComboBox)("comboBox_Device").Enabled)
             Assert.False(pad.Ctl(Of Button)("GetDevInfL398Btn").Enabled)
             Assert.Empty(Application.OpenForms.OfType(Of L1000SignWndForm)())
         End Using

@@ -279,6 +279,7 @@ namespace ValdeTro
             int ret = ImportDll.PPL501F_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, panelDrawArea.Handle, X, Y, width, height);
             if (ret != 0)
             {
+                ImportDll.PPL501F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE);
                 MessageBox.Show("PPL501F_SetDisplayedFPImageAt(), error = " + ret, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
@@ -319,6 +320,11 @@ namespace ValdeTro
             }
             if (!bRet)
             {
+                if (g_L1000SignWndForm != null)
+                {
+                    g_L1000SignWndForm.Close();
+                    g_L1000SignWndForm = null;
+                }
                 MessageBox.Show(" No Device！", "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
@@ -331,6 +337,9 @@ namespace ValdeTro
             // -14 means the pad has no fingerprint reader; the pad still works without it.
             if (ret != 0 && ret != -14)
             {
+                g_L1000SignWndForm.Close();
+                g_L1000SignWndForm = null;
+                ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE);
                 MessageBox.Show("PPL1000_SetDisplayedFPImageAt(), error = " + ret, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
@@ -397,6 +406,7 @@ namespace ValdeTro
             int ret = ImportDll.PPL401F_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, panelDrawArea.Handle, X, Y, width, height);
             if (ret != 0)
             {
+                ImportDll.PPL401F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE);
                 MessageBox.Show("PPL401F_SetDisplayedFPImageAt(), error = " + ret, "CalreLor", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
@@ -613,6 +623,7 @@ namespace ValdeTro
         {
             L398InitBtn.Enabled = !bEnable;
             L398UnInitBtn.Enabled = bEnable;
+            comboBox_Device.Enabled = !bEnable;
 
             ClearL398Btn.Enabled = bEnable;
             SaveImageL398Btn.Enabled = bEnable;

@@ -68,12 +68,14 @@ namespace ValdeTro.Tests
                 d.Click("L398InitBtn");
                 Assert.True(d.Get<Button>("L398UnInitBtn").Enabled);
                 Assert.False(d.Get<Button>("L398InitBtn").Enabled);
+                Assert.False(d.Get<ComboBox>("comboBox_Device").Enabled);
                 Assert.True(d.Get<Button>("ClearL398Btn").Enabled);
                 Assert.Equal(7, d.Get<ComboBox>("combL398Image").Items.Count);
                 Assert.Equal(model == "L1000", d.Field("g_L1000SignWndForm") != null);
 
                 d.Click("L398UnInitBtn");
                 Assert.True(d.Get<Button>("L398InitBtn").Enabled);
+                Assert.True(d.Get<ComboBox>("comboBox_Device").Enabled);
                 Assert.False(d.Get<Button>("ClearL398Btn").Enabled);
                 Assert.Null(d.Field("g_L1000SignWndForm"));
             }

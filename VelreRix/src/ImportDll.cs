@@ -988,7 +988,7 @@ namespace VelreRix
         /// <param name="pfnRealTimeSignDataCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL398_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL398_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
+        public static extern int PPL398_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
             NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         //PPL398_SaveDrawingVideo 保存动态视频
@@ -1363,7 +1363,7 @@ namespace VelreRix
         /// <param name="pfnRealTimeSignDataCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL500_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL500_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
+        public static extern int PPL500_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
             NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
@@ -1687,7 +1687,7 @@ namespace VelreRix
         /// <param name="pfnRealTimeSignDataCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL501F_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL501F_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
+        public static extern int PPL501F_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID,
             NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
@@ -2014,7 +2014,7 @@ namespace VelreRix
         /// <param name="pfnRealTimeSignDataCallback"></param>
         /// <returns></returns>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPW300_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPW300_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
+        public static extern int PPW300_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
         /// 代理签名设备的InitialDevice
@@ -2509,7 +2509,7 @@ namespace VelreRix
         /// 通知代理设备,指定回调函数来实时返回点数据,动态指定回调函数以实现实时返回点数据服务
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPLC700_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPLC700_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
+        public static extern int PPLC700_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
         /// 代理签名设备的InitialDevice
@@ -2704,7 +2704,7 @@ namespace VelreRix
         /// 通知代理设备,指定回调函数来实时返回点数据,动态指定回调函数以实现实时返回点数据服务
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPE640_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPE640_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
+        public static extern int PPE640_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
         /// 代理签名设备的AboutBox
@@ -2889,7 +2889,7 @@ namespace VelreRix
         /// 实时签名点数据回调函数
         /// </summary>
         [DllImport("TelraRixToolSDK.dll", EntryPoint = "PPL401F_RealTimeSignatureDataCallback", ExactSpelling = true, CharSet = CharSet.Unicode, CallingConvention = CallingConvention.Cdecl)]
-        public static extern long PPL401F_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
+        public static extern int PPL401F_RealTimeSignatureDataCallback(DEVICE_TYPE_ID deviceID, NOTIFYREALTIMESIGNDATA pfnRealTimeSignDataCallback);
 
         /// <summary>
         /// 代理签名设备的EnableSaveVideoData

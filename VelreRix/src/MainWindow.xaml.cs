@@ -93,6 +93,7 @@ namespace VelreRix
                 combL398ReadCert.IsEnabled = false;
                 combL398DelFile.IsEnabled = false;
             }
+            comboBox_device.IsEnabled = !bEnable;
 
             
             textL398Status.IsEnabled = bEnable;
@@ -204,6 +205,7 @@ namespace VelreRix
                 L398InitBtn.IsEnabled = true;
                 L398UnInitBtn.IsEnabled = false;
             }
+            comboBox_device.IsEnabled = !bEnable;
 
             ClearL398Btn.IsEnabled = bEnable;
             SaveImageL398Btn.IsEnabled = bEnable;
@@ -308,6 +310,7 @@ namespace VelreRix
                 L398InitBtn.IsEnabled = true;
                 L398UnInitBtn.IsEnabled = false;
             }
+            comboBox_device.IsEnabled = !bEnable;
 
             ClearL398Btn.IsEnabled = bEnable;
             SaveImageL398Btn.IsEnabled = bEnable;
@@ -400,6 +403,7 @@ namespace VelreRix
                 L398InitBtn.IsEnabled = true;
                 L398UnInitBtn.IsEnabled = false;
             }
+            comboBox_device.IsEnabled = !bEnable;
 
             ClearL398Btn.IsEnabled = bEnable;
             SaveImageL398Btn.IsEnabled = bEnable;
@@ -498,6 +502,7 @@ namespace VelreRix
                 L398InitBtn.IsEnabled = true;
                 L398UnInitBtn.IsEnabled = false;
             }
+            comboBox_device.IsEnabled = !bEnable;
 
             textL398Status.IsEnabled = bEnable;
             SaveImageL398Btn.IsEnabled = bEnable;        //保存图片
@@ -675,11 +680,11 @@ namespace VelreRix
             int X = (nDrawWidth - width)>>1;
             int Y = (nDrawHeight - height)>>1;
             int ret = ImportDll.PPL501F_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE, g_hMainWnd, X, Y, width, height);
-            // If the fingerprint area cannot be placed, init returns before any callbacks are
-            // registered and before the buttons are enabled. The device stays initialised in the
-            // SDK while the UI still shows Init.
+            // If the fingerprint area cannot be placed, the device is uninitialised and init
+            // returns before any callbacks are registered and before the buttons are enabled.
             if(ret != 0)
             {
+                ImportDll.PPL501F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL501F_DEVICE);
                 string strInfo = "PPL501F_SetDisplayedFPImageAt(), error = " + ret.ToString();
                 System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);                
                 return;
@@ -739,6 +744,12 @@ namespace VelreRix
             }
             if (bRet == false)
             {
+                if (null != this.g_L1000SignWnd)
+                {
+                    this.g_L1000SignWnd.Close();
+                    this.g_L1000SignWnd = null;
+                    this.g_hL1000SignWnd = IntPtr.Zero;
+                }
                 System.Windows.MessageBox.Show(" No Device！", "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
             }
@@ -755,6 +766,10 @@ namespace VelreRix
             // fingerprint feature.
             if (ret != 0 && ret != -14)
             {
+                this.g_L1000SignWnd.Close();
+                this.g_L1000SignWnd = null;
+                this.g_hL1000SignWnd = IntPtr.Zero;
+                ImportDll.PPL1000_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL1000_DEVICE);
                 string strInfo = "PPL1000_SetDisplayedFPImageAt(), error = " + ret.ToString();
                 System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return; 
@@ -840,10 +855,10 @@ namespace VelreRix
             int X = (nDrawWidth - width) >> 1;
             int Y = (nDrawHeight - height) >> 1;
             int ret = ImportDll.PPL401F_SetDisplayedFPImageAt(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE, g_hMainWnd, X, Y, width, height);
-            // A failure here also leaves the UI disabled after the SDK init call has already
-            // succeeded.
+            // A failure here uninitialises the device the SDK init call has already started.
             if (ret != 0)
             {
+                ImportDll.PPL401F_UnInitialDevice(ImportDll.DEVICE_TYPE_ID.PPL401F_DEVICE);
                 string strInfo = "PPL401F_SetDisplayedFPImageAt(), error = " + ret.ToString();
                 System.Windows.MessageBox.Show(strInfo, "CalreLor", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
@@ -3763,8 +3778,8 @@ namespace VelreRix
         }
 
         /// <summary>
-        /// Changing the selection only swaps m_deviceID. Any device that is already initialised
-        /// stays open, and later Uninit calls go to the newly selected model.
+        /// Changing the selection only swaps m_deviceID. The list is disabled while a device is
+        /// initialised, so Uninit goes to the model that was started.
         /// </summary>
         private void comboBox_device_SelectionChanged(object sender, System.Windows.Controls.SelectionChangedEventArgs e)
         {
